@@ -1,0 +1,8 @@
+Namespace JalveMex
+Partial Class SegmentDataSet
+    Partial Class SegmentListsDataTable
+
+    End Class
+
+End Class
+End Namespace
