@@ -1,4 +1,4 @@
-Namespace ExecutiveDash
+Namespace JalveMex
 Partial Class AS400Login
 	Inherits System.Windows.Forms.Form
 

@@ -1,4 +1,4 @@
-Namespace ExecutiveDash
+Namespace JalveMex
 Public Class AS400Login
 	Public frm As EXQLAction
 

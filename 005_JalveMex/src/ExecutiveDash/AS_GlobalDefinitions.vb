@@ -1,6 +1,6 @@
 Imports System.Xml.Serialization
 
-Namespace ExecutiveDash
+Namespace JalveMex
 Module AS_GlobalDefinitions
     Public MasterFileName As String 'Name of Security File
     Public AppSecurity As cSecurity

@@ -1,7 +1,7 @@
 Imports System.Text
 Imports System.IO
 Imports System.Diagnostics
-Namespace ExecutiveDash
+Namespace JalveMex
 ''' <summary>
 ''' Writes timestamped entries to Excel.log in the common documents folder, with password values
 ''' replaced by asterisks.

@@ -1,4 +1,4 @@
-Namespace ExecutiveDash
+Namespace JalveMex
 Public Class SerializableData
 
     Public Sub Save(ByVal fileName As String)

@@ -2,7 +2,7 @@ Option Explicit On
 Imports CoreLab.Oracle
 
 
-Namespace ExecutiveDash
+Namespace JalveMex
 <Serializable()> _
 Public Class cDataConnections
     Public Connections() As cDataConnection

@@ -233,7 +233,7 @@ Partial Public Class EXQLAction
                             ThisConnection.OLEDB_CN = New System.Data.OleDb.OleDbConnection()
                             ThisConnection.OLEDB_CN.ConnectionString = ThisConnection.connectionstring
                             ThisConnection.OLEDB_CN.Open()
-                        Case ExqlAction.ConnectionType.SQLServerNativeClient
+                        Case ExqlAction.ConnectionType.SQLServer
                             ThisConnection.SQL_CN = New System.Data.SqlClient.SqlConnection()
                             ThisConnection.SQL_CN.ConnectionString = ThisConnection.connectionstring
                             ThisConnection.SQL_CN.Open()
@@ -278,7 +278,7 @@ Partial Public Class EXQLAction
                             ThisConnection.ADODB_CN.Open()
                         End If
 
-                    Case ExqlAction.ConnectionType.SQLServerNativeClient
+                    Case ExqlAction.ConnectionType.SQLServer
                         If Not ThisConnection.SQL_CN.State = ConnectionState.Open Then
                             ThisConnection.SQL_CN.Open()
                         End If
@@ -458,7 +458,7 @@ Partial Public Class EXQLAction
                     If passRecLimit > 0 Then
                         passSQL = passSQL.Replace("SELECT", "SELECT TOP " & passRecLimit & " ")
                     End If
-                    Dim DA As New OleDbDataAdapter
+                    Dim DA As New ADODB.RecordsetAdapter
                     tmpRS.Open(passSQL, ThisConnection.ADODB_CN, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockReadOnly, ADODB.CommandTypeEnum.adCmdText)
 
                     DA.Fill(tmpdt, tmpRS)
@@ -477,19 +477,19 @@ Partial Public Class EXQLAction
                             passSQL = passSQL.Replace("SELECT", "SELECT TOP " & passRecLimit & " ")
                         Else
                             Select Case ThisConnection.ConnSyntax
-                                Case cSyntaxType.MsSqlServer
+                                Case cSyntaxType.SQLServer
                                     passSQL = passSQL.Replace("SELECT", "SELECT TOP " & passRecLimit & " ")
                                 Case cSyntaxType.DB2
                                     passSQL = passSQL & " FETCH FIRST " & passRecLimit & " ROWS ONLY"
                                 Case cSyntaxType.Oracle
                                     passSQL = "SELECT * FROM (" & passSQL & ") WHERE ROWNUM <=" & passRecLimit
-                                Case cSyntaxType.Sybase
+                                Case cSyntaxType.SQLServer
                                     passSQL = "SET ROWCOUNT " & passRecLimit & " " & passSQL
                             End Select
                         End If
 
                     End If
-                    Dim DA As New OleDbDataAdapter
+                    Dim DA As New ADODB.RecordsetAdapter
 
                     tmpRS.Open(passSQL, ThisConnection.ADODB_CN, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockReadOnly, ADODB.CommandTypeEnum.adCmdText)
 
@@ -508,7 +508,7 @@ Partial Public Class EXQLAction
                         Return Msg
                     End If
                 End Try
-            Case ExqlAction.ConnectionType.SQLServerNativeClient
+            Case ExqlAction.ConnectionType.SQLServer
 
                 Try
                     If NetUserID Is Nothing Then NetUserID = ""
@@ -750,7 +750,7 @@ Partial Public Class EXQLAction
                         GlobalDefResults.AddToErrorLog(ExqlINI.InstalledPath, " BUILD Detail List -Setting OLEDB Command Text(sql) =" & passSQL, TraceEventType.Information)
                         GlobalDefResults.AddToErrorLog(ExqlINI.InstalledPath, " BUILD Detail List -Executing OLEDB SQL", TraceEventType.Information)
                     End If
-                    Dim iDA As New System.Data.OleDb.OleDbDataAdapter
+                    Dim iDA As New ADODB.RecordsetAdapter
 
                     passRS.Open(passSQL, ThisConnection.ADODB_CN, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockReadOnly, ADODB.CommandTypeEnum.adCmdText)
                     iDA.Fill(newTable, passRS)

@@ -1,7 +1,7 @@
 Imports ADODB
 Imports SysStrDev = System.String
 Imports SysBoo = System.Boolean
-Imports SysIntDev = System.Integer
+Imports SysIntDev = System.Int32
 
 Namespace JalveMex
 Partial Public Class EXQLAction
@@ -32,7 +32,7 @@ Partial Public Class EXQLAction
                     Case ConnectionType.AS400
 
                         GetConnectedAS400(ConnectionString)
-                    Case ConnectionType.ODBCAS400
+                    Case ConnectionType.iSeriesODBC
 
                         GetConnectedAS400ODBC(ConnectionString)
                     Case ConnectionType.iSeriesNET
@@ -57,7 +57,7 @@ Partial Public Class EXQLAction
                             ThisConnection.iSeriesNET_CN = New System.Data.Odbc.OdbcConnection
                             ThisConnection.iSeriesNET_CN.ConnectionString = ThisConnection.connectionstring
                             ThisConnection.iSeriesNET_CN.Open()
-                        Case ConnectionType.ODBCAS400
+                        Case ConnectionType.iSeriesODBC
                             ThisConnection.iSeriesODBCN = New System.Data.Odbc.OdbcConnection
                             ThisConnection.iSeriesODBCN.ConnectionString = ThisConnection.connectionstring
                             ThisConnection.iSeriesODBCN.Open()
@@ -77,15 +77,15 @@ Partial Public Class EXQLAction
                             ThisConnection.OLEDB_CN = New System.Data.OleDb.OleDbConnection
                             ThisConnection.OLEDB_CN.ConnectionString = ThisConnection.connectionstring
                             ThisConnection.OLEDB_CN.Open()
-                        Case ConnectionType.SQL_Server
+                        Case ConnectionType.SQLServer
                             ThisConnection.SQL_CN = New System.Data.SqlClient.SqlConnection
                             ThisConnection.SQL_CN.ConnectionString = ThisConnection.connectionstring
                             ThisConnection.SQL_CN.Open()
-                        Case ConnectionType.AS400DSN
+                        Case ConnectionType.SystemDSN
                             ThisConnection.ADODB_CN = New ADODB.Connection
                             ThisConnection.ADODB_CN.ConnectionString = ThisConnection.connectionstring
                             ThisConnection.ADODB_CN.Open()
-                        Case ConnectionType.AccessODBC
+                        Case ConnectionType.Access
                             ThisConnection.ADODB_CN = New ADODB.Connection
                             ThisConnection.ADODB_CN.ConnectionString = ThisConnection.connectionstring
                             ThisConnection.ADODB_CN.Open()
@@ -101,7 +101,7 @@ Partial Public Class EXQLAction
                         If ThisConnection.iSeriesNET_CN.State <> ConnectionState.Open Then
                             ThisConnection.iSeriesNET_CN.Open()
                         End If
-                    Case ConnectionType.ODBCAS400
+                    Case ConnectionType.iSeriesODBC
                         If ThisConnection.iSeriesODBCN.State <> ConnectionState.Open Then
                             ThisConnection.iSeriesODBCN.Open()
                         End If
@@ -115,15 +115,15 @@ Partial Public Class EXQLAction
                         If ThisConnection.ADODB_CN.State <> ADODB.ObjectStateEnum.adStateOpen Then
                             ThisConnection.ADODB_CN.Open()
                         End If
-                    Case ConnectionType.SQL_Server
+                    Case ConnectionType.SQLServer
                         If ThisConnection.SQL_CN.State <> ConnectionState.Open Then
                             ThisConnection.SQL_CN.Open()
                         End If
-                    Case ConnectionType.AS400DSN
+                    Case ConnectionType.SystemDSN
                         If ThisConnection.ADODB_CN.State <> ADODB.ObjectStateEnum.adStateOpen Then
                             ThisConnection.ADODB_CN.Open()
                         End If
-                    Case ConnectionType.AccessODBC
+                    Case ConnectionType.Access
                         If ThisConnection.ADODB_CN.State <> ADODB.ObjectStateEnum.adStateOpen Then
                             ThisConnection.ADODB_CN.Open()
                         End If
@@ -155,7 +155,7 @@ Partial Public Class EXQLAction
     ''' </summary>
     Private Function GetQueryResultsDS(ByVal QuerySource As ConnectionType, ByVal ConnectionString As SysStrDev, ByVal SQLTEXT As SysStrDev, ByVal GetRecords As SysIntDev, Optional ByVal WebServiceAddress As String = "") As DataSet
         Dim ADOR As ADODB.Recordset
-        Dim ADOAP As System.Data.OleDb.OleDbDataAdapter
+        Dim ADOAP As ADODB.RecordsetAdapter
         Dim TempDataTable = New DataTable
         Dim TDS = New DataSet
         Dim ColCount As SysIntDev = 0
@@ -202,10 +202,10 @@ Partial Public Class EXQLAction
                         SQLTEXT = SQLTEXT.Replace("    UP TO", " UP TO")
                     End If
                     TempDataTable = GlobalDefResults.ExecuteSQL_SAPGlobal(SQLTEXT, ThisConnection.SAP_objZLanriDex)
-                Case ConnectionType.AccessODBC
+                Case ConnectionType.Access
                     Try
                         Dim ADOR2 As New ADODB.Recordset
-                        Dim ADODA2 As New System.Data.OleDb.OleDbDataAdapter
+                        Dim ADODA2 As New ADODB.RecordsetAdapter
                         If GetRecords > 0 Then
                             ' Every upper-case "SELECT" is replaced, subqueries included. With 10,
                             ' "SELECT Name FROM T" becomes "SELECT TOP 10  Name FROM T".
@@ -222,11 +222,11 @@ Partial Public Class EXQLAction
                     Catch ex As Exception
                         MsgBox("Error executing SQL against MS Access " & ex.Message)
                     End Try
-                Case ConnectionType.AS400DSN
+                Case ConnectionType.SystemDSN
                     Try
                         Dim ADOCN2 As New ADODB.Connection
                         Dim ADOR2 As New ADODB.Recordset
-                        Dim ADODA2 As New System.Data.OleDb.OleDbDataAdapter
+                        Dim ADODA2 As New ADODB.RecordsetAdapter
                         ' The limit clause follows the syntax type configured for the connection.
                         ' A syntax not handled here runs the query without a limit.
                         If GetRecords > 0 Then
@@ -234,17 +234,17 @@ Partial Public Class EXQLAction
                                 SQLTEXT = SQLTEXT.Replace("SELECT", "SELECT TOP " & GetRecords & " ")
                             Else
                                 Select Case ThisConnection.ConnSyntax
-                                    Case cSyntaxType.AccessODBC
+                                    Case cSyntaxType.Access
                                         SQLTEXT = SQLTEXT.Replace("SELECT", "SELECT TOP " & GetRecords & " ")
-                                    Case cSyntaxType.DB2Client
+                                    Case cSyntaxType.DB2
                                         SQLTEXT = SQLTEXT & " FETCH FIRST " & GetRecords & " ROWS ONLY"
-                                    Case cSyntaxType.SQLODBC
+                                    Case cSyntaxType.Oracle
                                         ' The query is wrapped, so the text must be a single
                                         ' statement that is valid as a subquery.
                                         SQLTEXT = "SELECT * FROM (" & SQLTEXT & ") WHERE ROWNUM <=" & GetRecords
                                     Case cSyntaxType.SQLSERVER
                                         SQLTEXT = "SET ROWCOUNT " & GetRecords & " " & SQLTEXT
-                                    Case cSyntaxType.MYSQLODBC
+                                    Case cSyntaxType.MySql
                                         SQLTEXT = SQLTEXT & " LIMIT " & GetRecords
                                 End Select
                             End If
@@ -259,7 +259,7 @@ Partial Public Class EXQLAction
                         MsgBox("Error executing SQL against DSN " & ex.Message)
                     End Try
 
-                Case ConnectionType.SQL_Server
+                Case ConnectionType.SQLServer
                     Try
                         If (WebServiceAddress Is Nothing) Then WebServiceAddress = ""
                         If (WebServiceAddress.Length > 0) Then
@@ -321,7 +321,7 @@ Partial Public Class EXQLAction
                     Catch ex As Exception
                         MsgBox("There is an error in the SQL Statement, " & vbCrLf & ex.Message, MsgBoxStyle.OkOnly, "Error in SQL")
                     End Try
-                Case ConnectionType.ODBCAS400
+                Case ConnectionType.iSeriesODBC
                     Try
                         Dim ODBCCN = New System.Data.Odbc.OdbcConnection
                         Dim SQLCMD = New System.Data.Odbc.OdbcCommand
@@ -377,7 +377,7 @@ Partial Public Class EXQLAction
                         TempDataTable2 = New DataTable
                         ADODB_RowSet = New ADODB.Recordset
                         ADODB_Command = New ADODB.Command
-                        ADOAP = New System.Data.OleDb.OleDbDataAdapter
+                        ADOAP = New ADODB.RecordsetAdapter
 
                         If GetRecords > 0 Then
                             SQLTEXT = SQLTEXT & " FETCH FIRST " & GetRecords & " ROWS ONLY"

@@ -193,6 +193,8 @@ Partial Public Class EXQLAction
 
     Private Sub GetCurrentUser()
         ExqlINI.LoadINI()
+        ' WMI is not there under Mono (SelectQuery throws NotImplementedException): the user name below is used then.
+        Try
         Dim objSelectQuery As New System.Management.SelectQuery("Win32_Process")
         Dim objSearcher As New System.Management.ManagementObjectSearcher(objSelectQuery)
         For Each objManagement As System.Management.ManagementObject In objSearcher.Get()
@@ -209,6 +211,9 @@ Partial Public Class EXQLAction
                 Exit For
             End If
         Next
+        Catch ex As Exception
+            AddtoEventLog("EXQLAction: WMI " & ex.Message)
+        End Try
         If CurrentUser Is Nothing Then
             CurrentUser = ""
         End If
@@ -319,7 +324,7 @@ Partial Public Class EXQLAction
 
     Public Function IsConnectionAvailable() As Boolean
         Try
-            Dim objWebReq As HttpWebRequest = CType(WebRequest.Create("http://www.softwarehost.example"), HttpWebRequest)
+            Dim objWebReq As HttpWebRequest = CType(WebRequest.Create(GlobalDefResults.SSPersonalIni.OnlineWebLocation), HttpWebRequest)
             If ExqlINI.Proxy Then
                 Dim proxy As New WebProxy(ExqlINI.ProxyAddress, CInt(ExqlINI.ProxyPort))
                 Dim username As String = ExqlINI.ProxyUsername

@@ -25,7 +25,7 @@ Partial Public Class EXQLAction
         '------------------------------------------------------------------------------------------------
         Select Case QuerySource
             ' This branch has no Try, so connection or query errors reach the caller.
-            Case ConnectionType.File_SqlClient
+            Case ConnectionType.SQLServer
                 Dim ShowTables As ConnectionType
                 Dim CN As New SqlConnection
                 CN.ConnectionString = ConnectionString
@@ -43,7 +43,7 @@ Partial Public Class EXQLAction
                 Loop
                 VRS.Close()
                 CN.Close()
-            Case ConnectionType.Cub_
+            Case ConnectionType.AS400
                 '---------------------------------------------------------------------------------------------
                 'Get Available Fields
                 '----------------------------------------------------------------------------------------------------------------
@@ -76,7 +76,7 @@ Partial Public Class EXQLAction
                     rsCol.Close()
                     conn.Close()
                 End If
-            Case ConnectionType.SQL_Server
+            Case ConnectionType.SQLServer
                 '---------------------------------------------------------------------------------------------
                 'Get Available Fields
                 '----------------------------------------------------------------------------------------------------------------

@@ -45,9 +45,9 @@ Partial Public Class EXQLAction
                 Select Case QuerySource
                     Case ConnectionType.AS400
                         GetConnectedAS400(ConnectionString)
-                    Case ConnectionType.AS400_ODBC
+                    Case ConnectionType.iSeriesODBC
                         GetConnectedAS400ODBC(ConnectionString)
-                    Case ConnectionType.AS400_NET
+                    Case ConnectionType.iSeriesNET
                         GetConnectedAS400NET(ConnectionString)
                 End Select
 
@@ -73,12 +73,12 @@ Partial Public Class EXQLAction
                                     ThisConnection.OracleNet.Open()
                                 End If
 
-                            Case ConnectionType.AS400_NET
+                            Case ConnectionType.iSeriesNET
                                 ThisConnection.iSeriesNET_CN = New System.Data.Odbc.OdbcConnection
                                 ThisConnection.iSeriesNET_CN.ConnectionString = ThisConnection.connectionstring
                                 ThisConnection.iSeriesNET_CN.Open()
 
-                            Case ConnectionType.AS400_ODBC
+                            Case ConnectionType.iSeriesODBC
                                 ThisConnection.iSeriesODBCN = New System.Data.Odbc.OdbcConnection
                                 ThisConnection.iSeriesODBCN.ConnectionString = ThisConnection.connectionstring
                                 ThisConnection.iSeriesODBCN.Open()
@@ -95,17 +95,17 @@ Partial Public Class EXQLAction
                                 ThisConnection.OLEDB_CN.ConnectionString = ThisConnection.connectionstring
                                 ThisConnection.OLEDB_CN.Open()
 
-                            Case ConnectionType.SQL
+                            Case ConnectionType.SQLServer
                                 ThisConnection.SQL_CN = New SqlClient.SqlConnection
                                 ThisConnection.SQL_CN.ConnectionString = ThisConnection.connectionstring
                                 ThisConnection.SQL_CN.Open()
 
-                            Case ConnectionType.MySQL
+                            Case ConnectionType.SystemDSN
                                 ThisConnection.ADODB_CN = New ADODB.Connection
                                 ThisConnection.ADODB_CN.ConnectionString = ThisConnection.connectionstring
                                 ThisConnection.ADODB_CN.Open()
 
-                            Case ConnectionType.MSAccess
+                            Case ConnectionType.Access
                                 ThisConnection.ADODB_CN = New ADODB.Connection
                                 ThisConnection.ADODB_CN.ConnectionString = ThisConnection.connectionstring
                                 ThisConnection.ADODB_CN.Open()
@@ -147,7 +147,7 @@ Partial Public Class EXQLAction
                         End If
 
 
-                    Case ConnectionType.AS400_NET
+                    Case ConnectionType.iSeriesNET
                         ' have to determine if connection has timed out and start a new connection 
                         ' if so.
 
@@ -155,7 +155,7 @@ Partial Public Class EXQLAction
                             ThisConnection.iSeriesNET_CN.Open()
                         End If
 
-                    Case ConnectionType.AS400_ODBC
+                    Case ConnectionType.iSeriesODBC
                         ' have to determine if connection has timed out and start a new connection 
                         ' if so.
 
@@ -170,17 +170,17 @@ Partial Public Class EXQLAction
                             ThisConnection.ADODB_CN.Open()
                         End If
 
-                    Case ConnectionType.SQL
+                    Case ConnectionType.SQLServer
                         If ThisConnection.SQL_CN.State <> ConnectionState.Open Then
                             ThisConnection.SQL_CN.Open()
                         End If
 
-                    Case ConnectionType.MySQL
+                    Case ConnectionType.SystemDSN
                         If ThisConnection.ADODB_CN.State <> ConnectionState.Open Then
                             ThisConnection.ADODB_CN.Open()
                         End If
 
-                    Case ConnectionType.MSAccess
+                    Case ConnectionType.Access
                         If ThisConnection.ADODB_CN.State <> ConnectionState.Open Then
                             ThisConnection.ADODB_CN.Open()
                         End If

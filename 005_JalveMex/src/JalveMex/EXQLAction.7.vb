@@ -56,12 +56,12 @@ Partial Public Class EXQLAction
                         If ExqlINI.Debug Then
                             GlobalDefResults.AddToErrorLog(ExqlINI.InstalledPath, "After Get Connected iSeries ValidLogin=" & CStr(ValidLogin), TraceEventType.Information)
                         End If
-                    Case ConnectionType.AS400ODBC
+                    Case ConnectionType.iSeriesODBC
                         GetConnectedAS400ODBC(ConnectionString)
                         If ExqlINI.Debug Then
                             GlobalDefResults.AddToErrorLog(ExqlINI.InstalledPath, "After Get Connected ODBC ValidLogin=" & CStr(ValidLogin), TraceEventType.Information)
                         End If
-                    Case ConnectionType.AS400NET
+                    Case ConnectionType.iSeriesNET
                         GetConnectedAS400NET(ConnectionString)
                         If ExqlINI.Debug Then
                             GlobalDefResults.AddToErrorLog(ExqlINI.InstalledPath, "After Get Connected NET ValidLogin=" & CStr(ValidLogin), TraceEventType.Information)
@@ -140,11 +140,11 @@ Partial Public Class EXQLAction
                                     ThisConnection.OracleNet.Open()
                                     RunPostConnectionSQL()
                                 End If
-                            Case ConnectionType.AS400NET
+                            Case ConnectionType.iSeriesNET
                                 ThisConnection.iSeriesNET_CN = New System.Data.Odbc.OdbcConnection
                                 ThisConnection.iSeriesNET_CN.ConnectionString = ThisConnection.connectionstring
                                 ThisConnection.iSeriesNET_CN.Open()
-                            Case ConnectionType.AS400ODBC
+                            Case ConnectionType.iSeriesODBC
                                 ThisConnection.iSeriesODBCN = New System.Data.Odbc.OdbcConnection
                                 ThisConnection.iSeriesODBCN.ConnectionString = ThisConnection.connectionstring
                                 ThisConnection.iSeriesODBCN.Open()
@@ -161,7 +161,7 @@ Partial Public Class EXQLAction
                                 ThisConnection.SQL_CN = New System.Data.SqlClient.SqlConnection
                                 ThisConnection.SQL_CN.ConnectionString = ThisConnection.connectionstring
                                 ThisConnection.SQL_CN.Open()
-                            Case ConnectionType.DSN
+                            Case ConnectionType.SystemDSN
                                 ThisConnection.ADODB_CN = New ADODB.Connection
                                 ThisConnection.ADODB_CN.ConnectionString = ThisConnection.connectionstring
                                 If ExqlINI.Debug Then
@@ -171,7 +171,7 @@ Partial Public Class EXQLAction
                                 If ExqlINI.Debug Then
                                     GlobalDefResults.AddToErrorLog(ExqlINI.InstalledPath, "Connection Open Successfully", TraceEventType.Information)
                                 End If
-                            Case ConnectionType.OLEDB
+                            Case ConnectionType.Access
                                 ThisConnection.ADODB_CN = New ADODB.Connection
                                 ThisConnection.ADODB_CN.ConnectionString = ThisConnection.connectionstring
                                 ThisConnection.ADODB_CN.Open()
@@ -201,7 +201,7 @@ Partial Public Class EXQLAction
                     Select Case QuerySource
                         Case ConnectionType.SAP
                             GetSAPConnectionEstablished()
-                        Case ConnectionType.AS400ODBC
+                        Case ConnectionType.iSeriesODBC
                             ' A closed cached connection is reopened with its stored connection
                             ' string, not the one passed in this call.
                             If ThisConnection.iSeriesODBCN.State <> ConnectionState.Open Then
@@ -222,7 +222,7 @@ Partial Public Class EXQLAction
                                     RunPostConnectionSQL()
                                 End If
                             End If
-                        Case ConnectionType.AS400NET
+                        Case ConnectionType.iSeriesNET
                             If ThisConnection.iSeriesNET_CN.State <> ConnectionState.Open Then
                                 ThisConnection.iSeriesNET_CN.Open()
                             End If
@@ -236,14 +236,14 @@ Partial Public Class EXQLAction
                             If ThisConnection.SQL_CN.State <> ConnectionState.Open Then
                                 ThisConnection.SQL_CN.Open()
                             End If
-                        Case ConnectionType.DSN ' Most ODBCS automaticly reopen when needed
+                        Case ConnectionType.SystemDSN ' Most ODBCS automaticly reopen when needed
                             If ThisConnection.ADODB_CN.State <> ADODB.ObjectStateEnum.adStateOpen Then
                                 ThisConnection.ADODB_CN.Open()
                                 If ExqlINI.Debug Then
                                     GlobalDefResults.AddToErrorLog(ExqlINI.InstalledPath, "Previous Connection -ReOpened : " & ThisConnection.ConnectionName, TraceEventType.Information)
                                 End If
                             End If
-                        Case ConnectionType.OLEDB
+                        Case ConnectionType.Access
                             If ThisConnection.ADODB_CN.State <> ADODB.ObjectStateEnum.adStateOpen Then
                                 ThisConnection.ADODB_CN.Open()
                             End If
@@ -332,10 +332,10 @@ Partial Public Class EXQLAction
                     GlobalDefResults.AddToErrorLog("GlobalDefinitions:ExecuteSQLCustomGL> " & ex.Message & ", " & ex.StackTrace, CStr(2), TraceEventType.Information)
                 End Try
 
-            Case ConnectionType.DSN
+            Case ConnectionType.SystemDSN
                 Try
                     Dim o_recordset As ADODB.Recordset = New ADODB.Recordset
-                    Dim dbAdapter As New OleDb.OleDbDataAdapter
+                    Dim dbAdapter As New ADODB.RecordsetAdapter
                     Dim dbDataset As New DataTable
                     If ExqlINI.Debug Then
                         GlobalDefResults.AddToErrorLog(ExqlINI.InstalledPath, "Running Query: " & SQLText, TraceEventType.Information)
@@ -359,10 +359,10 @@ Partial Public Class EXQLAction
                     Return CStr(0)
                 End Try
 
-            Case ConnectionType.OLEDB
+            Case ConnectionType.Access
                 Try
                     Dim o_recordset As ADODB.Recordset = New ADODB.Recordset
-                    Dim dbAdapter As New OleDb.OleDbDataAdapter
+                    Dim dbAdapter As New ADODB.RecordsetAdapter
                     Dim dbDataset As New DataTable
                     o_recordset.Open(SQLText, ThisConnection.ADODB_CN, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockReadOnly, 1)
                     dbAdapter.Fill(dbDataset, o_recordset)
@@ -408,7 +408,7 @@ Partial Public Class EXQLAction
                 End Try
 
 
-            Case ConnectionType.AS400NET
+            Case ConnectionType.iSeriesNET
                 Try
                     Dim cmdTmp As New Odbc.OdbcCommand
                     SQLText = SQLText.Replace("&lib", ThisConnection.LibaryName)
@@ -440,7 +440,7 @@ Partial Public Class EXQLAction
                     Return CStr(0)
                 End Try
 
-            Case ConnectionType.AS400ODBC
+            Case ConnectionType.iSeriesODBC
                 Try
                     Dim dtODBC As New DataTable
                     Dim odbN As New Odbc.OdbcConnection
@@ -532,7 +532,7 @@ Partial Public Class EXQLAction
                     Dim dtAS400 As New DataTable
                     Dim rsC As New ADODB.Recordset
                     Dim cmnd As New ADODB.Command
-                    Dim oadp As New OleDb.OleDbDataAdapter
+                    Dim oadp As New ADODB.RecordsetAdapter
                     Dim olecmnd As New OleDb.OleDbCommand
                     Dim dtTmp As New DataTable
                     Dim ParameterCount As Integer = 0

@@ -136,9 +136,9 @@ Partial Public Class EXQLAction
                     ValidLogin = True
                     'Only get a connection when the connections is not in place.....increases performance
                     Select Case QuerySource
-                        Case ConnectionType.SystemDSN
+                        Case ConnectionType.AS400
                             GetConnectedAS400(ConnectionString)
-                        Case ConnectionType.ODBCDirect
+                        Case ConnectionType.iSeriesODBC
                             GetConnectedAS400ODBC(ConnectionString)
                         Case ConnectionType.iSeriesNET
                             GetConnectedAS400NET(ConnectionString)
@@ -185,7 +185,7 @@ Partial Public Class EXQLAction
                                     My.Application.Log.WriteException(ex, TraceEventType.Error, ControlChars.CrLf + ex.StackTrace)
                                 End Try
 
-                            Case ConnectionType.SystemDSN
+                            Case ConnectionType.AS400
                                 ThisConnection.ADODB_CN = New ADODB.Connection
                                 ThisConnection.ADODB_CN.ConnectionString = ThisConnection.connectionstring
                                 ThisConnection.ADODB_CN.Open()
@@ -200,7 +200,7 @@ Partial Public Class EXQLAction
                                 ThisConnection.iSeriesNET_CN = New OdbcConnection
                                 ThisConnection.iSeriesNET_CN.ConnectionString = ThisConnection.connectionstring
                                 ThisConnection.iSeriesNET_CN.Open()
-                            Case ConnectionType.ODBCDirect
+                            Case ConnectionType.iSeriesODBC
                                 ThisConnection.iSeriesODBCN = New OdbcConnection
                                 ThisConnection.iSeriesODBCN.ConnectionString = ThisConnection.connectionstring
                                 ThisConnection.iSeriesODBCN.Open()
@@ -216,15 +216,15 @@ Partial Public Class EXQLAction
                                     ThisConnection.OracleNet.Open()
                                     RunPostConnectionSQL()
                                 End If
-                            Case ConnectionType.SQL
+                            Case ConnectionType.SQLServer
                                 ThisConnection.SQL_CN = New SqlConnection
                                 ThisConnection.SQL_CN.ConnectionString = ThisConnection.connectionstring
                                 ThisConnection.SQL_CN.Open()
-                            Case ConnectionType.ADODB
+                            Case ConnectionType.SystemDSN
                                 ThisConnection.ADODB_CN = New ADODB.Connection
                                 ThisConnection.ADODB_CN.ConnectionString = ThisConnection.connectionstring
                                 ThisConnection.ADODB_CN.Open()
-                            Case ConnectionType.MySQL
+                            Case ConnectionType.Access
                                 ThisConnection.ADODB_CN = New ADODB.Connection
                                 ThisConnection.ADODB_CN.ConnectionString = ThisConnection.connectionstring
                                 ThisConnection.ADODB_CN.Open()
@@ -249,7 +249,7 @@ Partial Public Class EXQLAction
                             Catch ex As Exception
                                 My.Application.Log.WriteException(ex, TraceEventType.Error, ControlChars.CrLf + ex.StackTrace)
                             End Try
-                        Case ConnectionType.SystemDSN
+                        Case ConnectionType.AS400
                             If ThisConnection.ADODB_CN.State <> ADODB.ObjectStateEnum.adStateOpen Then
                                 ThisConnection.ADODB_CN.Open()
                             End If
@@ -257,20 +257,20 @@ Partial Public Class EXQLAction
                             If ThisConnection.iSeriesNET_CN.State <> ConnectionState.Open Then
                                 ThisConnection.iSeriesNET_CN.Open()
                             End If
-                        Case ConnectionType.ODBCDirect
+                        Case ConnectionType.iSeriesODBC
                             If ThisConnection.iSeriesODBCN.State <> ConnectionState.Open Then
                                 ThisConnection.iSeriesODBCN.Open()
                             End If
-                        Case ConnectionType.SQL
+                        Case ConnectionType.SQLServer
                             If ThisConnection.SQL_CN.State <> ConnectionState.Open Then
                                 ThisConnection.SQL_CN.Open()
                             End If
-                        Case ConnectionType.ADODB
+                        Case ConnectionType.SystemDSN
                             If ThisConnection.ADODB_CN.State <> ADODB.ObjectStateEnum.adStateOpen Then
                                 ThisConnection.ADODB_CN.Open()
                                 If ExqlINI.Debug Then AddToErrorLog(ExqlINI.InstalledPath, "Re-Opening Connection: " + ThisConnection.connectionstring, TraceEventType.Information)
                             End If
-                        Case ConnectionType.MySQL
+                        Case ConnectionType.Access
                             If ThisConnection.ADODB_CN.State <> ADODB.ObjectStateEnum.adStateOpen Then
                                 ThisConnection.ADODB_CN.Open()
                             End If
@@ -406,7 +406,7 @@ Partial Public Class EXQLAction
         ' error returns Nothing rather than an empty array.
         AvailTables = Nothing
         Select Case QuerySource
-            Case ConnectionType.SQL
+            Case ConnectionType.SQLServer
                 Try
                     Dim SQLConnection As New SqlConnection
                     SQLConnection.ConnectionString = ConnectionString
@@ -426,7 +426,7 @@ Partial Public Class EXQLAction
                 Catch ex As Exception
                 End Try
 
-            Case ConnectionType.SystemDSN
+            Case ConnectionType.AS400
                 Dim connection As New ADODB.Connection
                 Try
                     Dim rs As New ADODB.Recordset
@@ -459,7 +459,7 @@ Partial Public Class EXQLAction
 
                 End Try
 
-            Case ConnectionType.ADODB
+            Case ConnectionType.SystemDSN
 
                 Dim SQLConnection As New ADODB.Connection
                 Dim recordset As New ADODB.Recordset

@@ -87,7 +87,7 @@ Partial Public Class EXQLAction
 
 
     Sub ManageConnections()
-        Dim objfrmConnections As New frmConnections
+        Dim objfrmConnections As Object = CreateObject("ED_Connections.frmConnections")
         objfrmConnections.ShowDialog()
         ' Connections are reloaded after the dialog closes. Shared setups read the file from
         ' ExqlMast, and others read the local Application Data copy.
@@ -426,13 +426,13 @@ Partial Public Class EXQLAction
             ' because the catch skips the clearing below.
             For i = 0 To ConnectionStringCol.Count - 1
                 Select Case ConnectionStringCol(i).ConnType
-                    Case ConnectionType.ADO
+                    Case ConnectionType.SystemDSN
                         ConnectionStringCol(i).ADODB_CN.Close()
-                    Case ConnectionType.OLEDB
+                    Case ConnectionType.SQLServer
                         ConnectionStringCol(i).SQL_CN.Close()
                     Case ConnectionType.AS400
                         ConnectionStringCol(i).ADODB_CN.Close()
-                    Case ConnectionType.ODBC
+                    Case ConnectionType.Access
                         ConnectionStringCol(i).ADODB_CN.Close()
                     Case ConnectionType.iSeriesNET
                         ConnectionStringCol(i).iSeriesNET_CN.Close()

@@ -64,9 +64,15 @@ Public Class cExqlINIFile
     Public rm As New System.Resources.ResourceManager("Language.English", System.Reflection.Assembly.LoadFrom(My.Application.Info.DirectoryPath & "\Language.dll")) 'This is Global Resource Manager
     Public objIniFile As INIFile
 
-    Public Sub LoadINI()
+    Public Sub LoadINI(Optional ByVal FileName As String = "")
         Try
             IniPath = GlobalDefResults.gPublicDocumentsPath & "\" & rm.GetString("Company_Name") & "\" & rm.GetString("ProductName") & "\exql.ini"
+            If FileName <> "" Then IniPath = FileName
+            ' A first start with no installer run finds the shipped Components\EXQL.ini beside the program, as the installer copies it.
+            If Not File.Exists(IniPath) And File.Exists(My.Application.Info.DirectoryPath & "\Components\EXQL.ini") Then
+                Directory.CreateDirectory(IniPath.Substring(0, IniPath.LastIndexOf("\")))
+                File.Copy(My.Application.Info.DirectoryPath & "\Components\EXQL.ini", IniPath)
+            End If
             If File.Exists(IniPath) Then
                 objIniFile = New INIFile(IniPath)
             Else
@@ -145,8 +151,9 @@ Public Class cExqlINIFile
     Public Function NN(ByVal inst As String) As String
         If inst Is Nothing Then Return "" Else Return inst
     End Function
-    Public Sub SaveINI()
+    Public Sub SaveINI(Optional ByVal FileName As String = "")
         Try
+            If FileName <> "" Then IniPath = FileName
             If File.Exists(IniPath) Then
                 objIniFile = New INIFile(IniPath)
             Else

@@ -6,6 +6,69 @@ Namespace JalveMex
 Partial Public Class frmFormulaAssist
     Inherits System.Windows.Forms.Form
 
+    Public ExqlINI As cExqlINIFile
+    Private myxl As Object
+    ''' <summary>
+    ''' This is the cell that receives the finished formula. Picks of this same cell are never
+    ''' copied into a parameter box.
+    ''' </summary>
+    Private OriginalCell As Object
+    ''' <summary>
+    ''' This is the parameter box that cell picks from the worksheet are written into. It is set
+    ''' when a box gains focus.
+    ''' </summary>
+    Private parmboxToEdit As TextBox
+    Private NumOfParmsInQuery As Integer
+    Private LastCell As Object
+    Private OpeningFile As Boolean
+    Private SelectedQuery As QDQuery
+    Private OrigHeight As Integer
+    Private fadingOut As Boolean
+
+    Friend WithEvents cbo_QueryNames As System.Windows.Forms.ComboBox
+    Friend WithEvents txt_QueryName As System.Windows.Forms.TextBox
+    Friend WithEvents txt_EXQFormula As System.Windows.Forms.TextBox
+    Friend WithEvents txt_SQL As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox1 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox2 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox3 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox4 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox5 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox6 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox7 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox8 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox9 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox10 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox11 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox12 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox13 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox14 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox15 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox16 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox17 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox18 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox19 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox20 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox21 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox22 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox23 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox24 As System.Windows.Forms.TextBox
+    Friend WithEvents txt_EXD_StartingCell As System.Windows.Forms.TextBox
+    Friend WithEvents txt_EXS_CellforValue As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox25 As System.Windows.Forms.TextBox
+    Friend WithEvents rb_EXS As System.Windows.Forms.RadioButton
+    Friend WithEvents rb_EXI As System.Windows.Forms.RadioButton
+    Friend WithEvents rb_EXD As System.Windows.Forms.RadioButton
+    Friend WithEvents rb_EXQ As System.Windows.Forms.RadioButton
+    Friend WithEvents cbo_EXDWorksheet As System.Windows.Forms.ComboBox
+    Friend WithEvents Timer1 As System.Windows.Forms.Timer
+    Friend WithEvents FadeTimer As System.Windows.Forms.Timer
+    Friend WithEvents btn_Expand As System.Windows.Forms.Button
+    Friend WithEvents TabControl1 As System.Windows.Forms.TabControl
+    Friend WithEvents btn_MoreParms As System.Windows.Forms.Button
+    Friend WithEvents OpenFileDialog1 As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents txt_QueryFileName As System.Windows.Forms.TextBox
+
 
     ''' <summary>
     ''' Every slot is reset to "N/A" and disabled. The fill routines then re-enable only the slots
@@ -472,6 +535,28 @@ Partial Public Class frmFormulaAssist
         Catch MyOverrideError As Exception
 
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Fills the EXQ tab's total boxes (missing from the code): the summary functions that EXQ reads
+    ''' from "Query|Function|Alias" and the aliases of SelectedQuery's fields. Text already set from
+    ''' a parsed formula is kept.
+    ''' </summary>
+    Private Sub FillOverrideTotalBoxes(ByVal ThisConnectionType As String)
+        Dim FunctionText As String = cbo_AliasFunction.Text
+        Dim AliasText As String = cbo_Aliases.Text
+        cbo_AliasFunction.Items.Clear()
+        cbo_Aliases.Items.Clear()
+        For Each FunctionName As String In [Enum].GetNames(GetType(QDQuery.SummaryType))
+            cbo_AliasFunction.Items.Add(FunctionName.ToUpper)
+        Next
+        If SelectedQuery.QDSelectedFields IsNot Nothing Then
+            For Each DQD As QDQuery.QDSelectedField In SelectedQuery.QDSelectedFields
+                cbo_Aliases.Items.Add(DQD.AliasName.Replace("""", "").Replace("[", "").Replace("]", "").Replace("'", ""))
+            Next
+        End If
+        cbo_AliasFunction.Text = FunctionText
+        cbo_Aliases.Text = AliasText
     End Sub
 
     Private Sub btn_Refresh_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_Refresh.Click

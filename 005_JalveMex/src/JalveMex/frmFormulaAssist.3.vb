@@ -10,7 +10,7 @@ Partial Public Class frmFormulaAssist
     Private Sub AddATable(ByVal Name As String, ByVal cell As String)
 
         ' Attaches to the Excel instance that is already running.
-        Dim x As Excel.Application = CType(Microsoft.VisualBasic.GetObject(, "Excel.Application"), Excel.Application)
+        Dim x As Excel.Application = CType(GetObject(, "Excel.Application"), Excel.Application)
         ' These constants are the Excel enum values for a range source and for "has headers".
         Const xlSrcRange As Integer = 1
         Const xlYes As Integer = 1

@@ -2,6 +2,83 @@ Namespace JalveMex
 Partial Class frmFormulaAssist
     Inherits System.Windows.Forms.Form
 
+    'Form overrides dispose to clean up the component list.
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then
+            If Not (components Is Nothing) Then
+                components.Dispose()
+            End If
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents btn_Refresh As System.Windows.Forms.Button
+    Friend WithEvents btn_Copytoclipboard As System.Windows.Forms.Button
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents Label15 As System.Windows.Forms.Label
+    Friend WithEvents Label16 As System.Windows.Forms.Label
+    Friend WithEvents Label17 As System.Windows.Forms.Label
+    Friend WithEvents Label18 As System.Windows.Forms.Label
+    Friend WithEvents Label19 As System.Windows.Forms.Label
+    Friend WithEvents Label20 As System.Windows.Forms.Label
+    Friend WithEvents Label21 As System.Windows.Forms.Label
+    Friend WithEvents Label22 As System.Windows.Forms.Label
+    Friend WithEvents Label23 As System.Windows.Forms.Label
+    Friend WithEvents Label24 As System.Windows.Forms.Label
+    Friend WithEvents Label25 As System.Windows.Forms.Label
+    Friend WithEvents Label26 As System.Windows.Forms.Label
+    Friend WithEvents Label27 As System.Windows.Forms.Label
+    Friend WithEvents Label28 As System.Windows.Forms.Label
+    Friend WithEvents txt_EXD_FillDownColumns As System.Windows.Forms.TextBox
+    Friend WithEvents Label41 As System.Windows.Forms.Label
+    Friend WithEvents txt_EXS_Selector_Text As System.Windows.Forms.TextBox
+    Friend WithEvents Label38 As System.Windows.Forms.Label
+    Friend WithEvents Label37 As System.Windows.Forms.Label
+    Friend WithEvents Label31 As System.Windows.Forms.Label
+    Friend WithEvents txt_EXD_ClearRange As System.Windows.Forms.TextBox
+    Friend WithEvents chk_ClearSheet As System.Windows.Forms.CheckBox
+    Friend WithEvents chk_AutoFit As System.Windows.Forms.CheckBox
+    Friend WithEvents chk_includeheadings As System.Windows.Forms.CheckBox
+    Friend WithEvents Label30 As System.Windows.Forms.Label
+    Friend WithEvents LabelWorksheet As System.Windows.Forms.Label
+    Friend WithEvents Label34 As System.Windows.Forms.Label
+    Friend WithEvents Label35 As System.Windows.Forms.Label
+    Friend WithEvents Label33 As System.Windows.Forms.Label
+    Friend WithEvents Label32 As System.Windows.Forms.Label
+    Friend WithEvents Label29 As System.Windows.Forms.Label
+    Friend WithEvents btn_PushFormula As System.Windows.Forms.Button
+    Friend WithEvents btn_Done As System.Windows.Forms.Button
+    Friend WithEvents Label36 As System.Windows.Forms.Label
+    Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
+    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents sb_OpenFromFile As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents sb_SearchOnline As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents tab_EXQ As System.Windows.Forms.TabPage
+    Friend WithEvents cbo_AliasFunction As System.Windows.Forms.ComboBox
+    Friend WithEvents cbo_Aliases As System.Windows.Forms.ComboBox
+    Friend WithEvents Label42 As System.Windows.Forms.Label
+    Friend WithEvents Label39 As System.Windows.Forms.Label
+    Friend WithEvents Label40 As System.Windows.Forms.Label
+    Friend WithEvents tab_EXD As System.Windows.Forms.TabPage
+    Friend WithEvents tab_EXS As System.Windows.Forms.TabPage
+    Friend WithEvents tab_EXI As System.Windows.Forms.TabPage
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+
+
 #Region " Windows Form Designer generated code "
 
     <System.Diagnostics.DebuggerStepThrough()> _

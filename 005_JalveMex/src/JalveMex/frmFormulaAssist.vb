@@ -20,6 +20,30 @@ Namespace JalveMex
 Partial Public Class frmFormulaAssist
     Inherits System.Windows.Forms.Form
 
+    Private EXQL As EXQLAction
+    ' The catalog tables, list separator and query readers are those of the EXQLAction that opens the form.
+    Private DT, ParmsDT As DataTable
+    Private gListSeparator As String
+    Private qname As String = ""
+    Private ParsingFormula As Boolean
+    Private NumberofFields As Integer
+    Private ColumnHeadings() As String
+    Public Sub New(ByRef cfrm As EXQLAction)
+        ' This call is required by the Windows Form Designer.
+        InitializeComponent()
+        EXQL = cfrm
+        ExqlINI = cfrm.ExqlINI
+        DT = cfrm.DT
+        ParmsDT = cfrm.ParmsDT
+        gListSeparator = cfrm.gListSeparator
+    End Sub
+    Private Function GetThisQuery(ByVal QueryFileName As String) As QDQuery
+        Return EXQL.GetThisQuery(QueryFileName)
+    End Function
+    Private Function GetQueryFromXML(ByVal filename As String) As QDQuery
+        Return EXQL.GetQueryFromXML(filename)
+    End Function
+
     ''' <summary>
     ''' Fills the dialog from the active cell's formula: query name, output mode, sheet options and
     ''' parameter boxes, then sizes the window. ParsingFormula is set True first.

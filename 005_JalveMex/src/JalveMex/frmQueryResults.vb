@@ -283,10 +283,10 @@ Public Class frmQueryResults
                 pbform.pb.Position += 1
             End If
             Select Case Querysource
-                Case EXQLAction.ConnectionType.msAccess
+                Case EXQLAction.ConnectionType.Access
                     Try
                         Dim Getit As New ADODB.Recordset
-                        Dim A As New System.Data.OleDb.OleDbDataAdapter
+                        Dim A As New ADODB.RecordsetAdapter
                         If GetRecords > 0 Then
                             ' Replace is case-sensitive and changes every "SELECT" in the text,
                             ' including ones in subqueries. Lowercase "select" gets no TOP clause.
@@ -319,7 +319,7 @@ Public Class frmQueryResults
                     Try
                         Dim adoCommand2 As New ADODB.Connection
                         Dim DTAdodbCN As New Recordset
-                        Dim adapter2 As New System.Data.OleDb.OleDbDataAdapter
+                        Dim adapter2 As New ADODB.RecordsetAdapter
                         If frm.ExqlINI.Debug Then GlobalDefResults.AddToErrorLog(frm.ExqlINI.InstalledPath, "SystemDSN query setup", TraceEventType.Information)
                         If GetRecords > 0 Then
                             ' The limit syntax follows the connection's syntax setting. Syntax
@@ -333,7 +333,7 @@ Public Class frmQueryResults
                                     SQLTEXT = SQLTEXT & " FETCH FIRST " & GetRecords & " ROWS ONLY"
                                 Case EXQLAction.cSyntaxType.SQLServer
                                     SQLTEXT = "SELECT * FROM (" & SQLTEXT & ") WHERE ROWNUM <=" & GetRecords
-                                Case EXQLAction.cSyntaxType.iSeries
+                                Case EXQLAction.cSyntaxType.DB2
                                     SQLTEXT = "SET ROWCOUNT " & GetRecords & " " & SQLTEXT
                                 Case EXQLAction.cSyntaxType.MySQL
                                     SQLTEXT = SQLTEXT & " LIMIT " & GetRecords
@@ -347,7 +347,7 @@ Public Class frmQueryResults
                         If frm.ExqlINI.Debug = True And (thisDT Is Nothing) = False Then GlobalDefResults.AddToErrorLog(frm.ExqlINI.InstalledPath, "DSN Table filled: " & thisDT.Rows.Count, TraceEventType.Information)
                         DTAdodbCN.Close()
                         etime = Now()
-                        qtime = DateDiff(DateInterval.Second, etime, stime, 1, FirstWeekOfYear.Jan1)
+                        qtime = DateDiff(DateInterval.Second, etime, stime, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
                         Me.Text = ThisQueriesName & "   Results retrieved in " & qtime & " Seconds"
                         Application.DoEvents()
                         DataGrid1.Datasource = thisdt
@@ -604,7 +604,7 @@ Public Class frmQueryResults
                         CDA.Fill(thisDT)
                         thisDT.EndLoadData()
                         etime = Now()
-                        qtime = DateDiff(DateInterval.Second, etime, stime, 1, FirstWeekOfYear.Jan1)
+                        qtime = DateDiff(DateInterval.Second, etime, stime, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
                         pbform.Hide()
                         If frm.ExqlINI.ProgressBar Then
                             RemoveHandler thisDT.RowChanging, AddressOf Sub2
@@ -636,13 +636,13 @@ Public Class frmQueryResults
                 ' columns. Every non-Decimal column becomes a String column in thisDT, because a
                 ' new DataColumn defaults to String. Sorting, sums and the Decimal conversion
                 ' below depend on that.
-                Case EXQLAction.ConnectionType.iSeries
+                Case EXQLAction.ConnectionType.AS400
                     'New code getting the obscure error with all this when linked to SQL server
                     Try
                         Dim dtCalc As New DataTable
                         Dim RecRs As New Recordset
                         Dim CMD As New ADODB.Command
-                        Dim A As New System.Data.OleDb.OleDbDataAdapter
+                        Dim A As New ADODB.RecordsetAdapter
                         If GetRecords > 0 Then
                             SQLTEXT = SQLTEXT & " FETCH FIRST " & GetRecords & " ROWS ONLY"
                         End If
@@ -655,7 +655,7 @@ Public Class frmQueryResults
                         dtCalc.EndLoadData()
                         etime = Now()
                         AdoRecordSet.Close()
-                        qtime = DateDiff(DateInterval.Second, etime, stime, 1, FirstWeekOfYear.Jan1)
+                        qtime = DateDiff(DateInterval.Second, etime, stime, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
                         Me.Text = ThisQueriesName & "   Results retrieved in " & qtime & " Seconds"
                         Application.DoEvents()
                         ColCount = dtCalc.Columns.Count

@@ -33,7 +33,7 @@ Partial Public Class frmQueryResultsV2
       Dim RowCount As Integer = 0
       lbl_NumRecords.Text = "0 records Returned"
       Select Case Me.Querysource
-        Case EXQLAction.ConnectionType.SAP_R3
+        Case EXQLAction.ConnectionType.SAP
           Try
             ' Line breaks become spaces so that a keyword at the end of a line still matches
             ' "WHERE " and the other searches below.
@@ -70,10 +70,10 @@ Partial Public Class frmQueryResultsV2
             GlobalDefResults.AddToErrorLog("GlobalDefinitions:ExecuteSQLCustomGL> " & ex.Message & ", " & ex.StackTrace, CStr(2), TraceEventType.Information)
           End Try
 
-        Case EXQLAction.ConnectionType.MSAccess
+        Case EXQLAction.ConnectionType.Access
           Try
             Dim MyAdapterADO As New ADODB.Recordset
-            Dim thisAdapter As New OleDb.OleDbDataAdapter
+            Dim thisAdapter As New ADODB.RecordsetAdapter
             ' Replace is case-sensitive and acts on every "SELECT", including subqueries. A query
             ' written as "select" gets no TOP cap.
             If GetRecords > 0 Then SQLTEXT = SQLTEXT.Replace("SELECT", "SELECT TOP " & GetRecords & " ")
@@ -115,26 +115,26 @@ Partial Public Class frmQueryResultsV2
             End If
           End Try
 
-        Case EXQLAction.ConnectionType.UserDSN
+        Case EXQLAction.ConnectionType.SystemDSN
           Try
             Dim ThisCN As New ADODB.Connection
             Dim MyAdapterADO As New ADODB.Recordset
-            Dim thisAdapter As New OleDb.OleDbDataAdapter
+            Dim thisAdapter As New ADODB.RecordsetAdapter
             If frm.ExqlINI.Debug = True Then GlobalDefResults.AddToErrorLog(frm.ExqlINI.InstalledPath, "SystemDSN query setup", TraceEventType.Information)
             If GetRecords > 0 Then
               If frm.ThisConnection.ConnSyntax = EXQLAction.cSyntaxType.DB2 Then
                 SQLTEXT = SQLTEXT.Replace("SELECT", "SELECT TOP " & GetRecords & " ")
               Else
                 Select Case frm.ThisConnection.ConnSyntax
-                  Case EXQLAction.cSyntaxType.JET
+                  Case EXQLAction.cSyntaxType.Access
                     SQLTEXT = SQLTEXT.Replace("SELECT", "SELECT TOP " & GetRecords & " ")
-                  Case EXQLAction.cSyntaxType.ANSI92
+                  Case EXQLAction.cSyntaxType.DB2
                     SQLTEXT &= " FETCH FIRST " & GetRecords & " ROWS ONLY"
                   Case EXQLAction.cSyntaxType.Oracle
                     ' With GetRecords = 50 this gives "SELECT * FROM (<query>) WHERE ROWNUM <=50".
                     ' Syntaxes not listed here get no cap.
                     SQLTEXT = "SELECT * FROM (" & SQLTEXT & ") WHERE ROWNUM <=" & GetRecords
-                  Case EXQLAction.cSyntaxType.TransactSQL
+                  Case EXQLAction.cSyntaxType.SQLServer
                     ' SET ROWCOUNT stays in effect for the rest of the session on this shared
                     ' connection.
                     SQLTEXT = "SET ROWCOUNT " & GetRecords & " " & SQLTEXT
@@ -175,7 +175,7 @@ Partial Public Class frmQueryResultsV2
             End If
           End Try
 
-        Case EXQLAction.ConnectionType.MSSQL
+        Case EXQLAction.ConnectionType.SQLServer
           ' Declared outside the Try so the Catch can close it.
           Dim MyCN As New System.Data.SqlClient.SqlConnection
           Try
@@ -223,7 +223,7 @@ Partial Public Class frmQueryResultsV2
             End If
           End Try
 
-        Case EXQLAction.ConnectionType.AS400_DIC
+        Case EXQLAction.ConnectionType.iSeriesNET
           Try
             Dim ThisDT2 As New data.DataTable
             Dim MyCommand As New System.Data.Odbc.OdbcCommand
@@ -277,7 +277,7 @@ Partial Public Class frmQueryResultsV2
             GlobalDefResults.AddToErrorLog(frm.ExqlINI.InstalledPath, ex.Message & vbCrLf & SQLTEXT, TraceEventType.Information)
           End Try
 
-        Case EXQLAction.ConnectionType.AS400_ODBC
+        Case EXQLAction.ConnectionType.iSeriesODBC
           Try
             Dim ThisDT2 As New data.DataTable
             Dim MyCommand As New System.Data.Odbc.OdbcCommand
@@ -327,7 +327,7 @@ Partial Public Class frmQueryResultsV2
             GlobalDefResults.AddToErrorLog(frm.ExqlINI.InstalledPath, ex.Message & vbCrLf & SQLTEXT, TraceEventType.Information)
           End Try
 
-        Case EXQLAction.ConnectionType.Oracle_Direct
+        Case EXQLAction.ConnectionType.Oracle
           ' OracleDirect selects the CoreLab provider on its own shared connection. Either
           ' connection is opened if needed and left open afterwards.
           If frm.ThisConnection.OracleDirect Then
@@ -429,14 +429,14 @@ Partial Public Class frmQueryResultsV2
             End Try
           End If
 
-        Case EXQLAction.ConnectionType.AS400_OLEDB
+        Case EXQLAction.ConnectionType.AS400
           ' Declared outside the Try so the Catch can release it.
           Dim MyAdapter As New ADODB.Recordset
           Try
             Dim ThisDT2 As New data.DataTable
             Dim ThisADO As New ADODB.Recordset
             Dim CMD As New ADODB.Command
-            Dim thisOleAdapter As New OleDb.OleDbDataAdapter
+            Dim thisOleAdapter As New ADODB.RecordsetAdapter
             If GetRecords > 0 Then
               SQLTEXT &= " FETCH FIRST " & GetRecords & " ROWS ONLY"
             End If

@@ -49,7 +49,7 @@ Public Class frmSelectdataItem
             ' The loop does not stop at the first match. If two connections share the name, the
             ' last one becomes ThisConnection.
             For connIndex = 0 To (frm.ConnectionStringCol.Count - 1)
-                If frm.ConnectionStringCol.Item(connIndex).ConnectionName() = tConnectionName Then
+                If frm.ConnectionStringCol.Item(connIndex).ConnectionName = tConnectionName Then
                     ConnectNotDefined = False
                     frm.ThisConnection = frm.ConnectionStringCol.Item(connIndex)
                 End If
@@ -75,19 +75,19 @@ Public Class frmSelectdataItem
                         Select Case QuerySource
                             ' Both an ADODB and an OleDb connection are opened on the same string.
                             ' The queries in RunQuery read through ADODB_CN.
-                            Case ConnectionType.DSN_es  'when entered by user use ODBC
+                            Case ConnectionType.AS400  'when entered by user use ODBC
                                 frm.ThisConnection.ADODB_CN = New ADODB.Connection
                                 frm.ThisConnection.ADODB_CN.ConnectionString = frm.ThisConnection.connectionstring
                                 frm.ThisConnection.ADODB_CN.Open()
                                 frm.ThisConnection.OLEDB_CN = New OleDb.OleDbConnection
                                 frm.ThisConnection.OLEDB_CN.ConnectionString = frm.ThisConnection.connectionstring
                                 frm.ThisConnection.OLEDB_CN.Open()
-                            Case ConnectionType.MSSQL
+                            Case ConnectionType.SQLServer
                                 frm.ThisConnection.SQL_CN = New SqlClient.SqlConnection
                                 frm.ThisConnection.SQL_CN.ConnectionString = frm.ThisConnection.connectionstring
                                 frm.ThisConnection.SQL_CN.Open()
 
-                            Case ConnectionType.OLEDB
+                            Case ConnectionType.SystemDSN
                                 frm.ThisConnection.ADODB_CN = New ADODB.Connection
                                 frm.ThisConnection.ADODB_CN.ConnectionString = frm.ThisConnection.connectionstring
                                 frm.ThisConnection.ADODB_CN.Open()
@@ -153,15 +153,15 @@ Public Class frmSelectdataItem
                             frm.ThisConnection.iSeriesNET_CN.Open()
                         End If
 
-                    Case ConnectionType.DSN_es  'when entered by user use ODBC
+                    Case ConnectionType.AS400  'when entered by user use ODBC
                         If frm.ThisConnection.ADODB_CN.State <> 1 Then 'closed so open
                             frm.ThisConnection.ADODB_CN.Open()
                         End If
-                    Case ConnectionType.MSSQL
+                    Case ConnectionType.SQLServer
                         If frm.ThisConnection.SQL_CN.State <> ConnectionState.Open Then
                             frm.ThisConnection.SQL_CN.Open()
                         End If
-                    Case ConnectionType.OLEDB
+                    Case ConnectionType.SystemDSN
                         If frm.ThisConnection.ADODB_CN.State <> 1 Then 'closed so open
                             frm.ThisConnection.ADODB_CN.Open()
                         End If
@@ -223,7 +223,7 @@ Public Class frmSelectdataItem
 
                 ' Errors are only written to the application log. With no message box, a failure
                 ' leaves ThisDT empty without telling the user.
-                Case ConnectionType.AppYSent
+                Case ConnectionType.SAP
 
                     Try
                         frm.GetSAPConnectionEstablished()  'make sure SAP connection is there localy
@@ -237,7 +237,7 @@ Public Class frmSelectdataItem
                         ' 1 is ADODB adCmdText, so SQLText is sent as plain command text.
                         Const adcmdText As Short = 1
                         Dim tmpTable As New ADODB.Recordset
-                        Dim myDA As New System.Data.OleDb.OleDbDataAdapter
+                        Dim myDA As New ADODB.RecordsetAdapter
                         ' A forward-only, read-only recordset is enough because
                         ' OleDbDataAdapter.Fill reads it through once.
                         tmpTable.Open(SQLText, frm.ThisConnection.ADODB_CN, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockReadOnly, adcmdText)
@@ -258,13 +258,13 @@ Public Class frmSelectdataItem
                         End If
                     End Try
 
-                Case ConnectionType.OLEDB
+                Case ConnectionType.SystemDSN
 
                     Try
                         Const adcmdText As Short = 1
                         Dim localCN As New ADODB.Connection
                         Dim tmpTable As New ADODB.Recordset
-                        Dim myDA As New System.Data.OleDb.OleDbDataAdapter
+                        Dim myDA As New ADODB.RecordsetAdapter
                         tmpTable.Open(SQLText, frm.ThisConnection.ADODB_CN, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockReadOnly, adcmdText)
                         myDA.Fill(ThisDT, tmpTable)
                         tmpTable.Close()
@@ -280,7 +280,7 @@ Public Class frmSelectdataItem
                             MsgBox("Error executing SQL against DSN " & ex.Message)
                         End If
                     End Try
-                Case ConnectionType.MSSQL
+                Case ConnectionType.SQLServer
                     Try
                         'this is for web  ( not using web right now)
                         If WebServiceAddress.Length > 0 Then
@@ -470,13 +470,13 @@ Public Class frmSelectdataItem
                     End If
 
 
-                Case ConnectionType.DSN_es
+                Case ConnectionType.AS400
                     Try
                         Const adcmdText As Short = 1
                         Dim tmpDT As New DataTable
                         Dim mystmt As New ADODB.Recordset
                         Dim mycmd As New ADODB.Command
-                        Dim DBQueryAdapter As New OleDb.OleDbDataAdapter
+                        Dim DBQueryAdapter As New ADODB.RecordsetAdapter
                         Dim RowsWritten As Integer = 0
                         SQLText = SQLText.Replace("&lib", frm.ThisConnection.LibaryName)
                         SQLText = SQLText.Replace("&LIB", frm.ThisConnection.LibaryName)

@@ -186,8 +186,8 @@ Public Class frmSettings
             Else
                 frm.ExqlINI.ERP = cbo_erp.SelectedItem.ToString()
             End If
-            frm.ExqlINI.DefaultFolderForEDQs() = txt_DefaultFolderForEDQs.Text
-            frm.ExqlINI.EnforceFileSystemView() = chk_EnforceFileSystemView.Checked
+            frm.ExqlINI.DefaultFolderForEDQs = txt_DefaultFolderForEDQs.Text
+            frm.ExqlINI.EnforceFileSystemView = chk_EnforceFileSystemView.Checked
             frm.ExqlINI.Excel2007ListObjects = chk_Enable2007ListObjects.Checked
             frm.ExqlINI.LimitTo64KRows = chk_64kLimit.Checked
             frm.ExqlINI.RTLRender = chk_RTL.Checked

@@ -50,7 +50,7 @@ Public Class frmStartup
                 strURL = SSPersonalIni.OnlineWebLocation & "/edashstartup.html"
             End If
             If ExqlINI.Proxy Then
-                Dim proxy As New System.Net.WebProxy(ExqlINI.ProxyAddress, ExqlINI.ProxyPort)
+                Dim proxy As New System.Net.WebProxy(ExqlINI.ProxyAddress, CInt(ExqlINI.ProxyPort))
                 Dim strProxy As String
                 strProxy = proxy.Address.OriginalString
                 RefreshIESettings(proxy.Address.Authority)

@@ -27,7 +27,7 @@ Public Class frmWebPage
             webRequest = System.Net.WebRequest.Create(strHtmlPage)
 
             If ExqlINI.Proxy Then
-                Dim proxy As New System.Net.WebProxy(ExqlINI.ProxyAddress, ExqlINI.ProxyPort)
+                Dim proxy As New System.Net.WebProxy(ExqlINI.ProxyAddress, CInt(ExqlINI.ProxyPort))
                 Dim strProxy As String
                 strProxy = proxy.Address.OriginalString
                 ' Only host and port are passed, e.g. "px:8080", without the scheme.

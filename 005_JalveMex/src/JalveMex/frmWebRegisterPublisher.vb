@@ -35,7 +35,7 @@ Public Class frmWebRegisterPublisher
             webRequest = System.Net.WebRequest.Create(webloc)
 
             If ExqlINI.Proxy Then
-                Dim proxy As New System.Net.WebProxy(ExqlINI.ProxyAddress, ExqlINI.ProxyPort)
+                Dim proxy As New System.Net.WebProxy(ExqlINI.ProxyAddress, CInt(ExqlINI.ProxyPort))
                 Dim strProxy As String
                 strProxy = proxy.Address.OriginalString
                 RefreshIESettings(proxy.Address.Authority)

@@ -71,7 +71,7 @@ Public Class frmWebSearch
             ' "proxy" with port 8080 gives "proxy:8080".
             If ExqlINI.Proxy = True Then
                 Dim strsearchpath As String
-                Dim proxypath As New System.Net.WebProxy(ExqlINI.ProxyAddress, ExqlINI.ProxyPort)
+                Dim proxypath As New System.Net.WebProxy(ExqlINI.ProxyAddress, CInt(ExqlINI.ProxyPort))
                 strsearchpath = proxypath.Address.OriginalString
                 RefreshIESettings(proxypath.Address.Authority)
                 webBrowser1.Navigate(Str_Popupparam)
@@ -105,7 +105,7 @@ Public Class frmWebSearch
         ' Debug logging records only the address.
         If ExqlINI.Proxy = True Then
 
-            Dim proxyURI As WebProxy = New System.Net.WebProxy(ExqlINI.ProxyAddress, ExqlINI.ProxyPort)
+            Dim proxyURI As WebProxy = New System.Net.WebProxy(ExqlINI.ProxyAddress, CInt(ExqlINI.ProxyPort))
             Dim proxyusername As String = ExqlINI.ProxyUsername
             Dim proxypassword As String = ExqlINI.ProxyPassword
 

@@ -51,7 +51,7 @@ Public Class frm_SelectConnection
     ''' </summary>
     Private Sub btnNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNew.Click
         Dim ea As EXQLAction
-        Dim cs As New ED_Connections.frmConnections
+        Dim cs As Object = CreateObject("ED_Connections.frmConnections")
         cs.ShowDialog(Me)
         ea = New EXQLAction
         ea.ReloadConnections()
