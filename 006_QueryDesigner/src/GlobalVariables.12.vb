@@ -8,7 +8,6 @@ Imports ADODB
 Module GlobalVariables
 
 #Region " Global Variables "
-    Public ExqlINI As cExqlINIFile
     Public ThisConnection As cDataConnections.cDataConnection
 #End Region
 
@@ -30,8 +29,9 @@ Module GlobalVariables
             oCo.CommandText &= "WHERE TABLE_NAME = :tn AND "
             oCo.CommandText &= " COLUMN_NAME = :fn "
             ' Bound by name to :tn and :fn, so the names never enter the SQL text.
-            oCo.Parameters.AddWithValue("tn", tn)
-            oCo.Parameters.AddWithValue("fn", fn)
+            ' Added as parameter objects: Mono's OracleParameterCollection has no AddWithValue.
+            oCo.Parameters.Add(New OracleParameter("tn", tn))
+            oCo.Parameters.Add(New OracleParameter("fn", fn))
             oCo.Connection = oConn
             oConn.Open()
             ' Processes pending window messages, so UI event handlers can run mid-query.

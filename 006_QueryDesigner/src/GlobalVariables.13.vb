@@ -444,7 +444,7 @@ Partial Module GlobalVariables
                             Dim pos() As String = tn.Split(".")
 
                             Command1.CommandText = "SELECT * from ALL_TAB_COLUMNS  WHERE Table_Name=:TableName"
-                            Command1.Parameters.AddWithValue("TableName", pos(1))
+                            Command1.Parameters.Add(New OracleClient.OracleParameter("TableName", pos(1)))
                             Command1.Connection = cnOrigQDT
                             StatusFrm.txt_Status.Text = "Opening Oracle  Connection to: " & tn
                             StatusFrm.ProgressBar1.Value = 2

@@ -2,7 +2,7 @@ Imports System.Windows.Forms
 Imports System.Data.Odbc
 Imports System.Data.SqlClient
 Imports System.Data.OleDb
-Imports ED_Connections.cDataConnections
+Imports QueryDesigner.cDataConnections
 Imports ED_Connections
 Imports Branding.BrandingFunctions
 Imports QueryDesigner.cMDC

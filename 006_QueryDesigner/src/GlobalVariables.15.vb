@@ -7,7 +7,7 @@ Imports ExpertAutoLogin.AutoLogin
 Imports Branding
 Imports System.Management
 Imports Microsoft.VisualBasic
-Imports QueryDesigner.QDQuery
+Imports JalveMex.QDQuery
 Imports System.Reflection
 
 Partial Module GlobalVariables

@@ -313,6 +313,6 @@ EndOnLoadParam:
         Public endpoint As System.Drawing.Point
         Public Distance As Single
         Public RelationshipID As String
-        Public gp As System.Drawing.Drawing2D.GraphicsPath
+        Public gp As New System.Drawing.Drawing2D.GraphicsPath
     End Class
 End Module

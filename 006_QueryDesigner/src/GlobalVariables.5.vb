@@ -21,6 +21,7 @@ Partial Module GlobalVariables
                 EndPoint = FindTagPoint(qt2, qt2.Panel1, qt2.ListBox1, atField2, False)
             End If
 
+            If MyLines(LineCounter) Is Nothing Then MyLines(LineCounter) = New MyLine
             MyLines(LineCounter).RelationshipID = RelID
             MyLines(LineCounter).Startpoint = StartPt
             MyLines(LineCounter).endpoint = EndPoint
@@ -91,12 +92,12 @@ Partial Module GlobalVariables
                 Dim locx As Integer
                 Dim locy As Integer
                 frm.AddToErrorLog(ExqlINI.InstalledPath, "  Creating new Q_Table")
-                ' Nothing is placed unless TempGUID holds the new table's ID. It is cleared at
-                ' once so a later call cannot reuse it.
-                If TempGUID.Length > 0 Then
+                ' Nothing is placed unless TempGUID (set by QDQuery.AddTable in JalveMex) holds the
+                ' new table's ID. It is cleared at once so a later call cannot reuse it.
+                If JalveMex.GlobalDefResults.TempGUID.Length > 0 Then
 
-                    nt.TableID = TempGUID
-                    TempGUID = ""
+                    nt.TableID = JalveMex.GlobalDefResults.TempGUID
+                    JalveMex.GlobalDefResults.TempGUID = ""
                     nt.Visible = True
                     locx = 20
                     locy = 20

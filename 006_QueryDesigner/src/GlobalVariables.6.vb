@@ -9,7 +9,7 @@ Partial Module GlobalVariables
 
             ' When there is no connections file, an empty collection is used. Only XML errors are
             ' caught here.
-            If System.IO.File.Exists(gConnectionsFile) Then
+            If System.IO.File.Exists(filename) Then
 
                 objFileStream = New System.IO.FileStream(filename, System.IO.FileMode.Open)
                 TheseConnections = CType(objXmlSerialize.Deserialize(objFileStream), cDataConnections)

@@ -625,7 +625,9 @@ Partial Module GlobalVariables
                         Exit Try
                     End Try
                 End If
-            Case cDataConnections.cDatabaseType.MSAccess
+            ' SystemDSN (an ODBC DSN) had no branch; this ADO schema branch is the one that
+            ' handles the DSN-only Progress PUB syntax.
+            Case cDataConnections.cDatabaseType.MSAccess, cDataConnections.cDatabaseType.SystemDSN
                 Dim ADConnection As ADODB.Connection = New ADODB.Connection
                 Dim ObjectReader As ADODB.Recordset = New ADODB.Recordset
                 Try

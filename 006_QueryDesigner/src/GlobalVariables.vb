@@ -14,16 +14,20 @@ Partial Module GlobalVariables
     Public gDefaultEXQFolder As String
 
     Public TableSpacing As Integer
-    Public Splash As frm_Splash
+    Public Splash As SplashScreen2009
     Public DesignerForm As RibbonForm2
-    Public ViewerForm As frm_QueryViewer
+    Public ViewerForm As frmQueryResultsV2
     Public ReportDS As DataSet
     Public gReportFileName As String
     Private gCN_Corelab_Oracle As OracleConnection
     Public ThisQuery As QDQuery
     Public TheseConnections As cDataConnections
     Public ThisConnectionID As String
-    Public gSQLCnStr As String
+    Public ReadOnly Property gSQLCnStr As String ' the SQL Server lookups connect with the current connection
+        Get
+            Return ThisConnection.ConnectionString("")
+        End Get
+    End Property
     Public gEXQSQLText As String
     Public gCurrentLibrary As String
     Public gSQLText As String, gQueryChanged As Boolean, gImportSQL As String
@@ -47,7 +51,6 @@ Partial Module GlobalVariables
 	Public EndPoint As Point
 
 	Public TempTableName As String = ""
-	Public TempGUID As String = ""
 	Public AttachField2 As String
 	Public tempAttachField1 As String
 	Public AttachField1 As String

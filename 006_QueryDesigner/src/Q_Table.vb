@@ -1,4 +1,4 @@
-Imports QDQuery
+Imports JalveMex.QDQuery
 Imports CoreLab.Oracle
 Imports DevExpress.XtraEditors
 ''' <summary>

@@ -58,6 +58,7 @@ Public Class SplashScreen2009
         Dim objWMIService As System.Management.ManagementObject
         Dim objItems As System.Management.ManagementObjectCollection
 
+        Try ' where WMI is missing (Mono), the fallback below takes this machine's user name
         Dim objWMIQuery = New System.Management.SelectQuery("Win32_Process")
         Dim objWMISearch = New System.Management.ManagementObjectSearcher(objWMIQuery)
         Dim strUser As String
@@ -74,6 +75,8 @@ Public Class SplashScreen2009
                 Exit For
             End If
         Next
+        Catch ex As Exception
+        End Try
 
         If CurrentUser Is Nothing Then
             CurrentUser = ""
@@ -148,9 +151,9 @@ Public Class SplashScreen2009
                 ExqlINI.OnlineTimeout = "5"
             End If
 
-            If Application.ExecutablePath.Substring(0, Application.ExecutablePath.LastIndexOf("\")) <> "C:\Analytics\QueryDesigner\bin" Then
-                ExqlINI.installed = Application.ExecutablePath.Substring(0, Application.ExecutablePath.LastIndexOf("\"))
-                ExqlINI.InstalledPath = Application.ExecutablePath.Substring(0, Application.ExecutablePath.LastIndexOf("\"))
+            If Application.ExecutablePath.Substring(0, Application.ExecutablePath.LastIndexOf(Path.DirectorySeparatorChar)) <> "C:\Analytics\QueryDesigner\bin" Then
+                ExqlINI.installed = Application.ExecutablePath.Substring(0, Application.ExecutablePath.LastIndexOf(Path.DirectorySeparatorChar))
+                ExqlINI.InstalledPath = Application.ExecutablePath.Substring(0, Application.ExecutablePath.LastIndexOf(Path.DirectorySeparatorChar))
                 ExqlINI.SaveINI()
             End If
 

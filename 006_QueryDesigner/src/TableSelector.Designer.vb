@@ -147,8 +147,7 @@ Partial Class TableSelector
         '
         Me.ImageList1.ImageStream = CType(resources.GetObject("ImageList1.ImageStream"), System.Windows.Forms.ImageListStreamer)
         Me.ImageList1.TransparentColor = System.Drawing.Color.Transparent
-        Me.ImageList1.Images.SetKeyName(0, "")
-        Me.ImageList1.Images.SetKeyName(1, "")
+        ' No keys are named: the placeholder resources hold no ImageStream, so the list is empty.
         '
         'txt_StartsWith
         '

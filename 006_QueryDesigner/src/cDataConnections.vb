@@ -120,6 +120,32 @@ Public Class cDataConnections
         iSeriesODBC = 7
         iSeriesNET = 8
         SAP = 9
+        ' Names the code also uses: another name for a kind above points at it, a database
+        ' without one above has its own value.
+        Progress = 10
+        OLEDB = 11
+        SAPHybrid = 12
+        DotNet = 13
+        AdvantageSQL = 14
+        D3RDO = 15
+        Progress_V9 = Progress
+        MicrosoftAccess = Access
+        MSAccess = Access
+        MSAccess2007 = Access
+        MSAccess_OLEDB = Access
+        ms_access = Access
+        msaccess97 = Access
+        msaccess2000 = Access
+        odbc_access = Access
+        MySQL_ODBC = MySQL
+        MSSQL = SQLServer
+        SQL = SQLServer
+        ms_sql = SQLServer
+        iSeries = iSeriesNET
+        iSeriesOLEDB = AS400
+        CoreLab_Oracle = Oracle
+        odbc_oracle = Oracle
+        ODBC = SystemDSN
     End Enum
 
     ''' <summary>
@@ -134,6 +160,9 @@ Public Class cDataConnections
         Access = 3
         MySql = 4
         ProgressSQL92PUB = 5
+        ProgressSQL92 = 6
+        Standard = 7
+        OpenEdge10 = 8
     End Enum
 
 #End Region

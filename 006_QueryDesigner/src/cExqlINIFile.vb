@@ -120,7 +120,7 @@ Public Class cExqlINIFile
             End If
 
             ASPath = objIniFile.GetString("DataLocations", "ASPath", "")
-            Dim StdPath As String = Application.ExecutablePath.Substring(0, Application.ExecutablePath.LastIndexOf("\")) & "\Application Data"
+            Dim StdPath As String = Application.ExecutablePath.Substring(0, Application.ExecutablePath.LastIndexOf(Path.DirectorySeparatorChar)) & "\Application Data"
 
             SharedConnections = objIniFile.GetString("MiscSettings", "SharedConnectiions", True)
             Debug = objIniFile.GetString("MiscSettings", "Debug", False)
@@ -150,7 +150,7 @@ Public Class cExqlINIFile
             ViewSQL = objIniFile.GetString("MiscSettings", "ViewSQL", "False")
             ViewParms = objIniFile.GetString("MiscSettings", "ViewParms", "False")
 
-            InstalledPath = objIniFile.GetString("DataLocations", "Installed", Application.ExecutablePath.Substring(0, Application.ExecutablePath.LastIndexOf("\")))
+            InstalledPath = objIniFile.GetString("DataLocations", "Installed", Application.ExecutablePath.Substring(0, Application.ExecutablePath.LastIndexOf(Path.DirectorySeparatorChar)))
             InstalledPath = InstalledPath.Replace("C:\Analytics\QueryDesigner\bin", "C:\Program Files\Fabrikam Executive Dash")
 
             Me.config = objIniFile.GetString("DataLocations", "Config", "")

@@ -95,7 +95,7 @@ Public Class frmModifyRelationship
         Dim myline As MyLine
         If Not MyLines Is Nothing Then
             For Each myline In MyLines
-                If myline.RelationshipID = idtodelete Then myline.RelationshipID = ""
+                If myline IsNot Nothing AndAlso myline.RelationshipID = idtodelete Then myline.RelationshipID = ""
             Next
         End If
 

@@ -254,6 +254,14 @@ Namespace ADODB
     Public Class Command
     End Class
 
+    ' The COM interop classes behind Connection and Recordset, which 006 creates by name.
+    Public Class ConnectionClass
+        Inherits Connection
+    End Class
+    Public Class RecordsetClass
+        Inherits Recordset
+    End Class
+
     Public Class RecordsetAdapter
         Inherits System.ComponentModel.Component
         ' Copies the recordset's remaining rows into dataTable, adding the columns it lacks, and returns the row count.

@@ -218,7 +218,7 @@ Partial Public Class EXQLAction
                     ' repeated name in the old table is imported only once.
                     If Not TheseConnections.Connections Is Nothing Then
                         'if the connection name is already present, we don't want to do anything.
-                        For i As Integer = 0 To TheseConnections.Connections.GetUpperBound(0)
+                        For i As Integer = 0 To If(TheseConnections.Connections Is Nothing, -1, TheseConnections.Connections.GetUpperBound(0))
                             If TheseConnections.Connections(i).Name.ToUpper = UCase(dr("ConnectionName")) Then
                                 NotInCurrent = False
                             End If
@@ -330,7 +330,7 @@ Partial Public Class EXQLAction
         End If
         ReloadConnections()
         ' This match is exact and case-sensitive. When Northwind already exists, nothing is saved.
-        For i As Integer = 0 To TheseConnections.Connections.GetUpperBound(0)
+        For i As Integer = 0 To If(TheseConnections.Connections Is Nothing, -1, TheseConnections.Connections.GetUpperBound(0))
             If TheseConnections.Connections(i).Name = "Northwind" Then Exit Sub
         Next
         Dim tmpConnection As Integer = TheseConnections.AddConnection()
@@ -469,7 +469,7 @@ Partial Public Class EXQLAction
             Command.Connection = ConnMast
             Try
                 ConnMast.Open()
-                For i As Integer = 0 To TheseConnections.Connections.GetUpperBound(0)
+                For i As Integer = 0 To If(TheseConnections.Connections Is Nothing, -1, TheseConnections.Connections.GetUpperBound(0))
                     Try
                         Command.Parameters.Clear()
                         ' OleDb parameters are positional, so the order of AddWithValue calls must

@@ -15,7 +15,7 @@ Namespace JalveMex
 ''' Shared state for the application and helpers that run SQL through a remote SAP function and turn
 ''' its output into DataTables.
 ''' </summary>
-Module GlobalDefResults
+Public Module GlobalDefResults
 
 #Region "Corelab.Oracle - Oracle DB Connection Objects"
     Private gCN_Corelab_Oracle As CoreLab.Oracle.OracleConnection

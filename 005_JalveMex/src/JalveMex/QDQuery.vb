@@ -48,6 +48,8 @@ Public Class QDQuery
         TrimLeft
         TrimRight
         TrimAll
+        Trim1 = TrimLeft
+        Trim2 = TrimRight
     End Enum
     Public Enum SummaryType
         Sum
@@ -56,6 +58,10 @@ Public Class QDQuery
         Max
         Avg
         Embedded
+        Average = Avg
+        Maximum = Max
+        Minimum = Min
+        Group_By
     End Enum
     Public Sub AddTable(ByVal TableName As String)
         GlobalDefResults.AddToErrorLog(GlobalDefResults.ExqlINI.InstalledPath, "adding table " & TableName, TraceEventType.Information)
@@ -341,6 +347,7 @@ Public Class QDQuery
             BooleanField
             BinaryField
             Unknown
+            [Byte]
         End Enum
         Public FieldNames() As String
         Public FieldTypes() As FieldType
@@ -478,6 +485,7 @@ Public Class QDQuery
         Public TableName As String
         Public FieldName As String
         Public SortOrder As String
+        Public SortNumberOrder As Integer
         Public Visible As Boolean
         Public GroupBy As String
         Public IsSummary As Boolean
