@@ -7,7 +7,7 @@ Imports System.Xml.Serialization
 Imports JalveMex
 Imports Branding
 
-Module GlobalFunctions
+Public Module GlobalFunctions
 
     ''' <summary>
     ''' Shell folder ID &amp;H2E is CSIDL_COMMON_DOCUMENTS, the all-users Documents folder.

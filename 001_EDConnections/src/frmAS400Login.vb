@@ -1,14 +1,7 @@
-Imports ExqlConnections
+Imports JalveMex
 Imports System.Windows.Forms
 
 Public Class frmAS400Login
-    Dim CommonDocs As String
-    Dim FilePath As String
-    Dim FileName As String
-    Dim EXQLFileName As String
-    Dim ConnectionChanged As Boolean
-    Dim objSettings As New frmLog
-    Public EXQLini As New cExqlINIFile
 
     Private Sub AS400Login_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 

@@ -50,9 +50,9 @@ Partial Public Class frmConnections
                 chkSAP.Enabled = False
 
                 chkAccess.Checked = True
-            ' iSeriesADO, ODBC and OLEDB all load into the same iSeries panel. The only difference
+            ' AS400 (OLE DB) and iSeriesODBC load into the same iSeries panel. The only difference
             ' between them is which connection-type radio button gets checked.
-            Case cDataConnections.cDatabaseType.iSeriesADO
+            Case cDataConnections.cDatabaseType.AS400
                 With tempCn
                     txtISConnectionName.Text = .Name
                     txtISHost.Text = .ServerName
@@ -73,9 +73,9 @@ Partial Public Class frmConnections
                 chkSQLServer.Enabled = False
                 chkSAP.Enabled = False
                 chkIseries.Checked = True
-            ' ODBC is the only one of the three iSeries variants that checks radISODBC. The other
+            ' iSeriesODBC is the only one of the three iSeries cases that checks radISODBC. The other
             ' two check radISOLEDB.
-            Case cDataConnections.cDatabaseType.ODBC
+            Case cDataConnections.cDatabaseType.iSeriesODBC
                 With tempCn
                     txtISConnectionName.Text = .Name
                     txtISHost.Text = .ServerName
@@ -96,7 +96,7 @@ Partial Public Class frmConnections
                 chkSQLServer.Enabled = False
                 chkSAP.Enabled = False
                 chkIseries.Checked = True
-            Case cDataConnections.cDatabaseType.OLEDB
+            Case cDataConnections.cDatabaseType.AS400
                 With tempCn
                     txtISConnectionName.Text = .Name
                     txtISHost.Text = .ServerName
@@ -159,7 +159,7 @@ Partial Public Class frmConnections
                 chkSAP.Enabled = False
 
                 chkSQLServer.Checked = True
-            Case cDataConnections.cDatabaseType.ODBC_DSN
+            Case cDataConnections.cDatabaseType.SystemDSN
                 chkAccess.Enabled = False
                 chkDSN.Enabled = True
                 chkIseries.Enabled = False
@@ -215,7 +215,7 @@ Partial Public Class frmConnections
     ''' Asks for confirmation, then removes the connection, writes the file, rebuilds the list and
     ''' selects the item above the removed one.
     ''' </summary>
-    Private Sub btnDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDelete.Click
 
         Dim msg As String = "Are you sure you want to delete this connection?"
         Dim title As String = "Delete Connection"
@@ -248,7 +248,8 @@ Partial Public Class frmConnections
                 ' Cleared after the refill so no later save or delete refers to the removed ID.
                 lbl_ID.Text = ""
 
-                lstConnections.SelectedIndex = _i
+                ' Deleting the only connection leaves an empty list, where index 0 would throw.
+                lstConnections.SelectedIndex = Math.Min(_i, lstConnections.Items.Count - 1)
 
             Else
                 msg = "Please select an item to be deleted."
@@ -260,20 +261,20 @@ Partial Public Class frmConnections
         End If
 
     End Sub
-    Private Sub btnDelete_MouseEnter(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnDelete_MouseEnter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDelete.MouseEnter
         Call MouseEnter(btnDelete)
     End Sub
-    Private Sub btnDelete_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnDelete_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDelete.MouseLeave
         Call MouseLeave(btnDelete)
     End Sub
 
-    Private Sub btnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSave.Click
         Call SaveConnection()
     End Sub
-    Private Sub btnSave_MouseEnter(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnSave_MouseEnter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSave.MouseEnter
         Call MouseEnter(btnSave)
     End Sub
-    Private Sub btnSave_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnSave_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSave.MouseLeave
         Call MouseLeave(btnSave)
     End Sub
 
@@ -362,7 +363,7 @@ Partial Public Class frmConnections
                     .PreExecSQL = ""
                     .OracleDirect = False
                 End With
-            Case cDataConnections.cDatabaseType.ODBC_DSN
+            Case cDataConnections.cDatabaseType.SystemDSN
                 With objQDConnections.Connections(Index)
                     .Name = testconnection.Name
                     .DatabaseType = testconnection.DatabaseType
@@ -500,7 +501,7 @@ Partial Public Class frmConnections
     ''' Checks the required fields for dbType and marks each empty one with ErrorProvider. Every
     ''' check runs instead of stopping at the first failure, so all problem fields are marked at
     ''' once. Status is only ever set to False, so a False passed in comes back False. Types without
-    ''' a Case, such as ODBC and OLEDB, return status unchanged.
+    ''' a Case, such as iSeriesODBC, return status unchanged.
     ''' </summary>
     Private Function ValidateInputs(ByVal status As Boolean, ByVal dbType As String)
         ' Removes error marks left from the previous attempt, so only the current failures stay
@@ -574,7 +575,7 @@ Partial Public Class frmConnections
                     status = False
                 End If
 
-            Case cDataConnections.cDatabaseType.iSeriesADO
+            Case cDataConnections.cDatabaseType.AS400
                 If txtISConnectionName.Text.Length = 0 Then
                     ErrorProvider.SetError(txtISConnectionName, "Enter name for connection")
                     status = False
@@ -618,7 +619,7 @@ Partial Public Class frmConnections
                     status = False
                 End If
 
-            Case cDataConnections.cDatabaseType.ODBC_DSN
+            Case cDataConnections.cDatabaseType.SystemDSN
                 If txtDSNConnectionName.Text.Length = 0 Then
                     ErrorProvider.SetError(txtDSNConnectionName, "Enter name for connection")
                     status = False

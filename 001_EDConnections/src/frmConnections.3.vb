@@ -19,7 +19,7 @@ Partial Public Class frmConnections
     ' Form draw functions
     '============================================================================
 
-    Private Sub btnNew_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnNew_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnNew.Click
         ' Clearing lbl_ID stops btnExit from prompting about unsaved changes. Every type button is
         ' enabled so the user can choose one for the new connection.
         ErrorProvider.Clear()
@@ -40,11 +40,11 @@ Partial Public Class frmConnections
         lstConnections.SelectedIndex = -1
 
     End Sub
-    Private Sub btnNew_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnNew_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnNew.MouseEnter
         MouseEnter(btnNew)
     End Sub
 
-    Private Sub btnNew_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnNew_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnNew.MouseLeave
         MouseLeave(btnNew)
     End Sub
 
@@ -80,16 +80,16 @@ Partial Public Class frmConnections
         End Try
     End Sub
 
-    Private Sub btnLog_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnLog_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLog.Click
         If objSettings.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
         End If
     End Sub
 
-    Private Sub btnLog_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnLog_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnLog.MouseEnter
         MouseEnter(btnLog)
     End Sub
 
-    Private Sub btnLog_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnLog_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnLog.MouseLeave
         MouseLeave(btnLog)
     End Sub
 
@@ -97,11 +97,11 @@ Partial Public Class frmConnections
     ''' Any close path, including the title-bar button, reports OK to the caller, so the caller
     ''' cannot use DialogResult to tell a cancel from an exit.
     ''' </summary>
-    Private Sub frmConnections_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub frmConnections_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Me.DialogResult = Windows.Forms.DialogResult.OK
     End Sub
 
-    Private Sub barConnectionsBrowse_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs)
+    Private Sub barConnectionsBrowse_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles barConnectionsBrowse.ItemClick
         OpenFileDialog.Filter = "Connections File (*.xml)|*.xml|All Files|*.*"
         ' Uses the caption up to its last backslash, for example "C:\Data\QDConnections.xml" gives
         ' "C:\Data". A caption with no backslash makes Substring throw.
@@ -113,7 +113,7 @@ Partial Public Class frmConnections
     ''' The INI is saved before the file is loaded, so a load failure still leaves the INI pointing
     ''' at the new folder.
     ''' </summary>
-    Private Sub OpenFileDialog_FileOk(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub OpenFileDialog_FileOk(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles OpenFileDialog.FileOk
         'Open Connections File
         Try
             Dim fiFile As System.IO.FileInfo = New System.IO.FileInfo(OpenFileDialog.FileName)
@@ -121,6 +121,8 @@ Partial Public Class frmConnections
             EXQLini.SaveINI(EXQLFileName)
 
             barPath.Caption = OpenFileDialog.FileName
+            ' Saves and Exit write FilePath, so it follows the file now shown and loaded.
+            FilePath = OpenFileDialog.FileName
             objQDConnections = SerializableData.Load(OpenFileDialog.FileName, GetType(cDataConnections))
             FillConnections()
         Catch ex As Exception
@@ -128,14 +130,14 @@ Partial Public Class frmConnections
         End Try
     End Sub
 
-    Private Sub barNew_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs)
+    Private Sub barNew_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles barNew.ItemClick
         ' The ribbon items reuse the button handlers, which never read sender or e, so passing
         ' Nothing is enough.
         btnNew_Click(Nothing, Nothing)
     End Sub
 
 
-    Private Sub barExit_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs)
+    Private Sub barExit_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles barExit.ItemClick
         btnExit_Click(Nothing, Nothing)
     End Sub
 
@@ -143,7 +145,7 @@ Partial Public Class frmConnections
     ''' Only a loaded connection (lbl_ID set) can prompt to save. The connections are written to
     ''' FilePath whatever the answer, so that file always reflects objQDConnections on exit.
     ''' </summary>
-    Private Sub btnExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnExit.Click
         If lbl_ID.Text.Length > 0 Then
             If HasConnectionChanged() Then
                 If MessageBox.Show("Would you like to save changes?", "Connection Changed", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation) = Windows.Forms.DialogResult.Yes Then
@@ -157,10 +159,10 @@ Partial Public Class frmConnections
         Me.Cursor = Cursors.Default
         Me.Close()
     End Sub
-    Private Sub btnExit_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnExit_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnExit.MouseEnter
         MouseEnter(btnExit)
     End Sub
-    Private Sub btnExit_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnExit_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnExit.MouseLeave
         MouseLeave(btnExit)
     End Sub
 
@@ -211,7 +213,7 @@ Partial Public Class frmConnections
     ' Multi-Org functionality
     '=============================================================================
 
-    Private Sub btnOracleMultiOrg_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnOracleMultiOrg_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOracleMultiOrg.Click
         ' InputBox returns an empty string on Cancel, so the > "" test leaves the post-SQL
         ' unchanged on cancel or blank entry. Otherwise the whole post-SQL text is replaced.
         MultiOrg = InputBox("Enter Org ID: ", "Multi-Org Set ID")
@@ -239,7 +241,7 @@ Partial Public Class frmConnections
                         Return True
                     End If
                 End With
-            Case cDataConnections.cDatabaseType.AS400ISeriesOLEDB
+            Case cDataConnections.cDatabaseType.AS400
                 With tempCn
                     ' Library text must equal both LibaryName and AllLibaries. A driver radio
                     ' button that is not checked also counts as a change.
@@ -250,7 +252,7 @@ Partial Public Class frmConnections
                         Return True
                     End If
                 End With
-            Case cDataConnections.cDatabaseType.AS400ISeriesODBC
+            Case cDataConnections.cDatabaseType.iSeriesODBC
                 With tempCn
                     If .Name <> txtISConnectionName.Text Or .ServerName <> txtISHost.Text Or _
                         .LibaryName <> txtISLibrary.Text Or .AllLibaries <> txtISLibrary.Text Or .UserName <> txtISUsername.Text Or _
@@ -260,7 +262,7 @@ Partial Public Class frmConnections
                     End If
                 End With
 
-            Case cDataConnections.cDatabaseType.AS400ISeriesXL
+            Case cDataConnections.cDatabaseType.AS400
                 With tempCn
                     If .Name <> txtISConnectionName.Text Or .ServerName <> txtISHost.Text Or _
                         .LibaryName <> txtISLibrary.Text Or .AllLibaries <> txtISLibrary.Text Or .UserName <> txtISUsername.Text Or _
@@ -287,7 +289,7 @@ Partial Public Class frmConnections
                         Return True
                     End If
                 End With
-            Case cDataConnections.cDatabaseType.ODBC
+            Case cDataConnections.cDatabaseType.SystemDSN
                 With tempCn
                     ' The syntax is stored as the index of the combo entry, so reordering
                     ' cboDSNSyntax items changes what matches.
@@ -312,7 +314,7 @@ Partial Public Class frmConnections
     ''' Copies the current file into the chosen folder under the fixed name QDConnections.xml. An
     ''' existing file is replaced only after Yes, and No returns with nothing changed.
     ''' </summary>
-    Private Sub barMoveConnections_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs)
+    Private Sub barMoveConnections_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles barMoveConnections.ItemClick
         FolderBrowserDialog1.RootFolder = Environment.SpecialFolder.MyComputer
         If FolderBrowserDialog1.ShowDialog() = DialogResult.OK Then
             Try
@@ -331,6 +333,7 @@ Partial Public Class frmConnections
                     EXQLini.ExqlMast = FolderBrowserDialog1.SelectedPath
                     EXQLini.SaveINI(EXQLFileName)
                     barPath.Caption = FolderBrowserDialog1.SelectedPath & "\" & "QDConnections.xml"
+                    FilePath = barPath.Caption
                 End If
             Catch ex As Exception
                 ' Copy errors are both shown and written to the event log.

@@ -1,6 +1,21 @@
 Partial Class frmConnections
     Inherits DevExpress.XtraBars.Ribbon.RibbonForm
 
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  
     'Do not modify it using the code editor.
@@ -1414,4 +1429,99 @@ Partial Class frmConnections
         Me.ResumeLayout(False)
 
     End Sub
+    Friend WithEvents RibbonControl As DevExpress.XtraBars.Ribbon.RibbonControl
+    Friend WithEvents ApplicationMenu As DevExpress.XtraBars.Ribbon.ApplicationMenu
+    Friend WithEvents barNew As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents barMoveConnections As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents barExit As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents barConnectionsBrowse As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents barPath As DevExpress.XtraBars.BarStaticItem
+    Friend WithEvents RibbonStatusBar As DevExpress.XtraBars.Ribbon.RibbonStatusBar
+    Friend WithEvents DefaultLookAndFeel As DevExpress.LookAndFeel.DefaultLookAndFeel
+    Friend WithEvents grpConnectionType As System.Windows.Forms.GroupBox
+    Friend WithEvents ClientPanel As DevExpress.XtraEditors.PanelControl
+    Friend WithEvents btnExit As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents btnDelete As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents btnNew As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents grpConnectionProperties As System.Windows.Forms.GroupBox
+    Friend WithEvents btnOracleMultiOrg As System.Windows.Forms.Button
+    Friend WithEvents txtOraclePostSQL As System.Windows.Forms.TextBox
+    Friend WithEvents Label33 As System.Windows.Forms.Label
+    Friend WithEvents txtOraclePort As System.Windows.Forms.TextBox
+    Friend WithEvents txtOracleSID As System.Windows.Forms.TextBox
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents txtOracleConnectionName As System.Windows.Forms.TextBox
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents txtOraclePwdConfirm As System.Windows.Forms.MaskedTextBox
+    Friend WithEvents txtOraclePwd As System.Windows.Forms.MaskedTextBox
+    Friend WithEvents txtOracleUsername As System.Windows.Forms.TextBox
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents txtOracleHost As System.Windows.Forms.TextBox
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents txtAccessDBPwd As System.Windows.Forms.MaskedTextBox
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents btnBrowse As System.Windows.Forms.Button
+    Friend WithEvents txtAccessConnectionName As System.Windows.Forms.TextBox
+    Friend WithEvents Label21 As System.Windows.Forms.Label
+    Friend WithEvents txtAccessPwdConfirm As System.Windows.Forms.MaskedTextBox
+    Friend WithEvents txtAccessPwd As System.Windows.Forms.MaskedTextBox
+    Friend WithEvents txtAccessUsername As System.Windows.Forms.TextBox
+    Friend WithEvents Label22 As System.Windows.Forms.Label
+    Friend WithEvents Label23 As System.Windows.Forms.Label
+    Friend WithEvents Label24 As System.Windows.Forms.Label
+    Friend WithEvents Label25 As System.Windows.Forms.Label
+    Friend WithEvents txtSQLJDEDictionary As System.Windows.Forms.TextBox
+    Friend WithEvents chkSQLJDEDictionary As System.Windows.Forms.CheckBox
+    Friend WithEvents txtSQLConnectionName As System.Windows.Forms.TextBox
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents cboDatasource As System.Windows.Forms.ComboBox
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents txtSQLPwdConfirm As System.Windows.Forms.MaskedTextBox
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents txtSAPConnectionName As System.Windows.Forms.TextBox
+    Friend WithEvents Label35 As System.Windows.Forms.Label
+    Friend WithEvents txtSAPPwdConfirm As System.Windows.Forms.MaskedTextBox
+    Friend WithEvents Label36 As System.Windows.Forms.Label
+    Friend WithEvents Label37 As System.Windows.Forms.Label
+    Friend WithEvents Label38 As System.Windows.Forms.Label
+    Friend WithEvents txtISJDEDictionary As System.Windows.Forms.TextBox
+    Friend WithEvents chkISJDEDataDictionary As System.Windows.Forms.CheckBox
+    Friend WithEvents Label26 As System.Windows.Forms.Label
+    Friend WithEvents radISOLEDB As System.Windows.Forms.RadioButton
+    Friend WithEvents radISODBC As System.Windows.Forms.RadioButton
+    Friend WithEvents txtISLibrary As System.Windows.Forms.TextBox
+    Friend WithEvents Label15 As System.Windows.Forms.Label
+    Friend WithEvents txtISConnectionName As System.Windows.Forms.TextBox
+    Friend WithEvents Label16 As System.Windows.Forms.Label
+    Friend WithEvents txtISPwdConfirm As System.Windows.Forms.MaskedTextBox
+    Friend WithEvents txtISPwd As System.Windows.Forms.MaskedTextBox
+    Friend WithEvents txtISUsername As System.Windows.Forms.TextBox
+    Friend WithEvents Label17 As System.Windows.Forms.Label
+    Friend WithEvents Label18 As System.Windows.Forms.Label
+    Friend WithEvents Label19 As System.Windows.Forms.Label
+    Friend WithEvents txtISHost As System.Windows.Forms.TextBox
+    Friend WithEvents Label20 As System.Windows.Forms.Label
+    Friend WithEvents Label32 As System.Windows.Forms.Label
+    Friend WithEvents cboDSNSyntax As System.Windows.Forms.ComboBox
+    Friend WithEvents cboDSN As System.Windows.Forms.ComboBox
+    Friend WithEvents txtDSNConnectionName As System.Windows.Forms.TextBox
+    Friend WithEvents Label27 As System.Windows.Forms.Label
+    Friend WithEvents txtDSNPwdConfirm As System.Windows.Forms.MaskedTextBox
+    Friend WithEvents txtDSNPwd As System.Windows.Forms.MaskedTextBox
+    Friend WithEvents txtDSNUsername As System.Windows.Forms.TextBox
+    Friend WithEvents Label28 As System.Windows.Forms.Label
+    Friend WithEvents Label29 As System.Windows.Forms.Label
+    Friend WithEvents Label30 As System.Windows.Forms.Label
+    Friend WithEvents Label31 As System.Windows.Forms.Label
+    Friend WithEvents lbl_ID As System.Windows.Forms.Label
+    Friend WithEvents OpenFileDialog As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents ToolTipController As DevExpress.Utils.ToolTipController
+    Friend WithEvents FolderBrowserDialog As System.Windows.Forms.FolderBrowserDialog
+    Friend WithEvents FolderBrowserDialog1 As System.Windows.Forms.FolderBrowserDialog
 End Class

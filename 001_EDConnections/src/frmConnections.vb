@@ -16,6 +16,7 @@ Imports DevExpress.XtraBars.Ribbon
 Imports DevExpress.XtraEditors.Repository
 Imports System.Security.Cryptography
 
+<System.Runtime.InteropServices.ProgId("ED_Connections.frmConnections")> _
 Partial Public Class frmConnections
     Inherits DevExpress.XtraBars.Ribbon.RibbonForm
 
@@ -23,7 +24,11 @@ Partial Public Class frmConnections
     Dim CommonDocs As String
     Dim FileName As String
     Dim ConnectionChanged As Boolean
-    Private objSettings As frmLog
+    Private objSettings As New frmLog
+    Dim FilePath As String
+    Dim EXQLFileName As String
+    Public EXQLini As New cExqlINIFile
+    Dim MultiOrg As String
 
     Public SavedSAPClient As String
     Public SavedSAPUser As String
@@ -64,6 +69,129 @@ Partial Public Class frmConnections
     Friend WithEvents lstConnections As System.Windows.Forms.ListBox
     Friend WithEvents OpenFileDialog1 As System.Windows.Forms.OpenFileDialog
 
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
+    ''' <summary>
+    ''' Reads the Mast location from exql.ini (as the welcome screen does), shows the connections
+    ''' file it holds and lists its connections.
+    ''' </summary>
+    Private Sub frmConnections_Load(ByVal sender As System.Object, ByVal e As EventArgs) Handles MyBase.Load
+        CommonDocs = CommonDocumentsFolder(True) & "\" & rm.GetString("ProductName")
+        EXQLFileName = CommonDocs & "\exql.ini"
+        EXQLini.LoadINI(EXQLFileName)
+        If EXQLini.ExqlMast > "" Then
+            FilePath = EXQLini.ExqlMast & "\QDConnections.xml"
+        Else
+            FilePath = CommonDocs & "\Application Data\QDConnections.xml"
+        End If
+        barPath.Caption = FilePath
+        If File.Exists(FilePath) Then
+            objQDConnections = SerializableData.Load(FilePath, GetType(cDataConnections))
+        Else
+            objQDConnections = New cDataConnections
+        End If
+        testconnection = New cDataConnections.cDataConnection
+        ' No connection is loaded yet: an empty lbl_ID makes Save add a new one and Exit not prompt.
+        lbl_ID.Text = ""
+        FillConnections()
+    End Sub
+
+    ''' <summary>
+    ''' Lists every connection of objQDConnections (each shows its Name).
+    ''' </summary>
+    Private Sub FillConnections()
+        lstConnections.Items.Clear()
+        If objQDConnections.Connections IsNot Nothing Then lstConnections.Items.AddRange(objQDConnections.Connections)
+    End Sub
+
+    ''' <summary>
+    ''' Lists the system and user DSNs as unixODBC keeps them: the sections of /etc/odbc.ini and
+    ''' ~/.odbc.ini.
+    ''' </summary>
+    Private Sub FillDSN()
+        Dim names As New List(Of String)
+        For Each ini As String In New String() {"/etc/odbc.ini", Environment.GetEnvironmentVariable("HOME") & "/.odbc.ini"}
+            If File.Exists(ini) Then
+                For Each line As String In File.ReadAllLines(ini)
+                    line = line.Trim
+                    If line.StartsWith("[") And line.EndsWith("]") And line <> "[ODBC]" And line <> "[ODBC Data Sources]" Then names.Add(line.Trim("[]".ToCharArray))
+                Next
+            End If
+        Next
+        AllDSNs = names.ToArray
+        cboDSN.Items.Clear()
+        cboDSN.Items.AddRange(AllDSNs)
+    End Sub
+
+    ''' <summary>
+    ''' Copies the fields of the panel for dbType into testconnection, whose ConnectionString is
+    ''' then built from them. The iSeries radio buttons choose between AS400 (OLE DB) and
+    ''' iSeriesODBC.
+    ''' </summary>
+    Private Sub SetConnectionString(ByVal dbType As String)
+        Select Case dbType
+            Case cDataConnections.cDatabaseType.SQLServer
+                With testconnection
+                    .Name = txtSQLConnectionName.Text
+                    .Datasource = txtSQLHost.Text
+                    .Catalog = cboDatasource.Text
+                    .UserName = txtSQLUsername.Text
+                    .Password = txtSQLPwd.Text
+                    .UseDataDictionary = chkSQLJDEDictionary.Checked
+                    .DataDictionaryLibTable = txtSQLJDEDictionary.Text
+                End With
+            Case cDataConnections.cDatabaseType.Oracle
+                With testconnection
+                    .Name = txtOracleConnectionName.Text
+                    .ServerName = txtOracleHost.Text
+                    .DatabaseName = txtOracleSID.Text
+                    .LibaryName = txtOraclePort.Text
+                    .AllLibaries = txtOraclePort.Text
+                    .UserName = txtOracleUsername.Text
+                    .Password = txtOraclePwd.Text
+                    .PreExecSQL = txtOraclePostSQL.Text
+                    .OracleDirect = True
+                End With
+            Case cDataConnections.cDatabaseType.AS400, cDataConnections.cDatabaseType.iSeriesODBC
+                With testconnection
+                    .Name = txtISConnectionName.Text
+                    .ServerName = txtISHost.Text
+                    .LibaryName = txtISLibrary.Text
+                    .AllLibaries = txtISLibrary.Text
+                    .UserName = txtISUsername.Text
+                    .Password = txtISPwd.Text
+                    .Prompt = chkISPromptInput.Checked
+                    .UseDataDictionary = chkISJDEDataDictionary.Checked
+                    .DataDictionaryLibTable = txtISJDEDictionary.Text
+                    If radISODBC.Checked Then .DatabaseType = cDataConnections.cDatabaseType.iSeriesODBC Else .DatabaseType = cDataConnections.cDatabaseType.AS400
+                End With
+            Case cDataConnections.cDatabaseType.Access
+                With testconnection
+                    .Name = txtAccessConnectionName.Text
+                    .DatabaseName = txtAccessDatasource.Text
+                    .UserName = txtAccessUsername.Text
+                    .Password = txtAccessPwd.Text
+                    .DatabasePassword = txtAccessDBPwd.Text
+                End With
+            Case cDataConnections.cDatabaseType.SystemDSN
+                With testconnection
+                    .Name = txtDSNConnectionName.Text
+                    .SYSTEMDSN = cboDSN.Text
+                    .Syntaxtype = cboDSNSyntax.SelectedIndex
+                    .UserName = txtDSNUsername.Text
+                    .Password = txtDSNPwd.Text
+                End With
+            Case cDataConnections.cDatabaseType.SAP
+                With testconnection
+                    .Name = txtSAPConnectionName.Text
+                    .UserName = txtSAPUsername.Text
+                    .Password = txtSAPPwd.Text
+                End With
+        End Select
+    End Sub
+
 #Region "Events"
 
     ''' <summary>
@@ -71,7 +199,7 @@ Partial Public Class frmConnections
     ''' the log button, and puts the connection string plus the error message into the log window.
     ''' SAP logon errors are not caught here.
     ''' </summary>
-    Private Sub btnTest_Click(ByVal sender As System.Object, ByVal e As EventArgs)
+    Private Sub btnTest_Click(ByVal sender As System.Object, ByVal e As EventArgs) Handles btnTest.Click
 
         Cursor = Cursors.WaitCursor
 
@@ -221,7 +349,7 @@ Partial Public Class frmConnections
                     objSettings.txtLog.Text = "Connection string: " & vbNewLine & conn.ConnectionString & vbNewLine & vbNewLine & ex.Message
                 End Try
 
-            Case cDataConnections.cDatabaseType.AS400ODBC
+            Case cDataConnections.cDatabaseType.iSeriesODBC
                 Dim conn As New OdbcConnection
                 'AS400 - If user select to check password/username then create an instance of the AS400 Logon dialog
                 Try
@@ -343,11 +471,11 @@ Partial Public Class frmConnections
 
     End Sub
 
-    Private Sub btnTest_MouseEnter(sender As Object, e As EventArgs)
+    Private Sub btnTest_MouseEnter(sender As Object, e As EventArgs) Handles btnTest.MouseEnter
         MouseEnter(btnTest)
     End Sub
 
-    Private Sub btnTest_MouseLeave(sender As Object, e As EventArgs)
+    Private Sub btnTest_MouseLeave(sender As Object, e As EventArgs) Handles btnTest.MouseLeave
         MouseLeave(btnTest)
     End Sub
 
@@ -356,7 +484,7 @@ Partial Public Class frmConnections
     ''' the list reflects what is currently typed. For other types the earlier testconnection values
     ''' stay as they were.
     ''' </summary>
-    Private Sub cboDatasource_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As EventArgs)
+    Private Sub cboDatasource_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As EventArgs) Handles cboDatasource.DropDown
         If chkSQLServer.Checked Then
             testconnection.Datasource = txtSQLHost.Text
             testconnection.UserName = txtSQLUsername.Text
@@ -373,7 +501,10 @@ Partial Public Class frmConnections
     ''' DataTypeChanged to hide the other panels and uncheck the other buttons, enable Save, then
     ''' recolour.
     ''' </summary>
-    Private Sub chkSQLServer_CheckedChanged(ByVal sender As System.Object, ByVal e As EventArgs)
+    Private Sub chkSQLServer_CheckedChanged(ByVal sender As System.Object, ByVal e As EventArgs) Handles chkSQLServer.CheckedChanged
+        ' Unchecking a button raises this event too; only the checked button sets the type, else
+        ' the button just unchecked would switch the type back and uncheck the new one.
+        If Not chkSQLServer.Checked Then Exit Sub
         ErrorProvider.Clear()
         testconnection.DatabaseType = cDataConnections.cDatabaseType.SQLServer
         DataTypeChanged(testconnection.DatabaseType)
@@ -381,56 +512,60 @@ Partial Public Class frmConnections
         ChkButtonColor(chkSQLServer)
 
     End Sub
-    Private Sub chkSQLServer_MouseEnter(sender As Object, e As EventArgs)
+    Private Sub chkSQLServer_MouseEnter(sender As Object, e As EventArgs) Handles chkSQLServer.MouseEnter
         chkMouseEnter(chkSQLServer)
     End Sub
-    Private Sub chkSQLServer_MouseLeave(sender As Object, e As EventArgs)
+    Private Sub chkSQLServer_MouseLeave(sender As Object, e As EventArgs) Handles chkSQLServer.MouseLeave
         chkMouseLeave(chkSQLServer)
     End Sub
 
-    Private Sub chkOracle_CheckedChanged(ByVal sender As System.Object, ByVal e As EventArgs)
+    Private Sub chkOracle_CheckedChanged(ByVal sender As System.Object, ByVal e As EventArgs) Handles chkOracle.CheckedChanged
+        If Not chkOracle.Checked Then Exit Sub
         ErrorProvider.Clear()
         testconnection.DatabaseType = cDataConnections.cDatabaseType.Oracle
         DataTypeChanged(testconnection.DatabaseType)
         btnSave.Enabled = True
         ChkButtonColor(chkOracle)
     End Sub
-    Private Sub chkOracle_MouseEnter(sender As Object, e As EventArgs)
+    Private Sub chkOracle_MouseEnter(sender As Object, e As EventArgs) Handles chkOracle.MouseEnter
         chkMouseEnter(chkOracle)
     End Sub
-    Private Sub chkOracle_MouseLeave(sender As Object, e As EventArgs)
+    Private Sub chkOracle_MouseLeave(sender As Object, e As EventArgs) Handles chkOracle.MouseLeave
         chkMouseLeave(chkOracle)
     End Sub
 
-    Private Sub chkIseries_CheckedChanged(ByVal sender As System.Object, ByVal e As EventArgs)
+    Private Sub chkIseries_CheckedChanged(ByVal sender As System.Object, ByVal e As EventArgs) Handles chkIseries.CheckedChanged
+        If Not chkIseries.Checked Then Exit Sub
         ErrorProvider.Clear()
         testconnection.DatabaseType = cDataConnections.cDatabaseType.AS400
         DataTypeChanged(testconnection.DatabaseType)
         btnSave.Enabled = True
         ChkButtonColor(chkIseries)
     End Sub
-    Private Sub chkIseries_MouseEnter(sender As Object, e As EventArgs)
+    Private Sub chkIseries_MouseEnter(sender As Object, e As EventArgs) Handles chkIseries.MouseEnter
         chkMouseEnter(chkIseries)
     End Sub
-    Private Sub chkIseries_MouseLeave(sender As Object, e As EventArgs)
+    Private Sub chkIseries_MouseLeave(sender As Object, e As EventArgs) Handles chkIseries.MouseLeave
         chkMouseLeave(chkIseries)
     End Sub
 
-    Private Sub chkAccess_CheckedChanged(ByVal sender As System.Object, ByVal e As EventArgs)
+    Private Sub chkAccess_CheckedChanged(ByVal sender As System.Object, ByVal e As EventArgs) Handles chkAccess.CheckedChanged
+        If Not chkAccess.Checked Then Exit Sub
         ErrorProvider.Clear()
         testconnection.DatabaseType = cDataConnections.cDatabaseType.Access
         DataTypeChanged(testconnection.DatabaseType)
         btnSave.Enabled = True
         ChkButtonColor(chkAccess)
     End Sub
-    Private Sub chkAccess_MouseEnter(sender As Object, e As EventArgs)
+    Private Sub chkAccess_MouseEnter(sender As Object, e As EventArgs) Handles chkAccess.MouseEnter
         chkMouseEnter(chkAccess)
     End Sub
-    Private Sub chkAccess_MouseLeave(sender As Object, e As EventArgs)
+    Private Sub chkAccess_MouseLeave(sender As Object, e As EventArgs) Handles chkAccess.MouseLeave
         chkMouseLeave(chkAccess)
     End Sub
 
-    Private Sub chkDSN_CheckedChanged(ByVal sender As System.Object, ByVal e As EventArgs)
+    Private Sub chkDSN_CheckedChanged(ByVal sender As System.Object, ByVal e As EventArgs) Handles chkDSN.CheckedChanged
+        If Not chkDSN.Checked Then Exit Sub
         ErrorProvider.Clear()
         ' The DSN list is filled before the type switches, so the DSN panel already has its
         ' entries when it becomes visible.
@@ -440,23 +575,24 @@ Partial Public Class frmConnections
         btnSave.Enabled = True
         ChkButtonColor(chkDSN)
     End Sub
-    Private Sub chkDSN_MouseEnter(sender As Object, e As EventArgs)
+    Private Sub chkDSN_MouseEnter(sender As Object, e As EventArgs) Handles chkDSN.MouseEnter
         chkMouseEnter(chkDSN)
     End Sub
-    Private Sub chkDSN_MouseLeave(sender As Object, e As EventArgs)
+    Private Sub chkDSN_MouseLeave(sender As Object, e As EventArgs) Handles chkDSN.MouseLeave
         chkMouseLeave(chkDSN)
     End Sub
-    Private Sub chkSAP_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub chkSAP_CheckedChanged(sender As Object, e As EventArgs) Handles chkSAP.CheckedChanged
+        If Not chkSAP.Checked Then Exit Sub
         ErrorProvider.Clear()
         testconnection.DatabaseType = cDataConnections.cDatabaseType.SAP
         DataTypeChanged(testconnection.DatabaseType)
         btnSave.Enabled = True
         ChkButtonColor(chkSAP)
     End Sub
-    Private Sub chkSAP_MouseEnter(sender As Object, e As EventArgs)
+    Private Sub chkSAP_MouseEnter(sender As Object, e As EventArgs) Handles chkSAP.MouseEnter
         chkMouseEnter(chkSAP)
     End Sub
-    Private Sub chkSAP_MouseLeave(sender As Object, e As EventArgs)
+    Private Sub chkSAP_MouseLeave(sender As Object, e As EventArgs) Handles chkSAP.MouseLeave
         chkMouseLeave(chkSAP)
     End Sub
 
@@ -590,7 +726,7 @@ Partial Public Class frmConnections
         End Select
     End Sub
 
-    Private Sub btnBrowse_Click(ByVal sender As System.Object, ByVal e As EventArgs)
+    Private Sub btnBrowse_Click(ByVal sender As System.Object, ByVal e As EventArgs) Handles btnBrowse.Click
         ' Both Access formats share one filter entry, and All Files remains available as a
         ' fallback.
         OpenFileDialog1.Filter = "Microsoft Access Database (*.mdb, *.accdb)|*.mdb;*.accdb|All Files|*.*"
@@ -598,14 +734,14 @@ Partial Public Class frmConnections
         OpenFileDialog1.ShowDialog()
     End Sub
 
-    Private Sub OpenFileDialog1_FileOk(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub OpenFileDialog1_FileOk(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles OpenFileDialog1.FileOk
         ' FileOk fires only when a file is confirmed, so cancelling leaves both the textbox and
         ' DatabaseName unchanged. Setting both here keeps them in step.
         txtAccessDatasource.Text = OpenFileDialog1.FileName
         testconnection.DatabaseName = OpenFileDialog1.FileName
     End Sub
 
-    Private Sub lstConnections_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As EventArgs)
+    Private Sub lstConnections_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As EventArgs) Handles lstConnections.SelectedIndexChanged
         ' A SelectedIndex of -1 means nothing is selected, and it is ignored.
         If lstConnections.SelectedIndex > -1 Then
             Dim ci As cDataConnections.cDataConnection

@@ -6,6 +6,7 @@ Imports System.Text
 Imports Microsoft.Win32
 Imports System.Resources
 Imports System.Windows.Forms
+Imports ExqlINIFile = JalveMex.cExqlINIFile
 
 ''' <summary>
 ''' RunInstaller(True) lets the setup's custom action find this Installer. Install does the whole
@@ -251,9 +252,9 @@ Imports System.Windows.Forms
                     For Each file In Directory.GetFiles(src)
 
                         tstr = dest
-                        ' LastIndexOf keeps the leading backslash, so dest needs no separator of
+                        ' LastIndexOf keeps the leading separator, so dest needs no separator of
                         ' its own. For example, "C:\Setup\Components\a.dll" adds "\a.dll".
-                        tstr = tstr & file.Substring(file.LastIndexOf("\"))
+                        tstr = tstr & file.Substring(file.LastIndexOf(Path.DirectorySeparatorChar))
 
                         ' tstr starts with a backslash only when dest was empty. Then every
                         ' backslash is stripped and the bare file name remains.
@@ -278,7 +279,7 @@ Imports System.Windows.Forms
                     For Each file In Directory.GetFiles(src)
 
                         tstr = dest
-                        tstr = tstr & file.Substring(file.LastIndexOf("\"))
+                        tstr = tstr & file.Substring(file.LastIndexOf(Path.DirectorySeparatorChar))
 
                         If tstr.StartsWith("\") Then
                             tstr = tstr.Replace("\", "")
@@ -315,7 +316,7 @@ Imports System.Windows.Forms
                         End If
 
                         tstr = dest
-                        tstr = tstr & file.Substring(file.LastIndexOf("\"))
+                        tstr = tstr & file.Substring(file.LastIndexOf(Path.DirectorySeparatorChar))
 
                         If tstr.StartsWith("\") Then
                             tstr = tstr.Replace("\", "")
@@ -353,7 +354,7 @@ Imports System.Windows.Forms
                         End If
 
                         tstr = dest
-                        tstr = tstr & D.Substring(D.LastIndexOf("\"))
+                        tstr = tstr & D.Substring(D.LastIndexOf(Path.DirectorySeparatorChar))
 
                         If tstr.StartsWith("\") Then
                             tstr = tstr.Replace("\", "")
@@ -386,7 +387,7 @@ Imports System.Windows.Forms
 
 
                         tstr = dest
-                        tstr = tstr & D.Substring(D.LastIndexOf("\"))
+                        tstr = tstr & D.Substring(D.LastIndexOf(Path.DirectorySeparatorChar))
 
                         If tstr.StartsWith("\") Then
                             tstr = tstr.Replace("\", "")
@@ -412,6 +413,13 @@ Imports System.Windows.Forms
     Public Overrides Sub Install(ByVal stateSaver As IDictionary)
         ' The base Install runs first, before any folder or file work.
         MyBase.Install(stateSaver)
+        ' Mono's installutil sets no Context and passes on no parameters: take /instloc= from its command line.
+        If Context Is Nothing Then
+            Context = New InstallContext
+            For Each arg As String In Environment.GetCommandLineArgs()
+                If arg.StartsWith("/instloc=") Then Context.Parameters("instloc") = arg.Substring(9)
+            Next
+        End If
         Dim xla As String
         Dim drive As Integer
         Dim xInst As String
@@ -446,7 +454,7 @@ Imports System.Windows.Forms
 
             ' This is the parent of the system directory: C:\Windows\System32 gives
             ' C:\Windows\EXQL.INI, the file checked for migration below.
-            xInst = xInst.Substring(0, xInst.LastIndexOf("\")) & "\EXQL.INI"
+            xInst = xInst.Substring(0, Math.Max(0, xInst.LastIndexOf("\"))) & "\EXQL.INI"
 
             If GlobalRefs.PublicDocumentsPath.EndsWith("\") Then
                 xla = GlobalRefs.PublicDocumentsPath + rm.GetString("Company_Name") & "\" _
@@ -565,6 +573,8 @@ Imports System.Windows.Forms
 
             End If
 
+            ' LoadINI reads the path from JalveMex's own global.
+            JalveMex.GlobalDefResults.gPublicDocumentsPath = GlobalRefs.PublicDocumentsPath
             If xpNew Then
                 EXQLIni.LoadINI()
 
@@ -655,7 +665,7 @@ Imports System.Windows.Forms
 
                 Dim strFramework As String
                 strFramework = System.Environment.GetFolderPath(System.Environment.SpecialFolder.System)
-                strFramework = strFramework.Substring(0, strFramework.LastIndexOf("\")) & "\Microsoft.NET\Framework\v2.0.50727\regasm.exe"
+                strFramework = strFramework.Substring(0, Math.Max(0, strFramework.LastIndexOf("\"))) & "\Microsoft.NET\Framework\v2.0.50727\regasm.exe"
 
                 Dim SourcePath, DestPath As String
                 SourcePath = Context.Parameters("instloc") & "JalveMex.dll"
@@ -728,7 +738,8 @@ Imports System.Windows.Forms
         temp = Registry.CurrentUser.OpenSubKey("Software\Microsoft\Office\" & xlApp.Version & "\Excel", True)
 
         For i As Integer = 0 To temp.SubKeyCount - 1
-            If temp.GetSubKeyNames()(i) = "Options" Then
+            ' Key names are case-insensitive (Mono's registry gives them in lower case).
+            If temp.GetSubKeyNames()(i).ToUpper = "OPTIONS" Then
                 sw.WriteLine("   RegKey found: " & temp.GetSubKeyNames()(i))
                 keyFound = True
                 Exit For
