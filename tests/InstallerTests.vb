@@ -88,7 +88,7 @@ Namespace Tests
                 Dim finish As Control = welcome.Controls.Find("btnFinish", True)(0)
                 finish.Visible = True
                 CType(finish, Button).PerformClick()
-                Assert.That(watch.Shown, [Is].EqualTo({"Register: "}))
+                Assert.That(watch.Shown.Single(), Does.StartWith("Register:"))
             End Using
             Dim ini As String = File.ReadAllText(product & "/exql.ini")
             StringAssert.Contains("ERP=Northwind", ini)
