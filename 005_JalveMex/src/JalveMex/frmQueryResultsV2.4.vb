@@ -321,7 +321,7 @@ Partial Public Class frmQueryResultsV2
             If Directory.Exists(Folder) Then
                 strAry = Directory.GetFiles(Folder, "*.lay")
                 For Each strFound As String In strAry
-                    Dim bPos As Integer = strFound.LastIndexOf("\"c)
+                    Dim bPos As Integer = strFound.LastIndexOf(Path.DirectorySeparatorChar)
                     Dim filename As String = strFound.Substring(bPos + 1).Replace(".lay", "")
                     If filename.StartsWith("Default_") Then
                         File.Delete(strFound)
@@ -344,7 +344,7 @@ Partial Public Class frmQueryResultsV2
             If Directory.Exists(Folder) Then
                 strAry = Directory.GetFiles(Folder, "*.lay")
                 For Each strFound As String In strAry
-                    Dim bPos As Integer = strFound.LastIndexOf("\"c)
+                    Dim bPos As Integer = strFound.LastIndexOf(Path.DirectorySeparatorChar)
                     Dim filename As String = strFound.Substring(bPos + 1).Replace(".lay", "")
                     If filename.StartsWith("Default_") Then
                         LayoutName = filename
@@ -401,7 +401,7 @@ Partial Public Class frmQueryResultsV2
             If Directory.Exists(Folder) Then
                 strAry = Directory.GetFiles(Folder, "*.lay")
                 For Each strFound As String In strAry
-                    Dim bPos As Integer = strFound.LastIndexOf("\"c)
+                    Dim bPos As Integer = strFound.LastIndexOf(Path.DirectorySeparatorChar)
                     Dim filename As String = strFound.Substring(bPos + 1).Replace(".lay", "")
                     ' Default_ copies are left out so each layout appears once. The default is
                     ' reached only through its plain name.
