@@ -94,5 +94,43 @@ Namespace Tests
             StringAssert.Contains("ERP=Northwind", ini)
             StringAssert.IsMatch("LayoutRoot=.*Executive Dash\\Application Data\r?\n", ini)
         End Sub
+
+        ' Load adds the "Northwind" sample to the connections file kept beside the ini's ExqlMast, once.
+        <Test> Public Sub WelcomeLoadAddsNorthwindConnection()
+            Dim xmlFile As String = product & "/Application Data/QDConnections.xml"
+            Dim cns As New JalveMex.cDataConnections
+            Dim first As Integer = cns.AddConnection()
+            cns.Connections(first).Name = "Sales"
+            Dim xml As New Xml.Serialization.XmlSerializer(GetType(JalveMex.cDataConnections))
+            Using w As New StreamWriter(xmlFile)
+                xml.Serialize(w, cns)
+            End Using
+            For run As Integer = 1 To 2
+                Using watch As New MessageBoxWatch, welcome As New ED_Welcome.frmWelcome
+                    welcome.Show()
+                    Assert.That(watch.Shown, [Is].Empty)
+                End Using
+            Next
+            Using r As New StreamReader(xmlFile)
+                cns = xml.Deserialize(r)
+            End Using
+            Assert.AreEqual({"Sales", "Northwind"}, cns.Connections.Select(Function(c) c.Name))
+            StringAssert.EndsWith("Samples\Nwind.mdb", cns.Connections(1).DatabaseName)
+        End Sub
+
+        ' Registration refused (the stand-in never registers): Finish is offered, connections and query location stay shut.
+        <Test> Public Sub WelcomeRefusedRegistrationShowsOnlyFinish()
+            Using watch As New MessageBoxWatch, welcome As New ED_Welcome.frmWelcome, closer As New Timer With {.Interval = 100}
+                welcome.Show()
+                AddHandler closer.Tick, Sub() Application.OpenForms.Cast(Of Form).Where(Function(f) f.Text = "Register" AndAlso f IsNot welcome).ToList().ForEach(Sub(f) f.Close())
+                closer.Start()
+                CType(welcome.Controls.Find("btnRegistration", True)(0), Button).PerformClick()
+                Assert.That(welcome.Controls.Find("btnFinish", True)(0).Visible)
+                Assert.That(welcome.Controls.Find("btnCreateConnections", True)(0).Enabled, [Is].False)
+                Assert.That(welcome.Controls.Find("btnQueryLocation", True)(0).Enabled, [Is].False)
+                Assert.That(welcome.blnRegistered, [Is].False)
+                Assert.That(watch.Shown, [Is].Empty)
+            End Using
+        End Sub
     End Class
 End Namespace
