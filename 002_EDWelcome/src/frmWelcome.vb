@@ -124,7 +124,7 @@ Public Class frmWelcome
 
         ' Stops without saving when a "Northwind" connection already exists, so repeated runs add
         ' no duplicate.
-        For i As Integer = 0 To objQDConnections.Connections.GetUpperBound(0)
+        For i As Integer = 0 To If(objQDConnections.Connections Is Nothing, -1, objQDConnections.Connections.GetUpperBound(0))
             If objQDConnections.Connections(i).Name = "Northwind" Then Exit Sub
         Next
 
