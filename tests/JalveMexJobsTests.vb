@@ -121,8 +121,9 @@ Namespace Tests
         End Function
 
         ' Answers the code's own dialogs as a user would: types the next of Answers into the Save As
-        ' dialog's file name or an InputBox, or selects those rows ("0,2") of the value picker, and
-        ' presses OK (after the tick, as a click would).
+        ' dialog's file name, an InputBox or password box, the proxy port or the Excel start cell, or
+        ' picks that ad hoc drilldown or those rows ("0,2") of the value picker, and presses OK (after
+        ' the tick, as a click would).
         Private ReadOnly Answers As New Queue(Of String)
         Private WithEvents Answerer As New Timer With {.Interval = 100}
         Private Sub Answerer_Tick(sender As Object, e As EventArgs) Handles Answerer.Tick
@@ -131,9 +132,21 @@ Namespace Tests
                     f.Controls.OfType(Of ComboBox).Single(Function(c) c.Text.StartsWith("Results.")).Text = Answers.Dequeue
                     Dim save As Button = f.Controls.OfType(Of Button).Single(Function(b) b.Text = "Save")
                     f.Tag = "answered" : f.BeginInvoke(Sub() save.PerformClick())
-                ElseIf f.GetType Is GetType(Form) AndAlso f.AcceptButton IsNot Nothing Then
+                ElseIf TypeOf f Is frmProxy Then
+                    f.Controls.Find("txtProxyPort", True).Single.Text = Answers.Dequeue
+                    Dim ok As Button = f.Controls.Find("btnOK", True).Single
+                    f.Tag = "answered" : f.BeginInvoke(Sub() ok.PerformClick())
+                ElseIf (f.GetType Is GetType(Form) OrElse TypeOf f Is MyInputDialog) AndAlso f.AcceptButton IsNot Nothing Then
                     f.Controls.OfType(Of TextBox).Single.Text = Answers.Dequeue
                     f.Tag = "answered" : f.BeginInvoke(Sub() f.AcceptButton.PerformClick())
+                ElseIf TypeOf f Is frm_SelectAdHoc Then
+                    CType(f.Controls.Find("ListBox1", True).Single, ListBox).SelectedItem = Answers.Dequeue
+                    Dim ok As Button = f.Controls.Find("btn_Ok", True).Single
+                    f.Tag = "answered" : f.BeginInvoke(Sub() ok.PerformClick())
+                ElseIf TypeOf f Is CopyToExcel Then
+                    f.Controls.Find("TextBox1", True).Single.Text = Answers.Dequeue
+                    Dim ok As Button = f.Controls.Find("Button1", True).Single
+                    f.Tag = "answered" : f.BeginInvoke(Sub() ok.PerformClick())
                 ElseIf TypeOf f Is frmSelectdataItem Then
                     Dim list As ListView = f.Controls.Find("ListView1", True).Single
                     For Each row As String In Answers.Dequeue.Split(","c)
@@ -196,6 +209,223 @@ Namespace Tests
             Finally
                 Answerer.Stop()
             End Try
+        End Sub
+
+        <Test> Public Sub ResultsExportXlsPdfRtfAndSumFootersAndGroups()
+            Dim grid As C1.Win.C1TrueDBGrid.C1TrueDBGrid = Nothing
+            Dim results As frmQueryResultsV2
+            Using watch As New MessageBoxWatch
+                results = ShowDetail(grid)
+                CType(results.Controls.Find("sb_Footers", True).Single, Button).PerformClick()
+                Assert.That(grid.Columns("id").FooterText, [Is].EqualTo("3"), "1 + 2")
+                Dim sums As CheckedListBox = results.Controls.Find("lstGroupSums", True).Single
+                sums.SetItemChecked(sums.Items.IndexOf("id"), True)
+                sums.SelectedIndex = sums.Items.IndexOf("id")
+                Assert.That(grid.Columns("id").Aggregate, [Is].EqualTo(C1.Win.C1TrueDBGrid.AggregateEnum.Sum))
+                Assert.That(watch.Shown, [Is].Empty)
+            End Using
+            Dim dialog As SaveFileDialog = results.GetType.GetField("_SaveFileDialog1", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(results)
+            dialog.InitialDirectory = docs
+            Answerer.Start()
+            Try
+                For Each kind As String In {"XLS", "PDF", "RTF"}
+                    Answers.Enqueue(docs & "/out." & kind)
+                    Using watch As New MessageBoxWatch
+                        grid.ContextMenuStrip.Items("mnu_Export_" & kind).PerformClick()
+                        Assert.That(watch.Shown, [Is].Empty)
+                        ' Mono keeps one dialog window per SaveFileDialog: mark it unanswered for the next export.
+                        CType(GetType(FileDialog).GetField("form", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(dialog), Form).Tag = Nothing
+                    End Using
+                Next
+            Finally
+                Answerer.Stop()
+            End Try
+            Assert.That(File.ReadAllText(docs & "/out.XLS"), Does.Contain("Alice"))
+            Assert.That(File.ReadAllText(docs & "/out.PDF"), Does.StartWith("%PDF").And.Contain("Bob"))
+            Assert.That(File.ReadAllText(docs & "/out.RTF"), Does.StartWith("{\rtf").And.Contain("Paris"))
+        End Sub
+
+        <Test> Public Sub DetailRowsReachTheRunningExcel()
+            Dim xl As New Microsoft.Office.Interop.Excel.Application
+            xl.Workbooks.Add()
+            Dim cells = Function(a As String) Enumerable.Range(1, xl.Range(a).Count).Select(Function(k) xl.Range(a)(k).Value).ToArray()
+            Using watch As New MessageBoxWatch
+                ' Results window: the selected rows go to the sheet from the cell the user types.
+                Dim grid As C1.Win.C1TrueDBGrid.C1TrueDBGrid = Nothing
+                ShowDetail(grid)
+                grid.SelectedRows.Add(1)
+                Answers.Enqueue("D10")
+                Answerer.Start()
+                Try
+                    grid.ContextMenuStrip.Items("mnu_ExportToExcel").PerformClick()
+                Finally
+                    Answerer.Stop()
+                End Try
+                Assert.That(cells("D10:F10"), [Is].EqualTo({"2", "Bob", "Paris"}))
+                ' EXD (every row: this syntax gets no row cap): the detail rows go through the user's exd.txt into the active cell, or a named range.
+                Assert.That(EXQL.BuildDetailList("Customers", ""), Does.EndWith("exd.txt"))
+                xl.Range("B2").Select()
+                Assert.That(EXQL.FillAtActiveCellEXDTXT("Y", "B2", "N"), [Is].EqualTo("4|3"))
+                Assert.That(cells("B2:D3"), [Is].EqualTo({"id", "name", "city", "1", "Alice", "Berlin"}))
+                xl.ActiveWorkbook.Names.Add("Target", "=Sheet1!$H$5:$J$5")
+                EXQL.BuildDetailList("Customers", "")
+                EXQL.FillAtActiveCellEXDTXT("N", "Target", "Y")
+                Assert.That(cells("H5:J6"), [Is].EqualTo({"1", "Alice", "Berlin", "2", "Bob", "Paris"}))
+                Assert.That(watch.Shown, [Is].Empty)
+            End Using
+        End Sub
+
+        <Test> Public Sub AdHocDrillDownOpensATabAndRowColoursAndRightToLeftAreSaved()
+            Dim grid As C1.Win.C1TrueDBGrid.C1TrueDBGrid = Nothing
+            Dim kept As EDAdHoc.DrillDown() = EXQL.TheseAdhocs.DrillDowns
+            Dim j As Integer = EXQL.TheseAdhocs.AddDrillDown("By city")
+            EXQL.TheseAdhocs.DrillDowns(j).DrillFromQueries = "Customers.EDQ"
+            EXQL.TheseAdhocs.DrillDowns(j).DrilltoQueryName = "Customers"
+            EXQL.TheseAdhocs.DrillDowns(j).ExecuteIf = ""
+            EXQL.TheseAdhocs.DrillDowns(j).AddColToParms(1, "Customers.EDQ|city")
+            j = EXQL.TheseAdhocs.AddDrillDown("Others")
+            EXQL.TheseAdhocs.DrillDowns(j).DrillFromQueries = "Customers.EDQ"
+            EXQL.TheseAdhocs.DrillDowns(j).ExecuteIf = "3|Paris"
+            Try
+                Using watch As New MessageBoxWatch
+                    Dim results As frmQueryResultsV2 = ShowDetail(grid)
+                    Dim tabs As Integer = Application.OpenForms.OfType(Of frmQueryResultsV2).Count
+                    CType(results.Controls.Find("CE_Even", True).Single, DevExpress.XtraEditors.ColorEdit).Color = Drawing.Color.FromArgb(10, 20, 30)
+                    results.GetType.GetField("_nbGroupGridLayouts", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(results).Expanded = True
+                    CType(results.Controls.Find("sb_RTL", True).Single, Button).PerformClick()
+                    Assert.That(grid.RightToLeft, [Is].EqualTo(RightToLeft.Yes))
+                    grid.Row = 1
+                    grid.SelectedRows.Add(1)
+                    Answers.Enqueue("BY CITY")
+                    Answerer.Start()
+                    Try
+                        grid.ContextMenuStrip.Items("Mnu_AdHocDrillDown").PerformClick()
+                    Finally
+                        Answerer.Stop()
+                    End Try
+                    Assert.That(Application.OpenForms.OfType(Of frmQueryResultsV2).Count, [Is].EqualTo(tabs + 1))
+                    Assert.That(Application.OpenForms.OfType(Of frmQueryResultsV2).Last.Tag, [Is].SameAs(results.Tag))
+                    Assert.That(watch.Shown, [Is].Empty)
+                End Using
+                Dim ini As New cExqlINIFile
+                ini.LoadINI()
+                Assert.That({ini.ER_R, ini.ER_G, ini.ER_B}, [Is].EqualTo({10, 20, 30}))
+                Assert.That(ini.RTLRender)
+            Finally
+                EXQL.TheseAdhocs.DrillDowns = kept
+                EXQL.ExqlINI.RTLRender = False
+                EXQL.ExqlINI.SaveINI()
+            End Try
+        End Sub
+
+        ''' <summary>A user's click on a check box or button that may lie on a tab not shown.</summary>
+        Private Shared Sub UserClick(ByVal c As Control)
+            c.GetType.GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
+        End Sub
+
+        <Test> Public Sub SettingsAndProxySaveToTheIni()
+            Dim settings As New frmSettings(EXQL)
+            Dim find = Function(name As String) settings.Controls.Find(name, True).Single
+            Answers.Enqueue("secret")
+            Answers.Enqueue("secret")
+            Answers.Enqueue("secret")
+            Answers.Enqueue("3129")
+            Answerer.Start()
+            Try
+                Using watch As New MessageBoxWatch
+                    settings.Show()
+                    find("txt_QueryTimeout").Text = "77"
+                    find("txt_DefaultLib").Text = "QGPL"
+                    find("txt_NoRecFound").Text = "0"
+                    UserClick(find("chk_Secure"))
+                    Assert.That(CType(find("chk_Secure"), CheckBox).Checked, "security on with a new password")
+                    UserClick(find("chk_Secure"))
+                    Assert.That(CType(find("chk_Secure"), CheckBox).Checked, [Is].False, "off again with the same password")
+                    UserClick(find("chk_AppSecurity"))
+                    Assert.That(CType(find("chk_AppSecurity"), CheckBox).Checked, [Is].False, "application security, turned on with it, off too")
+                    CType(find("chkProxy"), CheckBox).Checked = True
+                    find("txtProxyAddress").Text = "proxy.local"
+                    find("txtProxyPort").Text = "3128"
+                    UserClick(find("btn_Save"))
+                    Assert.That(settings.IsDisposed, String.Join("; ", watch.Shown))
+                    Assert.That(EXQL.UseProxy(), "the proxy dialog shows the saved proxy; the port is changed")
+                    Assert.That(watch.Shown, [Is].Empty)
+                End Using
+            Finally
+                Answerer.Stop()
+            End Try
+            Dim ini As New cExqlINIFile
+            ini.LoadINI()
+            Assert.That({ini.QueryTimeOut, ini.Proxy, ini.ProxyAddress, ini.ProxyPort, ini.CBS}, [Is].EqualTo({"77", True, "proxy.local", "3129", False}))
+            ' No proxy for the other tests.
+            GlobalDefResults.ExqlINI.Proxy = False
+            EXQL.ExqlINI.Proxy = False
+            EXQL.ExqlINI.SaveINI()
+        End Sub
+
+        <Test> Public Sub FormulaAssistLogViewerAndSmallFormsOpen()
+            Dim outbox As String = docs & "/Outbox"
+            Environment.SetEnvironmentVariable("OUTLOOK_OUTBOX", outbox)
+            GlobalDefResults.AddToErrorLog(EXQL.ExqlINI.InstalledPath, "A logged line", Diagnostics.TraceEventType.Information)
+            Using watch As New MessageBoxWatch
+                Dim assist As New frmFormulaAssist(EXQL)
+                assist.Show()
+                assist.Close()
+                Dim log As New LogViewer
+                log.Show()
+                CType(log.Controls.Find("btnEmailLog", True).Single, Button).PerformClick()
+                log.Close()
+                For Each f As Form In {New frmErrorSQL, New frmAbout, New frm_Progress(Nothing)}
+                    f.Show()
+                    f.Close()
+                Next
+                Assert.That(watch.Shown, [Is].Empty)
+            End Using
+            Assert.That(File.ReadAllText(Directory.GetFiles(outbox).Single), Does.Contain("Attachment: "))
+        End Sub
+
+        <Test> Public Sub ConnectionsOpenListTablesAndFieldsAndSaveAsXml()
+            Dim pg As String = EXQL.TheseConnections.Connections(0).ConnectionString
+            Dim tables As String() = Nothing, fields As String() = Nothing
+            Using watch As New MessageBoxWatch
+                EXQL.GetConnected(EXQLAction.ConnectionType.SystemDSN, pg, "PG", "")
+                Dim open = EXQL.ConnectionStringCol.Cast(Of EXQLAction.cConnection2).Where(Function(c) c.ConnectionName = "PG")
+                Assert.That(open.Single.ADODB_CN.State, [Is].EqualTo(CInt(ADODB.ObjectStateEnum.adStateOpen)))
+                EXQL.GetAvailServerTables(tables, EXQLAction.ConnectionType.SystemDSN, pg)
+                EXQL.GetServerFieldNames("customers", fields, EXQLAction.ConnectionType.SystemDSN, pg)
+                Assert.That(watch.Shown, [Is].Empty)
+            End Using
+            Assert.That(tables, Does.Contain("customers"))
+            Assert.That(fields, [Is].EqualTo({"*  (All Fields)", "id", "name", "city"}))
+            ' Servers that can't be had here: each attempt ends in one error box and no open connection.
+            Dim others As New Dictionary(Of String, EXQLAction.ConnectionType) From {
+                {"ORA", EXQLAction.ConnectionType.Oracle}, {"SQL", EXQLAction.ConnectionType.SQLServer}, {"MDB", EXQLAction.ConnectionType.Access}}
+            For Each name As String In others.Keys
+                Dim i As Integer = EXQL.TheseConnections.AddConnection()
+                EXQL.TheseConnections.Connections(i).Name = name
+            Next
+            Using watch As New MessageBoxWatch
+                EXQL.GetConnected(others("ORA"), "Data Source=localhost:9/XE;User Id=u;Password=p", "ORA", "")
+                EXQL.GetConnected(others("SQL"), "Server=localhost,9;Database=x;User Id=u;Password=p;Connect Timeout=2", "SQL", "")
+                EXQL.GetConnected(others("MDB"), "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & docs & "/none.mdb", "MDB", "")
+                Assert.That(watch.Shown, [Is].EqualTo({"JalveMex: OK", "JalveMex: OK", "JalveMex: OK"}))
+            End Using
+            Assert.That(EXQL.ConnectionStringCol.Cast(Of EXQLAction.cConnection2).Select(Function(c) c.ConnectionName), Has.None.AnyOf(others.Keys.ToArray))
+            ' XML save and load, then the sample connection added to the connections file.
+            Using watch As New MessageBoxWatch
+                EXQL.ConnetionsToXML(docs & "/copy.xml")
+                ' Loaded even with no local connections file (as shared connections are).
+                Dim local As String = docs & "/Fabrikam Works/Executive Dash/Application Data/QDConnections.xml"
+                File.Move(local, local & ".away")
+                EXQL.XMLToConnections(docs & "/copy.xml")
+                File.Move(local & ".away", local)
+                Assert.That(EXQL.TheseConnections.Connections.Select(Function(c) c.Name), [Is].EqualTo({"PG", "ORA", "SQL", "MDB"}))
+                EXQL.CreateSampleConnection()
+                Assert.That(EXQL.TheseConnections.Connections.Select(Function(c) c.Name), [Is].EqualTo({"PG", "Northwind"}))
+                EXQL.XMLToConnections(local)
+                Assert.That(EXQL.TheseConnections.Connections.Last.DatabaseName, Does.EndWith("Samples\Nwind.mdb"))
+                Assert.That(watch.Shown, [Is].Empty)
+            End Using
         End Sub
     End Class
 

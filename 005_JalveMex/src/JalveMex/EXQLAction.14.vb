@@ -390,7 +390,7 @@ Partial Public Class EXQLAction
         Try
 
             Dim MySerializer As New XmlSerializer(GetType(cDataConnections))
-            If File.Exists(gConnectionsFile) Then
+            If File.Exists(filename) Then
                 Dim myFileStream As New FileStream(filename, FileMode.Open, FileAccess.Read)
                 TheseConnections = MySerializer.Deserialize(myFileStream)
                 myFileStream.Close()

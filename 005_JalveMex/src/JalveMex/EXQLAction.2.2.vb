@@ -76,7 +76,7 @@ Partial Public Class EXQLAction
                     rsCol.Close()
                     conn.Close()
                 End If
-            Case ConnectionType.SQLServer
+            Case ConnectionType.SystemDSN
                 '---------------------------------------------------------------------------------------------
                 'Get Available Fields
                 '----------------------------------------------------------------------------------------------------------------
