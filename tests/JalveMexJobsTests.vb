@@ -147,6 +147,15 @@ Namespace Tests
                     f.Controls.Find("TextBox1", True).Single.Text = Answers.Dequeue
                     Dim ok As Button = f.Controls.Find("Button1", True).Single
                     f.Tag = "answered" : f.BeginInvoke(Sub() ok.PerformClick())
+                ElseIf f.GetType.FullName = "ED_Connections.frmConnections" OrElse TypeOf f Is frmWebSearch Then
+                    f.Tag = "answered" : f.BeginInvoke(Sub() f.Close())
+                ElseIf TypeOf f Is AS400Login Then
+                    Dim sign As String() = Answers.Dequeue.Split(","c)
+                    f.Controls.Find("txt_HostName", True).Single.Text = sign(0)
+                    f.Controls.Find("txt_UserID", True).Single.Text = sign(1)
+                    f.Controls.Find("txt_Password", True).Single.Text = sign(2)
+                    Dim ok As Button = f.Controls.Find("btn_stdLogin", True).Single
+                    f.Tag = "answered" : f.BeginInvoke(Sub() ok.PerformClick())
                 ElseIf TypeOf f Is frmSelectdataItem Then
                     Dim list As ListView = f.Controls.Find("ListView1", True).Single
                     For Each row As String In Answers.Dequeue.Split(","c)
@@ -424,6 +433,85 @@ Namespace Tests
                 Assert.That(EXQL.TheseConnections.Connections.Select(Function(c) c.Name), [Is].EqualTo({"PG", "Northwind"}))
                 EXQL.XMLToConnections(local)
                 Assert.That(EXQL.TheseConnections.Connections.Last.DatabaseName, Does.EndWith("Samples\Nwind.mdb"))
+                Assert.That(watch.Shown, [Is].Empty)
+            End Using
+        End Sub
+
+        <Test> Public Sub SelectConnectionAndManageConnectionsOpenTheConnectionsDialog()
+            Answerer.Start()
+            Try
+                Using watch As New MessageBoxWatch
+                    ' The online search (closed unused) readies the connections a retrieved query picks from.
+                    Assert.That(EXQL.SearchOnline(), [Is].EqualTo("0"))
+                    Dim sc As New frm_SelectConnection("SystemDSN")
+                    sc.Show()
+                    Dim list As ListBox = sc.Controls.Find("lb_Connections", True).Single
+                    Assert.That(list.Items, [Is].EqualTo({"PG"}))
+                    ' New...: 001's dialog (late-bound by ProgId) opens modal, is closed, and the list is rebuilt.
+                    UserClick(sc.Controls.Find("btnNew", True).Single)
+                    list.SelectedItem = "PG"
+                    UserClick(sc.Controls.Find("SimpleButton1", True).Single)
+                    Assert.That(GlobalDefResults.SelectedConnectionForQuery, [Is].EqualTo("PG"))
+                    EXQL.ManageConnections()
+                    Assert.That(EXQL.TheseConnections.Connections.Select(Function(c) c.Name), Does.Contain("PG"))
+                    Assert.That(watch.Shown, [Is].Empty)
+                End Using
+            Finally
+                Answerer.Stop()
+            End Try
+        End Sub
+
+        <Test> Public Sub As400SignOnPromptEndsInAClearFailure()
+            Dim kept As cDataConnections.cDataConnection() = EXQL.TheseConnections.Connections
+            Dim i As Integer = EXQL.TheseConnections.AddConnection()
+            EXQL.TheseConnections.Connections(i).Name = "AS4"
+            EXQL.TheseConnections.Connections(i).AllLibaries = "QGPL,QSYS"
+            Answers.Enqueue("127.0.0.1,u,p")
+            Answerer.Start()
+            Try
+                Using watch As New MessageBoxWatch
+                    ' No host, user or password in the string: the sign-on prompt asks; no iSeries answers.
+                    EXQL.GetConnected(EXQLAction.ConnectionType.AS400, "Provider=IBMDA400;Data Source=;User ID=;Password=", "AS4", "")
+                    Assert.That(EXQL.ValidLogin)
+                    Assert.That(watch.Shown, [Is].EqualTo({"JalveMex: OK"}))
+                End Using
+                Assert.That(EXQL.ThisConnection.LibaryName, [Is].EqualTo("QGPL"))
+                Assert.That(EXQL.ConnectionStringCol.Cast(Of EXQLAction.cConnection2).Select(Function(c) c.ConnectionName), Has.No.Member("AS4"))
+            Finally
+                Answerer.Stop()
+                EXQL.TheseConnections.Connections = kept
+            End Try
+        End Sub
+
+        <Test> Public Sub CatalogImportAndPushNeedTheJetCatalog()
+            Dim was As Boolean = EXQL.ExqlINI.EnforceFileSystemView
+            EXQL.ExqlINI.EnforceFileSystemView = False
+            Try
+                Using watch As New MessageBoxWatch
+                    ' The Jet catalog exqlmast.mdb needs OleDb, which Mono lacks: both fail at once.
+                    Assert.That(Sub() EXQL.PushConnectionStringsToCatalog(), Throws.InstanceOf(Of NotImplementedException))
+                    Assert.That(Sub() EXQL.ImportConnectionsFromOldDash(), Throws.InstanceOf(Of NotImplementedException))
+                    Assert.That(watch.Shown, [Is].Empty)
+                End Using
+            Finally
+                EXQL.ExqlINI.EnforceFileSystemView = was
+            End Try
+        End Sub
+
+        <Test> Public Sub WebFormsOpenAndTheirServerCallsFailFast()
+            Using watch As New MessageBoxWatch
+                ' frmWebPage and frmWebRegisterPublisher are left out: Mono's WebBrowser (no engine) throws in
+                ' their first Navigate, and their error box then fails inside Mono and upsets later boxes.
+                For Each f As Form In {New frmWebSearch(EXQL.ExqlINI), New frmStartup}
+                    f.Show()
+                    f.Close()
+                Next
+                Dim clock As Stopwatch = Stopwatch.StartNew
+                Assert.That(Sub() Call New frmWebSearch(EXQL.ExqlINI).Selected("?id=1"), Throws.InstanceOf(Of WebException))
+                Assert.That(EXQL.IsConnectionAvailable, [Is].False)
+                EXQL.GetRegisteredUserQueryLimit()
+                Assert.That(clock.Elapsed.TotalSeconds, [Is].LessThan(10))
+                Assert.That(EXQL.GetLicenseType, [Is].EqualTo("Evaluation"))
                 Assert.That(watch.Shown, [Is].Empty)
             End Using
         End Sub

@@ -356,7 +356,8 @@ Partial Public Class EXQLAction
     End Function
     Public Function SearchOnline() As String
         GetRegisteredUserQueryLimit()
-
+        ' A query retrieved online is given one of these connections (frm_SelectConnection), as in FormulaAssist.
+        GlobalDefResults.AllConnectionsCollection = TheseConnections
         GlobalDefResults.gRetrievedQuery = String.Empty
         Dim wb As New frmWebSearch(ExqlINI)
         wb.ShowDialog()

@@ -65,7 +65,8 @@ Public Class frmWebSearch
             ' A literal '+' in a query string decodes as a space, so it is sent as %2B, e.g. "A+B"
             ' becomes "A%2BB".
             Dim Str_Popupparam = Str_searchpath & "?ERP=" & DefaultERP.Replace("+", "%2B")
-            If SSPersonalIni.RegisteredGUID.Length > 0 Then Str_Popupparam &= "&uid=" & SSPersonalIni.RegisteredGUID
+            ' An unregistered user's settings hold no GUID at all (Nothing): Len reads that as empty.
+            If Len(SSPersonalIni.RegisteredGUID) > 0 Then Str_Popupparam &= "&uid=" & SSPersonalIni.RegisteredGUID
 
             ' The proxy must be set before Navigate. Authority gives the host:port form, e.g. host
             ' "proxy" with port 8080 gives "proxy:8080".
