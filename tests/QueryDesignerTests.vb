@@ -48,6 +48,9 @@ Namespace Tests
                 Thread.Sleep(20)
             End While
             Designer = DesignerForm
+            ' The splash takes the executable's folder, here the console runner's, for the
+            ' installation; the program's files (Components\QueryTopper.bmp) lie beside the tests.
+            ExqlINI.InstalledPath = TestContext.CurrentContext.TestDirectory
         End Sub
 
         <OneTimeTearDown> Public Sub CleanUp()
@@ -120,6 +123,163 @@ Namespace Tests
             ThisQuery.QDSelectedFields(0).IsSummary = True
             ThisQuery.QDSelectedFields(0).SummaryFunction = QDQuery.SummaryType.Count
             StringAssert.Contains("COUNT(", BuildEXQSQLStatement(Designer))
+        End Sub
+
+        ''' <summary>
+        ''' Answers the windows of one kind (message boxes unless told) shown while it lives, as a
+        ''' user would: a message box with the button given, another window with the action.
+        ''' </summary>
+        Private Class Answer
+            Implements IDisposable
+            Public ReadOnly Asked As New List(Of String)
+            Private ReadOnly Answered As New List(Of Form)
+            Private WithEvents Ticker As New Windows.Forms.Timer With {.Interval = 20}
+            Private ReadOnly Kind As String, Reply As Action(Of Form)
+            Public Sub New(ByVal Button As String)
+                Me.New("MessageBoxForm", Sub(f) f.Controls.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = Button).PerformClick())
+            End Sub
+            Public Sub New(ByVal Kind As String, ByVal Reply As Action(Of Form))
+                Me.Kind = Kind : Me.Reply = Reply
+                Ticker.Start()
+            End Sub
+            Private Sub Ticker_Tick(sender As Object, e As EventArgs) Handles Ticker.Tick
+                For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType.Name = Kind And x.Visible And Not Answered.Contains(x)).ToArray()
+                    Answered.Add(f) : Asked.Add(f.Text)
+                    Reply(f)
+                Next
+            End Sub
+            Public Sub Dispose() Implements IDisposable.Dispose
+                Ticker.Dispose()
+            End Sub
+        End Class
+
+        ''' <summary>
+        ''' ConnectionManagement: a DSN connection added, tested against EDPG, renamed and deleted,
+        ''' each step saved to the connections file.
+        ''' </summary>
+        <Test, Order(5)> Public Sub ConnectionsAreAddedTestedEditedAndDeleted()
+            Dim cm As New ConnectionManagement
+            cm.Show()
+            Dim Saved As Integer = cm.lb_Connections.Items.Count
+            Assert.That(cm.cb_DSNName.Items, Has.Member("EDPG"))
+            cm.btnClear.PerformClick()
+            cm.RB_DSN.PerformClick()
+            cm.txt_Name.Text = "EDPG copy" : cm.cb_DSNName.Text = "EDPG" : cm.cb_DSN_SQLSyntax.Text = "MySql"
+            cm.txt_Username.Text = "edtest" : cm.txt_Password.Text = "edtest" : cm.txt_Library.Text = "public"
+            cm.btn_Save.PerformClick()
+            StringAssert.Contains("EDPG copy", File.ReadAllText(gConnectionsFile))
+            cm.lb_Connections.SelectedIndex = cm.lb_Connections.FindStringExact("EDPG copy")
+            cm.btn_TestConnection.PerformClick()
+            StringAssert.Contains("DSN connection succeeded", cm.txt_Status.Text)
+            StringAssert.Contains("Found 1 tables", cm.txt_Status.Text)
+            cm.btn_TestConnection.PerformClick()
+            cm.lb_Connections.SelectedIndex = cm.lb_Connections.FindStringExact("EDPG copy")
+            cm.txt_Name.Text = "EDPG two"
+            cm.btn_Save.PerformClick()
+            StringAssert.Contains("EDPG two", File.ReadAllText(gConnectionsFile))
+            cm.lb_Connections.SelectedIndex = cm.lb_Connections.FindStringExact("EDPG two")
+            Using a As New Answer("Yes")
+                cm.cmdDelete.PerformClick()
+                Assert.That(a.Asked.Count, [Is].EqualTo(1))
+            End Using
+            StringAssert.DoesNotContain("EDPG two", File.ReadAllText(gConnectionsFile))
+            Assert.That(cm.lb_Connections.Items.Count, [Is].EqualTo(Saved))
+            cm.Close()
+            Assert.That(Boxes.Shown, [Is].Empty, "message boxes")
+        End Sub
+
+        ''' <summary>
+        ''' Q_Table: a second customers box joined to the first by dropping its id on the other's id
+        ''' (the handlers called as the drag calls them), the join made a left join in
+        ''' frmModifyRelationship, field names refreshed, the library changed with frm_LibSelect and
+        ''' the box removed again.
+        ''' </summary>
+        <Test, Order(6)> Public Sub TablesAreJoinedEditedRefreshedMovedAndRemoved()
+            Designer.pnlLayout.Controls.Clear()
+            NewCustomersQuery()
+            Dim ts As New TableSelector(False)
+            ts.Show()
+            ts.ListBox1.SelectedIndex = ts.ListBox1.FindString("customers")
+            ts.btn_add.PerformClick()
+            AddTabletoLayout(TempTableName, Designer)
+            Dim t() As Q_Table = Designer.pnlLayout.Controls.OfType(Of Q_Table).ToArray()
+            ' The press on a field fills tfpair and starts DoDragDrop, which waits for the mouse.
+            tfpair = New TnFnPair With {.FieldName = "id", .TableName = t(1).Label1.Text, .TableGUID = t(1).TableID}
+            tempAttachField1 = "id"
+            Dim r As Drawing.Rectangle = t(0).ListBox1.RectangleToScreen(t(0).ListBox1.GetItemRectangle(t(0).ListBox1.FindStringExact("id")))
+            GetType(Q_Table).GetMethod("ListBox1_DragDrop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(t(0), {t(0).ListBox1, New DragEventArgs(New DataObject(tfpair), 1, r.X + 2, r.Y + 2, DragDropEffects.Copy, DragDropEffects.Copy)})
+            Assert.That(ThisQuery.QDRelationships.Length, [Is].EqualTo(1))
+            StringAssert.Contains(".id = ", SqlBox())
+            SelectedRelationshipID = ThisQuery.QDRelationships(0).ID
+            Dim mr As New frmModifyRelationship
+            mr.Show()
+            mr.rb_Left.Checked = True
+            mr.btn_OK.PerformClick()
+            StringAssert.Contains("LEFT", BuildSQLStatement(Designer).ToUpper)
+            t(1).mnu_RefreshFieldNames.PerformClick()
+            Assert.That(t(1).ListBox1.Items, Has.Member("city"))
+            Using a As New Answer("frm_LibSelect", Sub(f)
+                                                        CType(f, frm_LibSelect).lb_Libraries.SelectedIndex = 0
+                                                        CType(f, frm_LibSelect).btn_OK.PerformClick()
+                                                    End Sub)
+                t(1).mnu_ChangeLib.PerformClick()
+                Assert.That(t(1).Label1.Text, [Is].EqualTo("public.customers"))
+            End Using
+            t(1).MenuItem1.PerformClick()
+            Assert.That(ThisQuery.QDTables.Length, [Is].EqualTo(1))
+            Assert.That(ThisQuery.QDRelationships, [Is].Null.Or.Empty)
+            Assert.That(Boxes.Shown, [Is].Empty, "message boxes")
+        End Sub
+
+        ''' <summary>
+        ''' frmSummaryType from the main window's Summary Type button: Max for the focused field.
+        ''' </summary>
+        <Test, Order(7)> Public Sub SummaryTypeOfTheFocusedField()
+            Designer.pnlLayout.Controls.Clear()
+            NewCustomersQuery()
+            Designer.TreeList1.FocusedNode = Designer.TreeList1.Nodes(0)
+            Using a As New Answer("frmSummaryType", Sub(f)
+                                                        CType(f, frmSummaryType).rb_Max.Checked = True
+                                                        CType(f, frmSummaryType).btn_Done.PerformClick()
+                                                    End Sub)
+                Designer.barSummaryType.PerformClick()
+                Assert.That(a.Asked.Count, [Is].EqualTo(1))
+            End Using
+            Assert.That(ThisQuery.QDSelectedFields(0).IsSummary)
+            StringAssert.Contains("MAX(", BuildEXQSQLStatement(Designer).ToUpper)
+            Assert.That(Boxes.Shown, [Is].Empty, "message boxes")
+        End Sub
+
+        ''' <summary>
+        ''' frmBuilder: the query's tables and parameters, a table's fields, a field and a quick
+        ''' button into the expression, a CASE from frm_CaseBuilder, and OK.
+        ''' </summary>
+        <Test, Order(8)> Public Sub BuilderMakesAnExpressionWithACase()
+            ExpressionText = ""
+            Dim b As New frmBuilder(True)
+            b.Show()
+            Assert.That(b.TreeList1.Nodes.Cast(Of DevExpress.XtraTreeList.Nodes.TreeListNode).Select(Function(n) CStr(n.Item(0))), [Is].EqualTo({"Tables", "Parameters"}))
+            b.TreeList1.FocusedNode = b.TreeList1.Nodes(0).Nodes(0)
+            Assert.That(b.lb_Values.Items, Has.Member("city"))
+            b.lb_Values.SelectedItem = "city"
+            GetType(frmBuilder).GetMethod("lb_Values_DoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(b, {b.lb_Values, EventArgs.Empty})
+            b.btn_Equals.PerformClick()
+            b.txt_Expression.AppendText("'Rome'")
+            Using a As New Answer("frm_CaseBuilder", Sub(f)
+                                                         With CType(f, frm_CaseBuilder)
+                                                             .txt_When1.Text = "city = 'Rome'" : .txt_Then.Text = "1"
+                                                             .sb_AddExpression.PerformClick()
+                                                             .txt_Else.Text = "0" : .sb_AddElse.PerformClick()
+                                                             .sb_Done.PerformClick()
+                                                         End With
+                                                     End Sub)
+                b.sb_CaseBuilder.PerformClick()
+            End Using
+            b.btn_OK.PerformClick()
+            StringAssert.StartsWith("customers.city ='Rome'", ExpressionText.Trim)
+            StringAssert.Contains("CASE", ExpressionText)
+            StringAssert.Contains("ELSE 0", ExpressionText)
+            Assert.That(Boxes.Shown, [Is].Empty, "message boxes")
         End Sub
 
         <Test> Public Sub NamesThatNeedBrackets()

@@ -359,7 +359,7 @@ Partial Module GlobalVariables
                         ' named tables. Later ones are handled in the Else branch.
                         If NumberOfRelationships = 1 Then
                             Select Case CurRelationship.JoinType
-                                Case QDQuery.Join_Type.Inner
+                                Case QDQuery.Join_Type.Standard, QDQuery.Join_Type.Inner
                                     ' The first relationship names both tables. Whatever
                                     ' AddAnyOtherRelationships returns is placed after the ON
                                     ' condition and before the group's closing parenthesis.
@@ -406,7 +406,7 @@ Partial Module GlobalVariables
                             ' then wrapped in the parentheses opened after FROM.
                             strTemp2 = "(" & strTemp2 'begin from the beginning
                             Select Case CurRelationship.JoinType
-                                Case QDQuery.Join_Type.Inner
+                                Case QDQuery.Join_Type.Standard, QDQuery.Join_Type.Inner
                                     strTemp2 = strTemp2 & " INNER JOIN " & strTable2 & " ON ("
                                     If CurRelationship.JoinFunction <> QDQuery.Join_Function.None Then
                                         strTemp2 = strTemp2 & "TRIM(" & strTable1 & BIAccess & strField1 & ")  = "

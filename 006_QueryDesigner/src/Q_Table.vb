@@ -23,7 +23,8 @@ Public Class Q_Table
         Try
             If ExqlINI.Debug Then
             End If
-            img = New Bitmap(ExqlINI.InstalledPath & "\Components\QueryTopper.bmp")
+            ' libgdiplus opens the file itself, where MONO_IOMAP does not turn the backslashes.
+            img = New Bitmap((ExqlINI.InstalledPath & "\Components\QueryTopper.bmp").Replace("\", IO.Path.DirectorySeparatorChar))
             If ThisConnection.DatabaseType = cDataConnections.cDatabaseType.AS400 Or ThisConnection.DatabaseType = cDataConnections.cDatabaseType.iSeriesODBC _
                 Or ThisConnection.DatabaseType = cDataConnections.cDatabaseType.SystemDSN Then
                 mnu_ChangeLib.Enabled = True
