@@ -68,9 +68,10 @@ Public Class cExqlINIFile
         Try
             IniPath = GlobalDefResults.gPublicDocumentsPath & "\" & rm.GetString("Company_Name") & "\" & rm.GetString("ProductName") & "\exql.ini"
             If FileName <> "" Then IniPath = FileName
-            ' A first start with no installer run finds the shipped Components\EXQL.ini beside the program, as the installer copies it.
+            ' A first start with no installer run finds the shipped Components\EXQL.ini beside the program, and gets the
+            ' Application Data folder for the connections, as the installer lays them down.
             If Not File.Exists(IniPath) And File.Exists(My.Application.Info.DirectoryPath & "\Components\EXQL.ini") Then
-                Directory.CreateDirectory(IniPath.Substring(0, IniPath.LastIndexOf("\")))
+                Directory.CreateDirectory(IniPath.Substring(0, IniPath.LastIndexOf("\")) & "\Application Data")
                 File.Copy(My.Application.Info.DirectoryPath & "\Components\EXQL.ini", IniPath)
             End If
             If File.Exists(IniPath) Then
