@@ -282,6 +282,59 @@ Namespace Tests
             Assert.That(Boxes.Shown, [Is].Empty, "message boxes")
         End Sub
 
+        ''' <summary>
+        ''' frm_DashAdHocs from the main window's Ad Hocs button: a drilldown to the saved customers
+        ''' query added and saved to the ad hoc file.
+        ''' </summary>
+        <Test, Order(9)> Public Sub AdHocDrilldownIsAddedAndSaved()
+            Directory.CreateDirectory(ExqlINI.DefaultFolderForEDQs)
+            QueryToXML(ExqlINI.DefaultFolderForEDQs & "\Customers.EDQ")
+            Using a As New Answer("frm_DashAdHocs", Sub(f)
+                                                       With CType(f, frm_DashAdHocs)
+                                                           .sb_New.PerformClick()
+                                                           .txt_AdHocName.Text = "By city"
+                                                           .cbe_AdHocQueryToRun.SelectedIndex = .cbe_AdHocQueryToRun.Properties.Items.IndexOf("Customers.EDQ")
+                                                           .sb_save.PerformClick()
+                                                           .sb_Done.PerformClick()
+                                                       End With
+                                                   End Sub)
+                Designer.barAdHocs.PerformClick()
+                Assert.That(a.Asked.Count, [Is].EqualTo(1))
+            End Using
+            ' The save's own message box, closed by the watch.
+            Assert.That(Boxes.Shown, [Is].EqualTo({"Save Complete: OK"}))
+            Boxes.Shown.Clear()
+            Assert.That(EXQL.TheseAdhocs.DrillDowns.Single.DrilltoQueryName, [Is].EqualTo("Customers.EDQ"))
+            StringAssert.Contains("By city", File.ReadAllText(Directory.GetFiles(ExqlINI.ExqlMast, "EDashAdHocs*.xml").Single))
+        End Sub
+
+        ''' <summary>
+        ''' ExplorerView, FileListView and DirectoryTreeView on the queries folder.
+        ''' </summary>
+        <Test, Order(10)> Public Sub ExplorerListsTheQueries()
+            Dim ev As New ExplorerView
+            ev.Show()
+            Assert.That(ev.lv12.Items.Cast(Of ListViewItem).Select(Function(i) i.Text), Has.Member("Customers.EDQ"))
+            ev.Close()
+            Dim fl As New FileListView
+            fl.ShowFiles(ExqlINI.DefaultFolderForEDQs)
+            Assert.That(fl.Items(0).Text, [Is].EqualTo("Customers.EDQ"))
+            Assert.That(New DirectoryTreeView().Nodes(0).Text, [Is].EqualTo("Queries"))
+            Assert.That(Boxes.Shown, [Is].Empty, "message boxes")
+        End Sub
+
+        <Test, Order(11)> Public Sub ReportDesignerAndAboutOpen()
+            Designer.barReport.PerformClick()
+            Dim rd As MyDesignForm = Application.OpenForms.OfType(Of MyDesignForm).Single
+            Assert.That(rd.FileName, [Is].EqualTo(ExqlINI.DefaultFolderForEDQs & "\Customers.repx"))
+            rd.Close()
+            Using a As New Answer("frm_About", Sub(f) CType(f, frm_About).SimpleButton1.PerformClick())
+                Designer.barAbout.PerformClick()
+                StringAssert.StartsWith("Query Designer V", a.Asked.Single)
+            End Using
+            Assert.That(Boxes.Shown, [Is].Empty, "message boxes")
+        End Sub
+
         <Test> Public Sub NamesThatNeedBrackets()
             Assert.That(NeedBrackets("Order Lines"))
             Assert.That(NeedBrackets("1st"))

@@ -102,6 +102,8 @@ Class DirectoryTreeView
         Else
             drives = System.IO.Directory.GetDirectories(Dir & "\")
         End If
+        ' Mono joins the names on with "/": they are put in the "\" form compared below.
+        For i As Integer = 0 To drives.GetUpperBound(0) : drives(i) = Dir & "\" & System.IO.Path.GetFileName(drives(i)) : Next
 
         If Dir.Length = 2 Then
             ReDim Preserve drives(drives.GetUpperBound(0) + 1)

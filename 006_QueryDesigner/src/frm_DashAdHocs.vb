@@ -268,7 +268,8 @@ Partial Public Class frm_DashAdHocs
             ' Names are made relative to DefaultFolderForEDQs. A file in a subfolder gets a
             ' "...\" prefix, e.g. Root\Sub\X.EDQ becomes "...\Sub\X.EDQ". The combo handler
             ' and chk_lst_AppearOn reverse this prefix.
-            Dim AdName As String = diar1(i).FullName.Replace(GlobalVariables.ExqlINI.DefaultFolderForEDQs & "\", "")
+            ' Mono gives FullName with "/": both sides are put in "\" form before the folder is cut off.
+            Dim AdName As String = diar1(i).FullName.Replace(IO.Path.DirectorySeparatorChar, "\"c).Replace(GlobalVariables.ExqlINI.DefaultFolderForEDQs.Replace("/"c, "\"c) & "\", "")
             If AdName.Contains("\") Then AdName = "...\" & AdName
             Me.cbe_AdHocQueryToRun.Properties.Items.Add(AdName)
             Dim LBItem As New DevExpress.XtraEditors.Controls.CheckedListBoxItem(AdName, False)
