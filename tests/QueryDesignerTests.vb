@@ -140,6 +140,7 @@ Namespace Tests
             End Sub
             Public Sub New(ByVal Kind As String, ByVal Reply As Action(Of Form))
                 Me.Kind = Kind : Me.Reply = Reply
+                If Kind = "MessageBoxForm" Then MessageBoxWatch.Answerers += 1
                 Ticker.Start()
             End Sub
             Private Sub Ticker_Tick(sender As Object, e As EventArgs) Handles Ticker.Tick
@@ -150,6 +151,7 @@ Namespace Tests
             End Sub
             Public Sub Dispose() Implements IDisposable.Dispose
                 Ticker.Dispose()
+                If Kind = "MessageBoxForm" Then MessageBoxWatch.Answerers -= 1
             End Sub
         End Class
 
