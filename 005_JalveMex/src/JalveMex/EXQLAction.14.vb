@@ -107,8 +107,7 @@ Partial Public Class EXQLAction
             End If
 
 
-            GlobalDefResults.UniqueQueriesCollection = New Specialized.StringCollection
-            GlobalDefResults.UniqueQueriesCollection.Clear()
+            If GlobalDefResults.UniqueQueriesCollection Is Nothing Then GlobalDefResults.UniqueQueriesCollection = New Specialized.StringCollection
         Catch ex As Exception
             MsgBox("Error creating EXQLAction" & vbCrLf & ex.Message)
             GlobalDefResults.AddToErrorLog(ExqlINI.InstalledPath, "Error creating EXQLAction" & vbCrLf & ex.Message, TraceEventType.Information)

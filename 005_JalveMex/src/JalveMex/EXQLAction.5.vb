@@ -36,7 +36,7 @@ Partial Public Class EXQLAction
         Dim ThisQuery As QDQuery
         Dim R As DataRow
 
-        If CheckUniqueQueryCount(SQLName) Then
+        If CheckUniqueQueryCount(AdjustForFileSystemEnforcement(SQLName).Split("|"c)(0)) Then
             MessageBox.Show("The query limit has been exceeded.", "Query Limit Exceeded", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End If

@@ -634,8 +634,10 @@ Partial Public Class EXQLAction
             End If
 
             ' Not cached yet: load the query from its file, then look it up again so the returned
-            ' entry comes from the collection.
-            CurrentlyRunningQueries.Add(GetQueryFromXML(QueryFileName))
+            ' entry comes from the collection. A file that can't be read gives Nothing.
+            Dim LoadedQuery As QDQuery = GetQueryFromXML(QueryFileName)
+            If LoadedQuery Is Nothing Then Return Nothing
+            CurrentlyRunningQueries.Add(LoadedQuery)
             IndexToQuery = GetIndexOfQuery(QueryFileName)
         Else
             If ExqlINI.Debug Then

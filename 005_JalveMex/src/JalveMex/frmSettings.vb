@@ -230,7 +230,7 @@ Public Class frmSettings
                 ' nothing after this point is saved.
                 frm.ExqlINI.DetailFirstWarning = CInt(txt_DetailFirstWarn.Text)
                 frm.ExqlINI.DetailSubsqWarning = CInt(txt_DetailSubWarn.Text)
-                frm.ExqlINI.ExqlMast = txt_MastLoc.Text.ToUpper
+                frm.ExqlINI.ExqlMast = txt_MastLoc.Text
                 ' txt_Password holds the EncryptString output from the click handlers, so CBS_pw
                 ' is stored encrypted. With both security options off it is cleared.
                 If chk_Secure.Checked Then
@@ -298,11 +298,10 @@ Public Class frmSettings
 
     Private Sub OpenFileDialog1_FileOk(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles OpenFileDialog1.FileOk
         If chk_EnforceFileSystemView.Checked = False Then
-            ' Keeps only the folder. For example, "C:\Data\exqlmast.mdb" becomes "C:\DATA". The
-            ' path is upper-cased first so the Replace matches regardless of case.
-            txt_MastLoc.Text = OpenFileDialog1.FileName.ToUpper.Replace("\EXQLMAST.MDB", "")
+            ' Keeps only the folder. For example, "C:\Data\exqlmast.mdb" becomes "C:\Data".
+            txt_MastLoc.Text = IO.Path.GetDirectoryName(OpenFileDialog1.FileName)
         Else
-            txt_MastLoc.Text = OpenFileDialog1.FileName.ToUpper.Replace("\QDCONNECTIONS.XML", "")
+            txt_MastLoc.Text = IO.Path.GetDirectoryName(OpenFileDialog1.FileName)
         End If
 
     End Sub
@@ -408,8 +407,8 @@ Public Class frmSettings
     End Sub
 
     Private Sub OpenFileDialog2_FileOk(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles OpenFileDialog2.FileOk
-        ' Keeps only the folder of DashSecurity.xml, upper-cased.
-        txt_AppSecLoc.Text = OpenFileDialog2.FileName.ToUpper.Replace("\DASHSECURITY.XML", "")
+        ' Keeps only the folder of DashSecurity.xml.
+        txt_AppSecLoc.Text = IO.Path.GetDirectoryName(OpenFileDialog2.FileName)
     End Sub
 
     Private Sub chk_AppSecurity_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles chk_AppSecurity.Click
