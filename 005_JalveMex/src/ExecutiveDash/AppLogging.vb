@@ -30,6 +30,8 @@ Public Class AppLogging
         End If
         LogFile.DefaultFileLogWriter.CustomLocation = LogPath
         LogFile.DefaultFileLogWriter.BaseFileName = "Excel"
+        ' Each entry goes to the file at once: nothing waits in a buffer that is lost at exit.
+        LogFile.DefaultFileLogWriter.AutoFlush = True
 
         ' When the disk is full, entries are dropped instead of raising an error.
         LogFile.DefaultFileLogWriter.DiskSpaceExhaustedBehavior = Logging.DiskSpaceExhaustedOption.DiscardMessages

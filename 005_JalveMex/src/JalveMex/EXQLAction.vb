@@ -52,9 +52,10 @@ Partial Public Class EXQLAction
     End Sub
 
     Sub ViewErrorLog()
-        ' A fresh modal viewer is shown each time and released when it closes.
+        ' A fresh modal viewer is shown each time and disposed when it closes.
         errFrm = New LogViewer
         errFrm.ShowDialog()
+        errFrm.Dispose()
         errFrm = Nothing
     End Sub
 

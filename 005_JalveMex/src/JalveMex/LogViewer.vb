@@ -30,10 +30,8 @@ Public Class LogViewer
         Dim itmX As ListViewItem
         Dim strEntry As String
 
-        ' ControlChars.NewLine is a string but Split takes characters, so only the carriage return
-        ' separates lines. Every line after the first keeps a leading line feed, which ends up in
-        ' field 0 and is never shown.
-        arrLogEntries = strFileContents.Split(ControlChars.NewLine)
+        ' Lines end in CR LF or LF alone.
+        arrLogEntries = strFileContents.Replace(ControlChars.Cr, "").Split(ControlChars.Lf)
 
         ' Load the list view
         lvwErrorLog.Items.Clear()
