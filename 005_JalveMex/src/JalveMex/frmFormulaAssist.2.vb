@@ -615,19 +615,19 @@ Partial Public Class frmFormulaAssist
         End If
     End Sub
 
-    Private Sub rb_EXQ_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub rb_EXQ_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rb_EXQ.CheckedChanged, rb_EXD.CheckedChanged, rb_EXI.CheckedChanged, rb_EXS.CheckedChanged
         EnableFieldsforSelection()
         BuildFormula()
     End Sub
 
-    Private Sub chk_includeheadings_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chk_includeheadings_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chk_includeheadings.CheckedChanged
         BuildFormula()
     End Sub
 
-    Private Sub chk_AutoFit_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chk_AutoFit_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chk_AutoFit.CheckedChanged
         BuildFormula()
     End Sub
-    Private Sub chk_ClearSheet_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chk_ClearSheet_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chk_ClearSheet.CheckedChanged
         BuildFormula()
         ' Clearing the whole sheet and a clear range exclude each other. Each handler changes the
         ' other control, and this cannot loop because an emptied range never re-checks the box.
@@ -637,7 +637,7 @@ Partial Public Class frmFormulaAssist
         End If
     End Sub
 
-    Private Sub txt_EXD_ClearRange_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txt_EXD_ClearRange_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txt_EXD_ClearRange.TextChanged
         If Me.txt_EXD_ClearRange.Text.Length > 0 Then
             Me.chk_ClearSheet.Checked = False
         Else
@@ -646,17 +646,17 @@ Partial Public Class frmFormulaAssist
     End Sub
 
 
-    Private Sub txt_EXS_Selector_Text_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txt_EXS_Selector_Text_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txt_EXS_Selector_Text.TextChanged
         BuildFormula()
     End Sub
 
-    Private Sub txt_EXS_CellforValue_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txt_EXS_CellforValue_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txt_EXS_CellforValue.TextChanged
         BuildFormula()
     End Sub
     Private Sub txt_EXDWorksheet_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
         BuildFormula()
     End Sub
-    Private Sub txt_EXD_StartingCell_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txt_EXD_StartingCell_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txt_EXD_StartingCell.TextChanged
         BuildFormula()
     End Sub
     ''' <summary>
@@ -665,7 +665,7 @@ Partial Public Class frmFormulaAssist
     Private Sub TextBox1_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox1.TextChanged, TextBox2.TextChanged, TextBox3.TextChanged, TextBox4.TextChanged, TextBox5.TextChanged, TextBox6.TextChanged, TextBox7.TextChanged
         BuildFormula()
     End Sub
-    Private Sub cbo_EXDWorksheet_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cbo_EXDWorksheet_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbo_EXDWorksheet.SelectedIndexChanged
         BuildFormula()
     End Sub
 

@@ -51,7 +51,7 @@ Partial Public Class frmFormulaAssist
         x = Nothing
     End Sub
 
-    Private Sub btn_PushFormula_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btn_PushFormula_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_PushFormula.Click
 
 
         CutPasteFixStart(ExqlINI.CutAndPasteEnglishLocale)
@@ -142,7 +142,7 @@ NoQuerySelected:
 
     End Sub
 
-    Private Sub btn_Done_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btn_Done_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_Done.Click
         Try
 
         Catch Ex As Exception
@@ -169,7 +169,7 @@ NoQuerySelected:
 
     End Sub
 
-    Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
 
         Try
             If myxl Is Nothing = False Then
@@ -427,7 +427,7 @@ NoQuerySelected:
 
     End Sub
 
-    Private Sub FadeTimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub FadeTimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FadeTimer.Tick
         If fadingOut = False Then
             'doing nothing
         Else
@@ -445,7 +445,7 @@ NoQuerySelected:
 
     End Sub
 
-    Private Sub btn_Expand_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btn_Expand_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_Expand.Click
         'Counting on the Control Key Up routine to actually do the work
         fadingOut = False
         FadeTimer.Enabled = False
@@ -455,7 +455,7 @@ NoQuerySelected:
         btn_Expand.Visible = False
     End Sub
 
-    Private Sub TabControl1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub TabControl1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TabControl1.Click
         ' Each tab index selects the matching formula type: EXQ, EXD, EXS, EXI.
         Select Case TabControl1.SelectedIndex
             Case 0
@@ -473,7 +473,7 @@ NoQuerySelected:
         End Select
     End Sub
 
-    Private Sub btn_MoreParms_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btn_MoreParms_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_MoreParms.Click
         ' Toggles between the full 632 height and the height computed from the parameter count. At
         ' most 5 parameters here give 300 + 25 each.
         If Me.Height = 632 Then
@@ -495,17 +495,19 @@ NoQuerySelected:
 
     End Sub
 
-    Private Sub cbo_Aliases_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cbo_Aliases_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbo_Aliases.SelectedIndexChanged
         BuildFormula()
     End Sub
 
-    Private Sub cbo_AliasFunction_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cbo_AliasFunction_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbo_AliasFunction.SelectedIndexChanged
         BuildFormula()
 
     End Sub
 
     Private Sub NewFileSelected(ByVal tempname As String)
 
+        ' Mono's dialog gives "/" paths: the folder part is put back in the form the ini holds.
+        tempname = tempname.Replace(IO.Path.DirectorySeparatorChar, "\"c).Replace(ExqlINI.DefaultFolderForEDQs.Replace("/"c, "\"c), ExqlINI.DefaultFolderForEDQs)
         ' Paths under the default query folder are shown relative to it, with "...\" marking a
         ' subfolder. LoadQueryFromFile then receives this display text, not the original path.
         If tempname.ToUpper.StartsWith(ExqlINI.DefaultFolderForEDQs.ToUpper) Then
@@ -525,12 +527,12 @@ NoQuerySelected:
         LoadQueryFromFile(txt_QueryFileName.Text)
     End Sub
 
-    Private Sub OpenFileDialog1_FileOk(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub OpenFileDialog1_FileOk(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles OpenFileDialog1.FileOk
 
         NewFileSelected(OpenFileDialog1.FileName)
     End Sub
 
-    Private Sub sb_OpenFromFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub sb_OpenFromFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles sb_OpenFromFile.Click
         ' OpeningFile is True only while the dropdown is cleared. After that the file name alone
         ' identifies the query.
         OpeningFile = True
@@ -644,7 +646,7 @@ NoQuerySelected:
 
     End Sub
 
-    Private Sub sb_SearchOnline_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub sb_SearchOnline_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles sb_SearchOnline.Click
 
         EXQL.GetRegisteredUserQueryLimit()
         Dim WebSearchForm As New frmWebSearch(ExqlINI)

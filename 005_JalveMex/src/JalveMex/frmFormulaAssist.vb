@@ -37,6 +37,14 @@ Partial Public Class frmFormulaAssist
         ParmsDT = cfrm.ParmsDT
         gListSeparator = cfrm.gListSeparator
     End Sub
+    Private Sub frmFormulaAssist_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        ' The finished formula goes to the cell that is active when the assistant opens.
+        myxl = GetObject(, "Excel.Application")
+        OriginalCell = myxl.ActiveCell
+        If Not ExqlINI.EnforceFileSystemView Then RefreshQueries()
+        ParseCurrentFormula()
+        ParsingFormula = False
+    End Sub
     Private Function GetThisQuery(ByVal QueryFileName As String) As QDQuery
         Return EXQL.GetThisQuery(QueryFileName)
     End Function
