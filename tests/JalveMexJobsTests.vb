@@ -32,12 +32,18 @@ Namespace Tests
                 .Password = "edtest"
             End With
             Save(cns, product & "/Application Data/QDConnections.xml")
-            Save(New QDQuery With {.QueryTitle = "Customers", .ThisConnectionName = "PG", .ThisConnectionType = "SystemDSN",
+            Dim q As New QDQuery With {.QueryTitle = "Customers", .ThisConnectionName = "PG", .ThisConnectionType = "SystemDSN",
                  .SummaryAutoGenerate = False, .StoredEXQSql = "SELECT COUNT(*) AS EXQ FROM customers WHERE city &SParm01",
                  .QDSelectedFields = {New QDQuery.QDSelectedField("customers", "city", True) With {
                     .FieldDataType = QDQuery.QDTable.FieldType.TextField, .QDFieldCriteria = {New QDQuery.QDCriteria("&SParm01")}}},
-                 .DetailAutoGenerate = False, .StoredDetailSQL = "SELECT id, name, city FROM customers ORDER BY id", .NumRecsToReturn = 2},
-                 product & "/Queries/Customers.EDQ")
+                 .DetailAutoGenerate = False, .StoredDetailSQL = "SELECT id, name, city FROM customers ORDER BY id", .NumRecsToReturn = 2}
+            Save(q, product & "/Queries/Customers.EDQ")
+            ' Two more queries of the same SQL, with the parameter described, for the query limit and the formula assistant.
+            q.ParamCollection = New QDQuery.QParametersCollection From {New QDQuery.QParameter With {.ParamSQLID = 1, .ParamDesc = "City"}}
+            For Each name As String In {"Cities", "Towns"}
+                q.QueryTitle = name
+                Save(q, product & "/Queries/" & name & ".EDQ")
+            Next
             Dim listener As New TcpListener(IPAddress.Loopback, 0)
             listener.Start()
             Dim port As Integer = CType(listener.LocalEndpoint, IPEndPoint).Port
@@ -61,11 +67,40 @@ Namespace Tests
             Next
             EXQL.DisconnectAll()
             Directory.Delete(docs, True)
+            ' The query limit's places and upgrade answer last a session (the process): the next fixture starts a new one.
+            GlobalDefResults.UniqueQueriesCollection.Clear()
+            GlobalDefResults.AskedToUpgrade = False
         End Sub
 
         Private Shared Sub Save(ByVal o As Object, ByVal file As String)
             Using w As New StreamWriter(file)
                 Call New XmlSerializer(o.GetType).Serialize(w, o)
+            End Using
+        End Sub
+
+        <Test> Public Sub EvaluationLimitTakesOnePlacePerQueryForTheWholeSession()
+            ' A session that has run no query yet: Customers (summary and detail) and Cities take the two places.
+            GlobalDefResults.UniqueQueriesCollection.Clear()
+            Answerer.Start()
+            Try
+                Using watch As New MessageBoxWatch
+                    Assert.That(EXQL.EXQ("Customers", "Rome"), [Is].EqualTo("1"))
+                    EXQL.ViewQueryDetail("Customers")
+                    Assert.That(EXQL.EXQ("Cities", "Rome"), [Is].EqualTo("1"))
+                    ' Closing Manage Connections (as a drilldown does) makes a new EXQLAction.
+                    EXQL.ManageConnections()
+                    Assert.That(EXQL.EXQ("Towns", "Rome"), [Is].EqualTo("0"), "a third query is refused")
+                    Assert.That(watch.Shown.Single, Does.StartWith("Upgrade Today"))
+                End Using
+            Finally
+                Answerer.Stop()
+            End Try
+        End Sub
+
+        <Test> Public Sub BuildDetailListOfAMissingQueryEndsAfterItsErrorBox()
+            Using watch As New MessageBoxWatch
+                Assert.That(EXQL.BuildDetailList("Missing", ""), [Is].EqualTo("Error loading file: Missing.EDQ"))
+                Assert.That(watch.Shown.Single, Does.StartWith("Error loading file"))
             End Using
         End Sub
 
@@ -126,11 +161,12 @@ Namespace Tests
         ' the tick, as a click would).
         Private ReadOnly Answers As New Queue(Of String)
         Private WithEvents Answerer As New Timer With {.Interval = 100}
+        Private Viewer As Form
         Private Sub Answerer_Tick(sender As Object, e As EventArgs) Handles Answerer.Tick
             For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso x.Tag Is Nothing).ToArray()
-                If f.Text = "Save As" Then
-                    f.Controls.OfType(Of ComboBox).Single(Function(c) c.Text.StartsWith("Results.")).Text = Answers.Dequeue
-                    Dim save As Button = f.Controls.OfType(Of Button).Single(Function(b) b.Text = "Save")
+                If f.Text = "Save As" OrElse f.Text = "Open" Then
+                    f.Controls.OfType(Of ComboBox).Single(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = Answers.Dequeue
+                    Dim save As Button = f.Controls.OfType(Of Button).Single(Function(b) b.Text = "Save" OrElse b.Text = "Open")
                     f.Tag = "answered" : f.BeginInvoke(Sub() save.PerformClick())
                 ElseIf TypeOf f Is frmProxy Then
                     f.Controls.Find("txtProxyPort", True).Single.Text = Answers.Dequeue
@@ -156,6 +192,14 @@ Namespace Tests
                     f.Controls.Find("txt_Password", True).Single.Text = sign(2)
                     Dim ok As Button = f.Controls.Find("btn_stdLogin", True).Single
                     f.Tag = "answered" : f.BeginInvoke(Sub() ok.PerformClick())
+                ElseIf TypeOf f Is LogViewer AndAlso f.Cursor Is Cursors.Default Then
+                    ' Finds the next line holding that text, copies it and mails the log.
+                    Viewer = f : f.Tag = "answered"
+                    f.Controls.Find("txtFind", True).Single.Text = Answers.Dequeue
+                    For Each b As String In {"btnFindNext", "btnCopyErrors", "btnEmailLog"}
+                        CType(f.Controls.Find(b, True).Single, Button).PerformClick()
+                    Next
+                    f.BeginInvoke(Sub() f.Close())
                 ElseIf TypeOf f Is frmSelectdataItem Then
                     Dim list As ListView = f.Controls.Find("ListView1", True).Single
                     For Each row As String In Answers.Dequeue.Split(","c)
@@ -366,31 +410,59 @@ Namespace Tests
             Dim ini As New cExqlINIFile
             ini.LoadINI()
             Assert.That({ini.QueryTimeOut, ini.Proxy, ini.ProxyAddress, ini.ProxyPort, ini.CBS}, [Is].EqualTo({"77", True, "proxy.local", "3129", False}))
+            Assert.That(File.Exists(ini.ExqlMast & "\QDConnections.xml"), "the next start finds the connections in " & ini.ExqlMast)
             ' No proxy for the other tests.
             GlobalDefResults.ExqlINI.Proxy = False
             EXQL.ExqlINI.Proxy = False
             EXQL.ExqlINI.SaveINI()
         End Sub
 
-        <Test> Public Sub FormulaAssistLogViewerAndSmallFormsOpen()
+        <Test> Public Sub LogViewerFindsCopiesAndMailsTheLoggedLinesAndSmallFormsOpen()
             Dim outbox As String = docs & "/Outbox"
             Environment.SetEnvironmentVariable("OUTLOOK_OUTBOX", outbox)
+            Dim last As String = "The last line " & Guid.NewGuid.ToString("N")
             GlobalDefResults.AddToErrorLog(EXQL.ExqlINI.InstalledPath, "A logged line", Diagnostics.TraceEventType.Information)
-            Using watch As New MessageBoxWatch
-                Dim assist As New frmFormulaAssist(EXQL)
-                assist.Show()
-                assist.Close()
-                Dim log As New LogViewer
-                log.Show()
-                CType(log.Controls.Find("btnEmailLog", True).Single, Button).PerformClick()
-                log.Close()
-                For Each f As Form In {New frmErrorSQL, New frmAbout, New frm_Progress(Nothing)}
-                    f.Show()
-                    f.Close()
-                Next
-                Assert.That(watch.Shown, [Is].Empty)
-            End Using
+            GlobalDefResults.AddToErrorLog(EXQL.ExqlINI.InstalledPath, last, Diagnostics.TraceEventType.Information)
+            Assert.That(File.ReadAllText(GlobalDefResults.ErrorEventLog.LogFile.DefaultFileLogWriter.FullLogFileName), Does.Contain(last), "in the file once logged")
+            Answers.Enqueue("A logged")
+            Answerer.Start()
+            Try
+                Using watch As New MessageBoxWatch
+                    EXQL.ViewErrorLog()
+                    For Each f As Form In {New frmErrorSQL, New frmAbout, New frm_Progress(Nothing)}
+                        f.Show()
+                        f.Close()
+                    Next
+                    Assert.That(watch.Shown, [Is].Empty)
+                End Using
+            Finally
+                Answerer.Stop()
+            End Try
+            Assert.That(Clipboard.GetText, Does.Contain("Description:" & vbTab & "A logged line"))
+            Assert.That(Viewer.IsDisposed)
             Assert.That(File.ReadAllText(Directory.GetFiles(outbox).Single), Does.Contain("Attachment: "))
+        End Sub
+
+        <Test> Public Sub FormulaAssistantPutsTheOpenedQueryAndItsParameterInTheActiveCell()
+            Dim xl As New Microsoft.Office.Interop.Excel.Application
+            xl.Workbooks.Add()
+            xl.Range("B2").Select()
+            Answers.Enqueue(docs & "/Fabrikam Works/Executive Dash/Queries/Cities.EDQ")
+            Answerer.Start()
+            Try
+                Using watch As New MessageBoxWatch
+                    EXQL.FormulaAssist()
+                    Dim assist As frmFormulaAssist = Application.OpenForms.OfType(Of frmFormulaAssist).Single
+                    CType(assist.Controls.Find("sb_OpenFromFile", True).Single, Button).PerformClick()
+                    assist.Controls.Find("TextBox1", True).Single.Text = "A1"
+                    CType(assist.Controls.Find("btn_PushFormula", True).Single, Button).PerformClick()
+                    Assert.That(assist.IsDisposed)
+                    Assert.That(watch.Shown, [Is].Empty)
+                End Using
+            Finally
+                Answerer.Stop()
+            End Try
+            Assert.That(xl.Range("B2").Formula, [Is].EqualTo("=EXQ(""Cities.EDQ"",A1)"))
         End Sub
 
         <Test> Public Sub ConnectionsOpenListTablesAndFieldsAndSaveAsXml()
