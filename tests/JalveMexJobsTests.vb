@@ -156,9 +156,9 @@ Namespace Tests
         End Function
 
         ' Answers the code's own dialogs as a user would: types the next of Answers into the Save As
-        ' dialog's file name, an InputBox or password box, the proxy port or the Excel start cell, or
-        ' picks that ad hoc drilldown or those rows ("0,2") of the value picker, and presses OK (after
-        ' the tick, as a click would).
+        ' (or Open) dialog's file name, the log viewer's Find (then Copy and Email), an InputBox or
+        ' password box, the proxy port or the Excel start cell, or picks that ad hoc drilldown or those
+        ' rows ("0,2") of the value picker, and presses OK (after the tick, as a click would).
         Private ReadOnly Answers As New Queue(Of String)
         Private WithEvents Answerer As New Timer With {.Interval = 100}
         Private Viewer As Form
