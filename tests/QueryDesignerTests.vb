@@ -343,6 +343,25 @@ Namespace Tests
             Assert.That(NeedBrackets("ship-to"))
             Assert.That(HasSpaces(" Lead"), [Is].False)
         End Sub
+
+        ''' <summary>
+        ''' A table picked in TableSelector with a library (schema) gets its fields in its box.
+        ''' </summary>
+        <Test, Order(32)> Public Sub TablePickedWithALibraryListsItsFields()
+            Designer.pnlLayout.Controls.Clear()
+            NewCustomersQuery()
+            Dim ts As New TableSelector(False)
+            ts.Show()
+            ts.cboLibrary.Text = "public"
+            ts.ListBox1.SelectedIndex = ts.ListBox1.FindString("customers")
+            ts.btn_add.PerformClick()
+            AddTabletoLayout(TempTableName, Designer)
+            Dim t As Q_Table = Designer.pnlLayout.Controls.OfType(Of Q_Table).Last
+            Assert.That(t.Label1.Text, [Is].EqualTo("public.customers"))
+            Assert.That(t.ListBox1.Items, Has.Member("city"))
+            LastLib = ""
+            Assert.That(Boxes.Shown, [Is].Empty, "message boxes")
+        End Sub
     End Class
 
 End Namespace

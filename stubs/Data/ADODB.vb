@@ -145,6 +145,11 @@ Namespace ADODB
                 sql = "SELECT table_catalog AS TABLE_CATALOG, table_schema AS TABLE_SCHEMA, table_name AS TABLE_NAME, column_name AS COLUMN_NAME, ordinal_position AS ORDINAL_POSITION, data_type AS TYPE_NAME, '' AS DESCRIPTION FROM information_schema.columns WHERE 1=1"
             End If
             Dim values As New List(Of Object)
+            ' A table given as schema.table (a table picked with a library) restricts that schema and table.
+            If Restrictions IsNot Nothing AndAlso UBound(Restrictions) >= 2 AndAlso TypeOf Restrictions(2) Is String AndAlso CStr(Restrictions(2)).Contains(".") Then
+                Dim parts = CStr(Restrictions(2)).Split("."c)
+                Restrictions = New Object() {Restrictions(0), parts(parts.Length - 2), parts(parts.Length - 1)}
+            End If
             If Restrictions IsNot Nothing Then
                 For i = 0 To Math.Min(UBound(Restrictions), 2)
                     If Not IsNothing(Restrictions(i)) AndAlso Not IsDBNull(Restrictions(i)) AndAlso CStr(Restrictions(i)) <> "" Then
