@@ -345,6 +345,64 @@ Namespace Tests
         End Sub
 
         ''' <summary>
+        ''' The values Get Values lists in the Calculated Field builder for the first table's field.
+        ''' </summary>
+        Private Function ValuesFromTheBuilder(ByVal Field As String) As Integer
+            Dim Values As Integer
+            Using a As New Answer("frmBuilder", Sub(f)
+                                                    With CType(f, frmBuilder)
+                                                        .TreeList1.FocusedNode = .TreeList1.Nodes(0).Nodes(0)
+                                                        .lb_Values.SelectedItem = Field
+                                                        .sb_GetdistinctData.PerformClick()
+                                                        Values = .lb_DistinctData.Items.Count
+                                                        .btn_Cancel.PerformClick()
+                                                    End With
+                                                End Sub)
+                Designer.barBuilder.PerformClick()
+            End Using
+            Return Values
+        End Function
+
+        ''' <summary>
+        ''' Get Values on a DSN connection of the local MariaDB, after a new query and after Menu,
+        ''' Open at a fresh start. The DSN type's given SQL, TRIM(CHAR(id)), gives MariaDB one
+        ''' character per number.
+        ''' </summary>
+        <Test, Order(30)> Public Sub BuilderGetsValuesAfterANewQueryAndAfterOpen()
+            Dim cm As New ConnectionManagement
+            cm.Show()
+            cm.btnClear.PerformClick() : cm.RB_DSN.PerformClick()
+            cm.txt_Name.Text = "EDMY" : cm.cb_DSNName.Text = "EDMY" : cm.cb_DSN_SQLSyntax.Text = "MySql"
+            cm.txt_Username.Text = "edtest" : cm.txt_Password.Text = "edtest" : cm.txt_Library.Text = "edtest"
+            cm.btn_Save.PerformClick()
+            cm.Close()
+            Designer.pnlLayout.Controls.Clear()
+            Dim nq As New frmNewQuery
+            nq.Show()
+            nq.txtQueryName.Text = "Ids"
+            nq.lb_Connections.SelectedIndex = nq.lb_Connections.FindStringExact("EDMY")
+            nq.Btn_OK.PerformClick()
+            ThisQuery.ThisConnectionID = ThisConnection.ID ' as the main window's New Query does
+            Dim ts As New TableSelector(False)
+            ts.Show()
+            ts.ListBox1.SelectedIndex = ts.ListBox1.FindString("customers")
+            ts.btn_add.PerformClick()
+            AddTabletoLayout(TempTableName, Designer)
+            Assert.That(ValuesFromTheBuilder("id"), [Is].EqualTo(3))
+            Dim file As String = docs & "/Ids.edq"
+            QueryToXML(file)
+            ValidLogin = False ' as at the program's start
+            Using a As New Answer("DialogForm", Sub(f)
+                                                    f.Controls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = file
+                                                    f.Controls.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Open").PerformClick()
+                                                End Sub)
+                Designer.barOpenQuery.PerformClick()
+            End Using
+            Assert.That(ValuesFromTheBuilder("id"), [Is].EqualTo(3))
+            Assert.That(Boxes.Shown, [Is].Empty, "message boxes")
+        End Sub
+
+        ''' <summary>
         ''' A table picked in TableSelector with a library (schema) gets its fields in its box.
         ''' </summary>
         <Test, Order(32)> Public Sub TablePickedWithALibraryListsItsFields()

@@ -78,6 +78,7 @@ Public Class RibbonForm2
         XMLToConnections(gConnectionsFile)
         ThisConnectionID = ThisQuery.ThisConnectionID
         ThisConnection = TheseConnections.Connections(TheseConnections.IndexFromID(ThisConnectionID))
+        ValidLogin = True
         Me.Text = "Query Designer - " & ThisQuery.QueryTitle
         ' Each table box is made again from the server's field list.
         Dim Tables() As QDQuery.QDTable = ThisQuery.QDTables

@@ -180,7 +180,7 @@ Partial Public Class frmBuilder
                     oCon.Close()
                 Catch ex As Exception
                 End Try
-            Case cDatabaseType.odbc_oracle
+            Case cDatabaseType.odbc_oracle, cDatabaseType.SystemDSN, cDatabaseType.MySQL, cDatabaseType.iSeries
 
                 Try
 
