@@ -402,6 +402,34 @@ Namespace Tests
             Assert.That(Boxes.Shown, [Is].Empty, "message boxes")
         End Sub
 
+        ' Mouse and keys as a user gives them, through the X server (xdotool), one command at a time.
+        Private Sub Xdo(ByVal ParamArray Commands() As String)
+            For Each c As String In Commands
+                Process.Start("xdotool", c).WaitForExit()
+                For i As Integer = 1 To 10 : Application.DoEvents() : Thread.Sleep(20) : Next
+            Next
+        End Sub
+
+        ''' <summary>
+        ''' The selected-fields grid edited in place as a user does (a click on a cell of the focused
+        ''' row, the text, Enter): sort and criteria are read back into the SQL by Summary Type.
+        ''' </summary>
+        <Test, Order(31)> Public Sub SelectedFieldsAreEditedInTheGrid()
+            Designer.pnlLayout.Controls.Clear()
+            NewCustomersQuery()
+            Designer.TreeList1.FocusedNode = Designer.TreeList1.Nodes(1)
+            Dim r As Drawing.Rectangle = Designer.TreeList1.RectangleToScreen(Designer.TreeList1.Nodes(1).Bounds)
+            ' A click on a cell of the focused row (cells of 110 pixels: Sort is the fifth, Criteria the sixth).
+            Xdo("mousemove " & r.X + 4 * 110 + 20 & " " & r.Y + 8 & " click 1", "type Descending", "key Return")
+            Xdo("mousemove " & r.X + 5 * 110 + 20 & " " & r.Y + 8 & " click 1", "type ""= 'Rome'""", "key Return")
+            Using a As New Answer("frmSummaryType", Sub(f) CType(f, frmSummaryType).btn_Done.PerformClick())
+                Designer.barSummaryType.PerformClick()
+            End Using
+            StringAssert.Contains("customers.city = 'Rome'", SqlBox())
+            StringAssert.Contains("ORDER BY customers.city DESC", SqlBox())
+            Assert.That(Boxes.Shown, [Is].Empty, "message boxes")
+        End Sub
+
         ''' <summary>
         ''' A table picked in TableSelector with a library (schema) gets its fields in its box.
         ''' </summary>

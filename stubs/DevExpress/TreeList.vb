@@ -1,5 +1,9 @@
 ' Stand-in for DevExpress XtraTreeList (TreeList with columns, unbound nodes holding a value per column, FocusedNode),
-' written from the product's calls. The tree is a WinForms TreeView; a node shows its visible columns' values.
+' written from the product's calls. The tree is a WinForms TreeView; a node shows its visible columns' values, each in a
+' cell. Where OptionsBehavior.Editable, a cell is edited in place as in DevExpress: a click on a cell of the focused row,
+' or F2/Enter on the focused cell (Left/Right move between cells), opens a text editor whose text goes into the node as
+' it is typed (in the type the cell held; a ribbon click takes no focus, so the code reads the typed value); Enter or
+' leaving closes it, Esc puts the old value back.
 Imports System.ComponentModel
 Imports System.Linq
 Imports DevExpress.Utils
@@ -117,12 +121,106 @@ Namespace DevExpress.XtraTreeList
         Public Shadows Property BorderStyle As XtraEditors.Controls.BorderStyles
         Public Event FocusedNodeChanged As FocusedNodeChangedEventHandler
 
+        Private Const CellWidth As Integer = 110
+        Private _cell As Integer, _clickOnFocused As Boolean, _editNode As TreeListNode, _editColumn As TreeListColumn, _oldValue As Object
+        Private WithEvents Editor As New TextBox With {.Visible = False}
+
         Public Sub New()
             HideSelection = False
             FullRowSelect = True
+            DrawMode = TreeViewDrawMode.OwnerDrawText
+            Controls.Add(Editor)
+        End Sub
+
+        Private Function ShownColumns() As List(Of TreeListColumn)
+            Return Columns.Where(Function(c) c.Visible AndAlso c.VisibleIndex >= 0).OrderBy(Function(c) c.VisibleIndex).ToList()
+        End Function
+
+        ' Cell k of a row whose text starts at x (the last cell reaches the right edge).
+        Private Function CellBounds(x As Integer, y As Integer, height As Integer, k As Integer, count As Integer) As Rectangle
+            Return New Rectangle(x + k * CellWidth, y, If(k = count - 1, Math.Max(CellWidth, ClientSize.Width - x - k * CellWidth), CellWidth), height)
+        End Function
+
+        Protected Overrides Sub OnDrawNode(e As DrawTreeNodeEventArgs)
+            Dim node = TryCast(e.Node, TreeListNode), cols = ShownColumns()
+            If node Is Nothing OrElse cols.Count = 0 OrElse e.Bounds.Height = 0 Then e.DrawDefault = True : Return
+            Dim selected = node Is SelectedNode
+            e.Graphics.FillRectangle(If(selected, SystemBrushes.Highlight, New SolidBrush(BackColor)), New Rectangle(e.Bounds.X, e.Bounds.Y, Math.Max(0, ClientSize.Width - e.Bounds.X), e.Bounds.Height))
+            For k = 0 To cols.Count - 1
+                Dim r = CellBounds(e.Bounds.X, e.Bounds.Y, e.Bounds.Height, k, cols.Count)
+                TextRenderer.DrawText(e.Graphics, Convert.ToString(node.Item(cols(k))), Font, r, If(selected, SystemColors.HighlightText, ForeColor), TextFormatFlags.Left Or TextFormatFlags.VerticalCenter Or TextFormatFlags.EndEllipsis Or TextFormatFlags.NoPrefix)
+                If selected AndAlso k = _cell AndAlso OptionsBehavior.Editable Then ControlPaint.DrawFocusRectangle(e.Graphics, r)
+            Next
+        End Sub
+
+        Protected Overrides Sub OnMouseDown(e As MouseEventArgs)
+            _clickOnFocused = SelectedNode IsNot Nothing AndAlso GetNodeAt(0, e.Y) Is SelectedNode
+            MyBase.OnMouseDown(e)
+        End Sub
+
+        ' A click picks the cell under the mouse; on the focused row it opens the cell's editor.
+        Protected Overrides Sub OnNodeMouseClick(e As TreeNodeMouseClickEventArgs)
+            MyBase.OnNodeMouseClick(e)
+            Dim count = ShownColumns().Count
+            If Not OptionsBehavior.Editable OrElse e.Button <> MouseButtons.Left OrElse count = 0 OrElse e.X < e.Node.Bounds.X Then Return
+            _cell = Math.Min((e.X - e.Node.Bounds.X) \ CellWidth, count - 1)
+            Invalidate()
+            If _clickOnFocused Then ShowEditor()
+        End Sub
+
+        Protected Overrides Sub OnKeyDown(e As KeyEventArgs)
+            If OptionsBehavior.Editable AndAlso FocusedNode IsNot Nothing Then
+                Select Case e.KeyCode
+                    Case Keys.F2, Keys.Enter : ShowEditor() : e.Handled = True : Return
+                    Case Keys.Left, Keys.Right
+                        _cell = Math.Max(0, Math.Min(_cell + If(e.KeyCode = Keys.Left, -1, 1), ShownColumns().Count - 1))
+                        Invalidate() : e.Handled = True : Return
+                End Select
+            End If
+            MyBase.OnKeyDown(e)
+        End Sub
+
+        ' Opens the text editor over the focused cell.
+        Private Sub ShowEditor()
+            Dim cols = ShownColumns()
+            If FocusedNode Is Nothing OrElse cols.Count = 0 Then Return
+            _editColumn = cols(Math.Min(_cell, cols.Count - 1)) : _oldValue = FocusedNode.Item(_editColumn)
+            Editor.Bounds = CellBounds(FocusedNode.Bounds.X, FocusedNode.Bounds.Y, FocusedNode.Bounds.Height + 4, cols.IndexOf(_editColumn), cols.Count)
+            Editor.Text = Convert.ToString(_oldValue)
+            _editNode = FocusedNode
+            Editor.Visible = True
+            Editor.Focus()
+            Editor.SelectAll()
+        End Sub
+
+        ' The typed text into the cell, converted to the type the cell held (text that doesn't convert yet is left out).
+        Private Sub Editor_TextChanged(sender As Object, e As EventArgs) Handles Editor.TextChanged
+            If _editNode Is Nothing Then Return
+            Try
+                _editNode.Item(_editColumn) = If(_oldValue Is Nothing OrElse TypeOf _oldValue Is String, Editor.Text, Convert.ChangeType(Editor.Text, _oldValue.GetType))
+            Catch ex As FormatException
+            End Try
+        End Sub
+
+        ' Closes the editor, keeping the typed value or putting the old one back.
+        Private Sub CloseEditor(Optional keep As Boolean = True)
+            If _editNode Is Nothing Then Return
+            If Not keep Then _editNode.Item(_editColumn) = _oldValue
+            _editNode = Nothing
+            Editor.Visible = False
+            Invalidate()
+        End Sub
+
+        Private Sub Editor_KeyDown(sender As Object, e As KeyEventArgs) Handles Editor.KeyDown
+            If e.KeyCode = Keys.Enter OrElse e.KeyCode = Keys.Escape Then CloseEditor(e.KeyCode = Keys.Enter) : Focus() : e.Handled = True : e.SuppressKeyPress = True
+        End Sub
+
+        Private Sub Editor_Leave(sender As Object, e As EventArgs) Handles Editor.Leave
+            CloseEditor()
         End Sub
 
         Public Sub BeginUnboundLoad()
+            CloseEditor()
             BeginUpdate()
         End Sub
 
