@@ -343,6 +343,111 @@ Namespace Tests
             Assert.That(NeedBrackets("ship-to"))
             Assert.That(HasSpaces(" Lead"), [Is].False)
         End Sub
+
+        ''' <summary>
+        ''' The values Get Values lists in the Calculated Field builder for the first table's field.
+        ''' </summary>
+        Private Function ValuesFromTheBuilder(ByVal Field As String) As Integer
+            Dim Values As Integer
+            Using a As New Answer("frmBuilder", Sub(f)
+                                                    With CType(f, frmBuilder)
+                                                        .TreeList1.FocusedNode = .TreeList1.Nodes(0).Nodes(0)
+                                                        .lb_Values.SelectedItem = Field
+                                                        .sb_GetdistinctData.PerformClick()
+                                                        Values = .lb_DistinctData.Items.Count
+                                                        .btn_Cancel.PerformClick()
+                                                    End With
+                                                End Sub)
+                Designer.barBuilder.PerformClick()
+            End Using
+            Return Values
+        End Function
+
+        ''' <summary>
+        ''' Get Values on a DSN connection of the local MariaDB, after a new query and after Menu,
+        ''' Open at a fresh start. The DSN type's given SQL, TRIM(CHAR(id)), gives MariaDB one
+        ''' character per number.
+        ''' </summary>
+        <Test, Order(30)> Public Sub BuilderGetsValuesAfterANewQueryAndAfterOpen()
+            Dim cm As New ConnectionManagement
+            cm.Show()
+            cm.btnClear.PerformClick() : cm.RB_DSN.PerformClick()
+            cm.txt_Name.Text = "EDMY" : cm.cb_DSNName.Text = "EDMY" : cm.cb_DSN_SQLSyntax.Text = "MySql"
+            cm.txt_Username.Text = "edtest" : cm.txt_Password.Text = "edtest" : cm.txt_Library.Text = "edtest"
+            cm.btn_Save.PerformClick()
+            cm.Close()
+            Designer.pnlLayout.Controls.Clear()
+            Dim nq As New frmNewQuery
+            nq.Show()
+            nq.txtQueryName.Text = "Ids"
+            nq.lb_Connections.SelectedIndex = nq.lb_Connections.FindStringExact("EDMY")
+            nq.Btn_OK.PerformClick()
+            ThisQuery.ThisConnectionID = ThisConnection.ID ' as the main window's New Query does
+            Dim ts As New TableSelector(False)
+            ts.Show()
+            ts.ListBox1.SelectedIndex = ts.ListBox1.FindString("customers")
+            ts.btn_add.PerformClick()
+            AddTabletoLayout(TempTableName, Designer)
+            Assert.That(ValuesFromTheBuilder("id"), [Is].EqualTo(3))
+            Dim file As String = docs & "/Ids.edq"
+            QueryToXML(file)
+            ValidLogin = False ' as at the program's start
+            Using a As New Answer("DialogForm", Sub(f)
+                                                    f.Controls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = file
+                                                    f.Controls.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Open").PerformClick()
+                                                End Sub)
+                Designer.barOpenQuery.PerformClick()
+            End Using
+            Assert.That(ValuesFromTheBuilder("id"), [Is].EqualTo(3))
+            Assert.That(Boxes.Shown, [Is].Empty, "message boxes")
+        End Sub
+
+        ' Mouse and keys as a user gives them, through the X server (xdotool), one command at a time.
+        Private Sub Xdo(ByVal ParamArray Commands() As String)
+            For Each c As String In Commands
+                Process.Start("xdotool", c).WaitForExit()
+                For i As Integer = 1 To 10 : Application.DoEvents() : Thread.Sleep(20) : Next
+            Next
+        End Sub
+
+        ''' <summary>
+        ''' The selected-fields grid edited in place as a user does (a click on a cell of the focused
+        ''' row, the text, Enter): sort and criteria are read back into the SQL by Summary Type.
+        ''' </summary>
+        <Test, Order(31)> Public Sub SelectedFieldsAreEditedInTheGrid()
+            Designer.pnlLayout.Controls.Clear()
+            NewCustomersQuery()
+            Designer.TreeList1.FocusedNode = Designer.TreeList1.Nodes(1)
+            Dim r As Drawing.Rectangle = Designer.TreeList1.RectangleToScreen(Designer.TreeList1.Nodes(1).Bounds)
+            ' A click on a cell of the focused row (cells of 110 pixels: Sort is the fifth, Criteria the sixth).
+            Xdo("mousemove " & r.X + 4 * 110 + 20 & " " & r.Y + 8 & " click 1", "type Descending", "key Return")
+            Xdo("mousemove " & r.X + 5 * 110 + 20 & " " & r.Y + 8 & " click 1", "type ""= 'Rome'""", "key Return")
+            Using a As New Answer("frmSummaryType", Sub(f) CType(f, frmSummaryType).btn_Done.PerformClick())
+                Designer.barSummaryType.PerformClick()
+            End Using
+            StringAssert.Contains("customers.city = 'Rome'", SqlBox())
+            StringAssert.Contains("ORDER BY customers.city DESC", SqlBox())
+            Assert.That(Boxes.Shown, [Is].Empty, "message boxes")
+        End Sub
+
+        ''' <summary>
+        ''' A table picked in TableSelector with a library (schema) gets its fields in its box.
+        ''' </summary>
+        <Test, Order(32)> Public Sub TablePickedWithALibraryListsItsFields()
+            Designer.pnlLayout.Controls.Clear()
+            NewCustomersQuery()
+            Dim ts As New TableSelector(False)
+            ts.Show()
+            ts.cboLibrary.Text = "public"
+            ts.ListBox1.SelectedIndex = ts.ListBox1.FindString("customers")
+            ts.btn_add.PerformClick()
+            AddTabletoLayout(TempTableName, Designer)
+            Dim t As Q_Table = Designer.pnlLayout.Controls.OfType(Of Q_Table).Last
+            Assert.That(t.Label1.Text, [Is].EqualTo("public.customers"))
+            Assert.That(t.ListBox1.Items, Has.Member("city"))
+            LastLib = ""
+            Assert.That(Boxes.Shown, [Is].Empty, "message boxes")
+        End Sub
     End Class
 
 End Namespace
