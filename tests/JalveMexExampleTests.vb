@@ -1,0 +1,53 @@
+Imports System.Xml.Serialization
+Imports JalveMex
+
+Namespace Tests
+
+    ''' <summary>
+    ''' 005's example (Excel's part for EXQLAction) run from the command line as a user runs it, on a fresh Common
+    ''' Documents folder holding a connection to the local PostgreSQL (DSN EDPG) and a saved query.
+    ''' </summary>
+    <TestFixture> Public Class JalveMexExampleTests
+        <Test> Public Sub ExqPrintsTheValueAndPutsItInTheActiveCell()
+            Dim docs As String = Path.Combine(Path.GetTempPath(), "edexample-" & Guid.NewGuid.ToString("N"))
+            Dim dash As String = docs & "/Fabrikam Works/Executive Dash"
+            Directory.CreateDirectory(dash & "/Application Data")
+            Directory.CreateDirectory(dash & "/Queries")
+            Dim cns As New cDataConnections
+            Dim i As Integer = cns.AddConnection()
+            With cns.Connections(i)
+                .Name = "PG"
+                .DatabaseType = cDataConnections.cDatabaseType.SystemDSN
+                .Syntaxtype = cDataConnections.cSyntaxType.MySql
+                .SYSTEMDSN = "EDPG"
+                .UserName = "edtest"
+                .Password = "edtest"
+            End With
+            Save(cns, dash & "/Application Data/QDConnections.xml")
+            Save(New QDQuery With {.QueryTitle = "Customers", .ThisConnectionName = "PG", .ThisConnectionType = "SystemDSN", .SummaryAutoGenerate = False,
+                 .StoredEXQSql = "SELECT COUNT(*) FROM customers WHERE city &SParm01",
+                 .QDSelectedFields = {New QDQuery.QDSelectedField("customers", "city", True) With {
+                    .FieldDataType = QDQuery.QDTable.FieldType.TextField, .QDFieldCriteria = {New QDQuery.QDCriteria("&SParm01")}}}},
+                 dash & "/Queries/Customers.edq")
+
+            Dim run As New ProcessStartInfo("mono", "JalveMexExample.exe EXQ Customers.edq Berlin") With {
+                .WorkingDirectory = TestContext.CurrentContext.TestDirectory, .UseShellExecute = False, .RedirectStandardOutput = True}
+            run.EnvironmentVariables("COMMON_DOCUMENTS") = docs
+            run.EnvironmentVariables("MONO_IOMAP") = "all"
+            Using example As Process = Process.Start(run)
+                Dim output = example.StandardOutput.ReadToEndAsync()
+                If Not example.WaitForExit(60000) Then example.Kill()
+                Assert.That(output.Result.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries),
+                            [Is].EqualTo({"licence: Evaluation", "EXQ -> 1", "Sheet1 row 1: 1"}))
+            End Using
+            Directory.Delete(docs, True)
+        End Sub
+
+        Private Shared Sub Save(ByVal o As Object, ByVal file As String)
+            Using w As New StreamWriter(file)
+                Call New XmlSerializer(o.GetType).Serialize(w, o)
+            End Using
+        End Sub
+    End Class
+
+End Namespace
