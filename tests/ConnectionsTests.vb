@@ -165,6 +165,23 @@ Namespace Tests
                 End Sub)
         End Sub
 
+        <Test> Public Sub NewConnectionKeepsNothingOfTheOneSavedBefore()
+            Run(Sub(f)
+                    NewDSN(f, "MariaDB", "EDMY", "edtest")
+                    C(Of ComboBox)(f, "cboDSNSyntax").SelectedIndex = 4
+                    C(Of Button)(f, "btnSave").PerformClick()
+                    C(Of Button)(f, "btnNew").PerformClick()
+                    C(Of Button)(f, "chkOracle").PerformClick()
+                    For Each box In {"txtOracleConnectionName", "txtOracleHost", "txtOracleSID", "txtOracleUsername", "txtOraclePort"}
+                        C(Of TextBox)(f, box).Text = "ora"
+                    Next
+                    C(Of Button)(f, "btnSave").PerformClick()
+                End Sub)
+            Assert.That(Saved(xmlFile).Single(Function(x) x.Name = "MariaDB").Syntaxtype, [Is].EqualTo(cDataConnections.cSyntaxType.MySql))
+            Assert.That(Saved(xmlFile).Single(Function(x) x.Name = "ora").Syntaxtype, [Is].Not.EqualTo(cDataConnections.cSyntaxType.MySql))
+            Assert.That(Boxes, [Is].Empty)
+        End Sub
+
         <Test> Public Sub DeletesAfterConfirmation()
             Run(Sub(f)
                     Dim lst = C(Of ListBox)(f, "lstConnections")
@@ -243,9 +260,13 @@ Namespace Tests
                            d.Controls.OfType(Of ComboBox).First(Function(x) x.Text = "").Text = other
                            d.Controls.OfType(Of Button).First(Function(x) x.Text = "Open").PerformClick()
                        End Sub
+            Dim again As Action(Of Form) = Sub(d) d.Controls.OfType(Of Button).First(Function(x) x.Text = "Open").PerformClick()
             Run(Sub(f)
-                    For Each item In CObj(f).Ribbon.Items
-                        If item.Caption = "QDConnections.xml" Then item.PerformClick()
+                    For Each pick In {OnDialog, again}  ' opened again, the dialog starts in the folder of the file shown
+                        OnDialog = pick
+                        For Each item In CObj(f).Ribbon.Items
+                            If item.Caption = "QDConnections.xml" Then item.PerformClick()
+                        Next
                     Next
                     NewDSN(f, "MariaDB", "EDMY", "edtest")
                     C(Of Button)(f, "btnSave").PerformClick()
@@ -253,7 +274,7 @@ Namespace Tests
                     Assert.That(C(Of Button)(f, "btnLog").Visible, [Is].False, "MariaDB reached through EDMY")
                     C(Of Button)(f, "btnExit").PerformClick()
                 End Sub)
-            Assert.That(Dialogs, [Is].EqualTo({"Open"}))
+            Assert.That(Dialogs, [Is].EqualTo({"Open", "Open"}))
             Assert.That(Saved(other).Last.Name, [Is].EqualTo("MariaDB"))
             Assert.That(File.ReadAllText(xmlFile), [Is].EqualTo(before), "the first file is left alone")
             Assert.That(File.ReadAllText(docs & "/Fabrikam Works/Executive Dash/exql.ini"), Does.Contain("ExQLMast=" & docs & "/other"))

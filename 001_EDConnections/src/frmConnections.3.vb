@@ -27,6 +27,7 @@ Partial Public Class frmConnections
         picTestResult.Image = Nothing
         btnLog.Visible = False
         ClearFields()
+        testconnection = New cDataConnections.cDataConnection
         ' Save stays disabled here and has to be enabled elsewhere.
         btnSave.Enabled = False
         chkAccess.Enabled = True
@@ -103,9 +104,9 @@ Partial Public Class frmConnections
 
     Private Sub barConnectionsBrowse_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles barConnectionsBrowse.ItemClick
         OpenFileDialog.Filter = "Connections File (*.xml)|*.xml|All Files|*.*"
-        ' Uses the caption up to its last backslash, for example "C:\Data\QDConnections.xml" gives
-        ' "C:\Data". A caption with no backslash makes Substring throw.
-        OpenFileDialog.InitialDirectory = barPath.Caption.Substring(0, barPath.Caption.LastIndexOf("\"))
+        ' Uses the caption up to its last separator, for example "C:\Data\QDConnections.xml" gives
+        ' "C:\Data".
+        OpenFileDialog.InitialDirectory = barPath.Caption.Substring(0, barPath.Caption.LastIndexOf(Path.DirectorySeparatorChar))
         OpenFileDialog.ShowDialog()
     End Sub
 
@@ -332,7 +333,7 @@ Partial Public Class frmConnections
                 "Would you like to update your settings to reflect this change?", "Successful", MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.Yes Then
                     EXQLini.ExqlMast = FolderBrowserDialog1.SelectedPath
                     EXQLini.SaveINI(EXQLFileName)
-                    barPath.Caption = FolderBrowserDialog1.SelectedPath & "\" & "QDConnections.xml"
+                    barPath.Caption = (FolderBrowserDialog1.SelectedPath & "\" & "QDConnections.xml").Replace("\", Path.DirectorySeparatorChar)
                     FilePath = barPath.Caption
                 End If
             Catch ex As Exception

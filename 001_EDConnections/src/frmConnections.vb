@@ -86,7 +86,7 @@ Partial Public Class frmConnections
         Else
             FilePath = CommonDocs & "\Application Data\QDConnections.xml"
         End If
-        barPath.Caption = FilePath
+        barPath.Caption = FilePath.Replace("\", Path.DirectorySeparatorChar)
         If File.Exists(FilePath) Then
             objQDConnections = SerializableData.Load(FilePath, GetType(cDataConnections))
         Else
