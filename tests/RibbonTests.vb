@@ -1,5 +1,6 @@
 Imports Microsoft.Office.Interop
 Imports Microsoft.Office.Tools.Ribbon
+Imports System.Diagnostics
 
 Namespace Tests
 
@@ -133,6 +134,24 @@ Namespace Tests
             Button("ED_Calc8").PerformClick()
             Assert.AreEqual(Excel.XlCalculation.xlCalculationAutomatic, xl.Calculation)
             Assert.IsTrue(Button("ED_Calc7").Enabled)
+        End Sub
+
+        ' The example, run as the README says, loads the ribbon on the personal settings EXQLAction made at start-up.
+        <Test>
+        Public Sub Example_LoadsTheRibbonOnWhatEXQLActionMade()
+            Dim tmp As String = Path.Combine(Path.GetTempPath(), "ribbonexample-" & Guid.NewGuid.ToString("N"))
+            Dim info As New ProcessStartInfo("mono", "RibbonExample.exe") With {.UseShellExecute = False, .RedirectStandardOutput = True,
+                .WorkingDirectory = Path.Combine(TestContext.CurrentContext.TestDirectory, "../../../../003_EDashRibbon/example/bin/Debug/net48")}
+            info.EnvironmentVariables("TMPDIR") = Directory.CreateDirectory(tmp).FullName
+            Using p As Process = Process.Start(info)
+                Dim output As String = p.StandardOutput.ReadToEnd()
+                p.WaitForExit()
+                Assert.AreEqual(0, p.ExitCode, output)
+                StringAssert.Contains("group Distribution Manager: shown", output)
+            End Using
+            Dim made As String = Directory.GetFiles(tmp & "/ribbon-example/Fabrikam Works/Executive Dash", "*_PersonalSettings.xml").Single()
+            Assert.AreEqual("http://www.online-library.example/automation/", CType(JalveMex.SerializableData.Load(made, GetType(JalveMex.PersonalSettings)), JalveMex.PersonalSettings).OnlineWebLocation)
+            Directory.Delete(tmp, True)
         End Sub
 
     End Class

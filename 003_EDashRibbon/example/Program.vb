@@ -1,23 +1,20 @@
 ' Does Excel's part for the ribbon add-in, on the Excel and VSTO stand-ins: Excel runs with a workbook and the add-ins
 ' installed, it loads the ribbon, and the user clicks Clone Sheet and the calculation buttons.
-' Run: MONO_IOMAP=all mono RibbonExample.exe (the Common Documents folder is a temporary one).
+' Run: MONO_IOMAP=all xvfb-run -a mono RibbonExample.exe (the Common Documents folder is a temporary one).
 Imports Microsoft.Office.Interop
 Imports Microsoft.Office.Tools.Ribbon
 
 Module Program
     Sub Main()
-        ' What the installer leaves in the ribbon's Common Documents folder: personal settings and exql.ini.
         Environment.SetEnvironmentVariable("COMMON_DOCUMENTS", Path.Combine(Path.GetTempPath(), "ribbon-example"))
         Dim ribbon As New EDashRibbon.EDRibbon
-        Dim dash As String = Path.Combine(ribbon.CommonDocumentsFolder(True), "Executive Dash")
-        Directory.CreateDirectory(dash)
-        Call New JalveMex.PersonalSettings With {.Type = "Evaluation"}.Save(Path.Combine(dash, Environment.UserName & "_PersonalSettings.xml"))
-        File.WriteAllText(Path.Combine(dash, "exql.ini"), "[MiscSettings]" & vbCrLf & "Debug=False" & vbCrLf)
 
-        ' Excel starts with a workbook and the JalveMex and Distribution Manager add-ins installed.
+        ' Excel starts with a workbook and the JalveMex and Distribution Manager add-ins installed. The JalveMex add-in
+        ' opens first and creates EXQLAction, whose start-up makes exql.ini and the personal settings the ribbon loads.
         Dim xl As New Excel.Application
         xl.AddIns.Add("C:\Program Files\Fabrikam Works\JALVEMEX.XLA").Installed = True
         xl.AddIns.Add("C:\Program Files\Fabrikam Works\IXTADOR_DM.XLA").Installed = True
+        CreateObject("JalveMex.EXQLAction")
         Dim sales As Excel.Worksheet = xl.Workbooks.Add().Sheets(1)
         sales.Name = "Sales"
         sales.Range("A1").Value = 10
