@@ -118,6 +118,21 @@ Namespace Tests
             StringAssert.EndsWith("Samples\Nwind.mdb", cns.Connections(1).DatabaseName)
         End Sub
 
+        ' The window keeps its designed layout under Carlito: Mono draws no caption on a flat button under 23 px.
+        <Test> Public Sub WelcomeButtonsShowTheirCaptions()
+            Using watch As New MessageBoxWatch, welcome As New ED_Welcome.frmWelcome
+                welcome.Show()
+                For Each name As String In {"btnFinish", "btnRegistration", "btnCreateConnections", "btnQueryLocation"}
+                    Dim b As Control = welcome.Controls.Find(name, True)(0)
+                    Using bmp As New Drawing.Bitmap(b.Width, b.Height)
+                        b.DrawToBitmap(bmp, New Drawing.Rectangle(0, 0, b.Width, b.Height))
+                        Dim ink = From x In Enumerable.Range(3, b.Width - 6) From y In Enumerable.Range(3, b.Height - 6) Where bmp.GetPixel(x, y).GetBrightness < 0.6
+                        Assert.That(ink.Count, [Is].GreaterThan(0), name)
+                    End Using
+                Next
+            End Using
+        End Sub
+
         ' Registration refused (the stand-in never registers): Finish is offered, connections and query location stay shut.
         <Test> Public Sub WelcomeRefusedRegistrationShowsOnlyFinish()
             Using watch As New MessageBoxWatch, welcome As New ED_Welcome.frmWelcome, closer As New Timer With {.Interval = 100}
