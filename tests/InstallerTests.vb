@@ -70,6 +70,14 @@ Namespace Tests
             Assert.That(File.Exists(root & "/Office/Library/JalveMex.xla"))
             StringAssert.EndsWith("JalveMex.xla""", CStr(Registry.CurrentUser.OpenSubKey(excelKey).GetValue("OPEN")))
             StringAssert.StartsWith("Installation completed", File.ReadAllLines(inst & "InstallLog.txt").Last())
+            Assert.AreEqual({"exql.ini"}, Directory.GetFiles(product).Select(Function(f) Path.GetFileName(f)).Where(Function(f) f.ToLower = "exql.ini"), "one ini, the programs' own")
+        End Sub
+
+        ' An upgrade over an older ini that lacks later keys (DetailFirstWarning...) keeps what the ini held.
+        <Test> Public Sub UpgradeKeepsTheSettingsOfAnOlderIni()
+            File.WriteAllText(product & "/exql.ini", "[MiscSettings]" & vbCrLf & "ProxyAddress=proxy.local" & vbCrLf & "OnlineTimeout=30" & vbCrLf & "[SignOn]" & vbCrLf & "HostName=as400host" & vbCrLf & "UserID=bob" & vbCrLf)
+            Install()
+            Assert.That(File.ReadAllText(product & "/exql.ini"), Does.Contain("ProxyAddress=proxy.local").And.Contain("OnlineTimeout=30").And.Contain("HostName=as400host").And.Contain("UserID=bob"))
         End Sub
 
         <Test> Public Sub ReinstallUpdatesPersonalSettings()

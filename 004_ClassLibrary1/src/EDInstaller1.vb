@@ -458,10 +458,10 @@ Imports ExqlINIFile = JalveMex.cExqlINIFile
 
             If GlobalRefs.PublicDocumentsPath.EndsWith("\") Then
                 xla = GlobalRefs.PublicDocumentsPath + rm.GetString("Company_Name") & "\" _
-               + rm.GetString("ProductName") & "\EXQL.INI"
+               + rm.GetString("ProductName") & "\exql.ini"
             Else
                 xla = GlobalRefs.PublicDocumentsPath + "\" + rm.GetString("Company_Name") & "\" _
-               + rm.GetString("ProductName") & "\EXQL.INI"
+               + rm.GetString("ProductName") & "\exql.ini"
             End If
 
             ' Only the first character of OSVersion is read, so "6.1.7601" gives 6. A value of 6
@@ -511,7 +511,7 @@ Imports ExqlINIFile = JalveMex.cExqlINIFile
                                 sw.WriteLine("   Found Public folder for destination " & Now())
                                 tStr = xInst
                                 xla = GlobalRefs.PublicDocumentsPath & "\" & rm.GetString("Company_Name") & "\" _
-                                        & rm.GetString("ProductName") & "\EXQL.INI"
+                                        & rm.GetString("ProductName") & "\exql.ini"
                                 ' Overwrite is allowed so the older settings replace any copy
                                 ' already at the public path.
                                 File.Copy(tStr, xla, True)

@@ -118,8 +118,8 @@ Public Class cExqlINIFile
             InstalledPath = InstalledPath.Replace("C:\Analytics\QueryDesigner\bin", "C:\Program Files\" & rm.GetString("Company_Name"))
 
             NoRecordFound = objIniFile.GetString("MiscSettings", "NoRecordFound", "")
-            DetailFirstWarning = objIniFile.GetString("MiscSettings", "DetailFirstWarning", "")
-            DetailSubsqWarning = objIniFile.GetString("MiscSettings", "DetailSubsqWarning", "")
+            DetailFirstWarning = objIniFile.GetString("MiscSettings", "DetailFirstWarning", "500")
+            DetailSubsqWarning = objIniFile.GetString("MiscSettings", "DetailSubsqWarning", "1000")
             HostQueryLib = objIniFile.GetString("MiscSettings", "HostQueryLib", "")
             Internal = objIniFile.GetString("MiscSettings", "Internal", "")
 
