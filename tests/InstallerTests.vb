@@ -70,6 +70,14 @@ Namespace Tests
             Assert.That(File.Exists(root & "/Office/Library/JalveMex.xla"))
             StringAssert.EndsWith("JalveMex.xla""", CStr(Registry.CurrentUser.OpenSubKey(excelKey).GetValue("OPEN")))
             StringAssert.StartsWith("Installation completed", File.ReadAllLines(inst & "InstallLog.txt").Last())
+            Assert.AreEqual({"exql.ini"}, Directory.GetFiles(product).Select(Function(f) Path.GetFileName(f)).Where(Function(f) f.ToLower = "exql.ini"), "one ini, the programs' own")
+        End Sub
+
+        ' An upgrade over an older ini that lacks later keys (DetailFirstWarning...) keeps what the ini held.
+        <Test> Public Sub UpgradeKeepsTheSettingsOfAnOlderIni()
+            File.WriteAllText(product & "/exql.ini", "[MiscSettings]" & vbCrLf & "ProxyAddress=proxy.local" & vbCrLf & "OnlineTimeout=30" & vbCrLf & "[SignOn]" & vbCrLf & "HostName=as400host" & vbCrLf & "UserID=bob" & vbCrLf)
+            Install()
+            Assert.That(File.ReadAllText(product & "/exql.ini"), Does.Contain("ProxyAddress=proxy.local").And.Contain("OnlineTimeout=30").And.Contain("HostName=as400host").And.Contain("UserID=bob"))
         End Sub
 
         <Test> Public Sub ReinstallUpdatesPersonalSettings()
@@ -116,6 +124,21 @@ Namespace Tests
             End Using
             Assert.AreEqual({"Sales", "Northwind"}, cns.Connections.Select(Function(c) c.Name))
             StringAssert.EndsWith("Samples\Nwind.mdb", cns.Connections(1).DatabaseName)
+        End Sub
+
+        ' The window keeps its designed layout under Carlito: Mono draws no caption on a flat button under 23 px.
+        <Test> Public Sub WelcomeButtonsShowTheirCaptions()
+            Using watch As New MessageBoxWatch, welcome As New ED_Welcome.frmWelcome
+                welcome.Show()
+                For Each name As String In {"btnFinish", "btnRegistration", "btnCreateConnections", "btnQueryLocation"}
+                    Dim b As Control = welcome.Controls.Find(name, True)(0)
+                    Using bmp As New Drawing.Bitmap(b.Width, b.Height)
+                        b.DrawToBitmap(bmp, New Drawing.Rectangle(0, 0, b.Width, b.Height))
+                        Dim ink = From x In Enumerable.Range(3, b.Width - 6) From y In Enumerable.Range(3, b.Height - 6) Where bmp.GetPixel(x, y).GetBrightness < 0.6
+                        Assert.That(ink.Count, [Is].GreaterThan(0), name)
+                    End Using
+                Next
+            End Using
         End Sub
 
         ' Registration refused (the stand-in never registers): Finish is offered, connections and query location stay shut.
