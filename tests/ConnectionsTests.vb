@@ -137,6 +137,7 @@ Namespace Tests
         End Sub
 
         <Test> Public Sub SavesATypedConnectionAndReadsItBack()
+            File.Delete(xmlFile) ' the first connection of a new installation
             Run(Sub(f)
                     NewDSN(f, "Postgres", "EDPG", "edtest")
                     Assert.That(C(Of ComboBox)(f, "cboDSN").Items, Does.Contain("EDPG").And.Contain("EDMY"), "DSNs of /etc/odbc.ini")

@@ -90,7 +90,8 @@ Partial Public Class frmConnections
         If File.Exists(FilePath) Then
             objQDConnections = SerializableData.Load(FilePath, GetType(cDataConnections))
         Else
-            objQDConnections = New cDataConnections
+            ' No file yet: an empty list, which Save's duplicate check can walk.
+            objQDConnections = New cDataConnections With {.Connections = {}}
         End If
         testconnection = New cDataConnections.cDataConnection
         ' No connection is loaded yet: an empty lbl_ID makes Save add a new one and Exit not prompt.
