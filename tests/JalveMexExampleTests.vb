@@ -1,6 +1,3 @@
-Imports System.Xml.Serialization
-Imports JalveMex
-
 Namespace Tests
 
     ''' <summary>
@@ -11,24 +8,7 @@ Namespace Tests
         <Test> Public Sub ExqPrintsTheValueAndPutsItInTheActiveCell()
             Dim docs As String = Path.Combine(Path.GetTempPath(), "edexample-" & Guid.NewGuid.ToString("N"))
             Dim dash As String = docs & "/Fabrikam Works/Executive Dash"
-            Directory.CreateDirectory(dash & "/Application Data")
-            Directory.CreateDirectory(dash & "/Queries")
-            Dim cns As New cDataConnections
-            Dim i As Integer = cns.AddConnection()
-            With cns.Connections(i)
-                .Name = "PG"
-                .DatabaseType = cDataConnections.cDatabaseType.SystemDSN
-                .Syntaxtype = cDataConnections.cSyntaxType.MySql
-                .SYSTEMDSN = "EDPG"
-                .UserName = "edtest"
-                .Password = "edtest"
-            End With
-            Save(cns, dash & "/Application Data/QDConnections.xml")
-            Save(New QDQuery With {.QueryTitle = "Customers", .ThisConnectionName = "PG", .ThisConnectionType = "SystemDSN", .SummaryAutoGenerate = False,
-                 .StoredEXQSql = "SELECT COUNT(*) FROM customers WHERE city &SParm01",
-                 .QDSelectedFields = {New QDQuery.QDSelectedField("customers", "city", True) With {
-                    .FieldDataType = QDQuery.QDTable.FieldType.TextField, .QDFieldCriteria = {New QDQuery.QDCriteria("&SParm01")}}}},
-                 dash & "/Queries/Customers.edq")
+            JalveMexJobsTests.LayDownCustomersOnPostgres(dash)
 
             Dim run As New ProcessStartInfo("mono", "JalveMexExample.exe EXQ Customers.edq Berlin") With {
                 .WorkingDirectory = TestContext.CurrentContext.TestDirectory, .UseShellExecute = False, .RedirectStandardOutput = True}
@@ -41,12 +21,6 @@ Namespace Tests
                             [Is].EqualTo({"licence: Evaluation", "EXQ -> 1", "Sheet1 row 1: 1"}))
             End Using
             Directory.Delete(docs, True)
-        End Sub
-
-        Private Shared Sub Save(ByVal o As Object, ByVal file As String)
-            Using w As New StreamWriter(file)
-                Call New XmlSerializer(o.GetType).Serialize(w, o)
-            End Using
         End Sub
     End Class
 

@@ -15,10 +15,8 @@ Namespace Tests
         Private docs As String
         Private EXQL As EXQLAction
 
-        <OneTimeSetUp> Public Sub StartWithThePostgresConnection()
-            docs = Path.Combine(Path.GetTempPath(), "edjobs-" & Guid.NewGuid.ToString("N"))
-            Environment.SetEnvironmentVariable("COMMON_DOCUMENTS", docs)
-            Dim product As String = docs & "/Fabrikam Works/Executive Dash"
+        ''' <summary>The SystemDSN connection PG (EDPG) and the query Customers.EDQ on it, under the product folder.</summary>
+        Friend Shared Function LayDownCustomersOnPostgres(ByVal product As String) As QDQuery
             Directory.CreateDirectory(product & "/Application Data")
             Directory.CreateDirectory(product & "/Queries")
             Dim cns As New cDataConnections
@@ -38,6 +36,14 @@ Namespace Tests
                     .FieldDataType = QDQuery.QDTable.FieldType.TextField, .QDFieldCriteria = {New QDQuery.QDCriteria("&SParm01")}}},
                  .DetailAutoGenerate = False, .StoredDetailSQL = "SELECT id, name, city FROM customers ORDER BY id", .NumRecsToReturn = 2}
             Save(q, product & "/Queries/Customers.EDQ")
+            Return q
+        End Function
+
+        <OneTimeSetUp> Public Sub StartWithThePostgresConnection()
+            docs = Path.Combine(Path.GetTempPath(), "edjobs-" & Guid.NewGuid.ToString("N"))
+            Environment.SetEnvironmentVariable("COMMON_DOCUMENTS", docs)
+            Dim product As String = docs & "/Fabrikam Works/Executive Dash"
+            Dim q As QDQuery = LayDownCustomersOnPostgres(product)
             ' Two more queries of the same SQL, with the parameter described, for the query limit and the formula assistant.
             q.ParamCollection = New QDQuery.QParametersCollection From {New QDQuery.QParameter With {.ParamSQLID = 1, .ParamDesc = "City"}}
             For Each name As String In {"Cities", "Towns"}
