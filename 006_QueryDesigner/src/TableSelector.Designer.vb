@@ -147,7 +147,8 @@ Partial Class TableSelector
         '
         Me.ImageList1.ImageStream = CType(resources.GetObject("ImageList1.ImageStream"), System.Windows.Forms.ImageListStreamer)
         Me.ImageList1.TransparentColor = System.Drawing.Color.Transparent
-        ' No keys are named: the placeholder resources hold no ImageStream, so the list is empty.
+        Me.ImageList1.Images.SetKeyName(0, "")
+        Me.ImageList1.Images.SetKeyName(1, "")
         '
         'txt_StartsWith
         '
