@@ -21,6 +21,7 @@ Public Class RibbonForm2
         Else
             gConnectionsFile = ExqlINI.InstalledPath & "\Application Data\QDConnections.xml"
         End If
+        ThisQuery = New QDQuery ' the connection test and the lookups fill an open query
     End Sub
 
     ''' <summary>
