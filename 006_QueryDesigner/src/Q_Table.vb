@@ -741,9 +741,9 @@ ExitThisSub:
         RefillSelectedFields(Parent.Parent.Parent.Parent.Parent)
         DrawAllRelationships(Parent.Parent.Parent.Parent.Parent, Parent)
 
-        ' Dispose comes last because the calls above walk the Parent chain, which is no longer
-        ' available once the control is disposed.
-        Me.Dispose()
+        ' Dispose waits until the menu's click is done: the title's mouse-up that follows it under
+        ' Mono walks the Parent chain, which is no longer available once the control is disposed.
+        Me.BeginInvoke(New MethodInvoker(AddressOf Dispose))
 
     End Sub
 
@@ -965,12 +965,12 @@ ExitThisSub:
                 ListBox1.Items.Clear()
                 ' Added Jan, 2008 for new keyfield array
                 ThisQuery.QDTables(IndexToQueryTables).KeyFields = Nothing
+                ThisQuery.QDTables(IndexToQueryTables).FieldTypes = Nothing ' the types are added again below, one per field
                 For y = 0 To ThisQuery.QDTables(IndexToQueryTables).FieldNames.GetUpperBound(0)
                     ListBox1.Items.Add(ThisQuery.QDTables(IndexToQueryTables).FieldNames(y))
                     SetFieldNames(ThisQuery.QDTables(IndexToQueryTables).FieldNames(y))
                     SetFieldPrecision(ThisQuery.QDTables(IndexToQueryTables).F_Precision(y))
                     SetFieldDescriptions(ThisQuery.QDTables(IndexToQueryTables).F_Description(y))
-                    SetFieldType(ThisQuery.QDTables(IndexToQueryTables).FieldTypes(y))
                     ' When no key data is available, only the local array gets a False entry,
                     ' which keeps Keyfields one entry per field.
                     If Not ThisQuery.QDAvailFieldsKey Is Nothing Then
