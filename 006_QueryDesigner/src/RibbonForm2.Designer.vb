@@ -239,12 +239,12 @@ Partial Class RibbonForm2
         '
         'OpenFileDialog1
         '
-        Me.OpenFileDialog1.Filter = "Queries (*.edq)|*.edq"
+        Me.OpenFileDialog1.Filter = "Queries (*.EDQ)|*.EDQ;*.edq"
         '
         'SaveFileDialog1
         '
-        Me.SaveFileDialog1.DefaultExt = "edq"
-        Me.SaveFileDialog1.Filter = "Queries (*.edq)|*.edq"
+        Me.SaveFileDialog1.DefaultExt = "EDQ"
+        Me.SaveFileDialog1.Filter = "Queries (*.EDQ)|*.EDQ"
         '
         'RibbonForm2
         '
