@@ -34,6 +34,7 @@ Partial Public Class frm_DashAdHocs
     Private frmLoading As Boolean = False
     Dim ThisIndex As Integer
     Private ThisAdhoc As JalveMex.EDAdHoc.DrillDown
+    Private PickedQuery As QDQuery ' the query picked in a list, read aside from the designer's ThisQuery
 
     Private Sub sb_Done_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles sb_Done.Click
         Me.Close()
@@ -411,9 +412,9 @@ Partial Public Class frm_DashAdHocs
             'now if a query is loaded, then from those parameters
             'fill the label text, and enable the corresponding CBE
             'Using the SQLID of the parameter as the key
-            If GlobalVariables.ThisQuery Is Nothing Then Exit Sub
+            If PickedQuery Is Nothing Then Exit Sub
             ' ParamSQLID 1 to 10 maps to slots p1 to p10. Other ids get no slot.
-            For Each tObj As QDQuery.QParameter In GlobalVariables.ThisQuery.ParamCollection
+            For Each tObj As QDQuery.QParameter In PickedQuery.ParamCollection
                 Select Case tObj.ParamSQLID
                     Case 1
                         lbl_p1.Text = tObj.ParamDesc
@@ -479,8 +480,7 @@ Partial Public Class frm_DashAdHocs
 
             'ok, now we have the QueryFileName
             'let's load up the query
-            GlobalVariables.ThisQuery = New QDQuery
-            GlobalVariables.XMLToQuery(_FN)
+            PickedQuery = GlobalVariables.XMLToTmpQuery(_FN)
             FillParmLabels()
         End If
         ' ThisAdhoc must already be set here. A change counts as an edit only outside loading
@@ -492,11 +492,11 @@ Partial Public Class frm_DashAdHocs
 
     Private Sub FillAvailableFields()
         ClearAllUseCBEs()
-        If Not GlobalVariables.ThisQuery.QDSelectedFields Is Nothing Then
-            ' At this point ThisQuery is the parent (drill-from) query, so every use combo
+        If Not PickedQuery.QDSelectedFields Is Nothing Then
+            ' At this point PickedQuery is the parent (drill-from) query, so every use combo
             ' lists the parent's columns. The labels still name the child query's parameters.
             ' The alias is preferred when one is set.
-            For Each aField As QDQuery.QDSelectedField In GlobalVariables.ThisQuery.QDSelectedFields
+            For Each aField As QDQuery.QDSelectedField In PickedQuery.QDSelectedFields
                 Dim FieldName As String
                 If aField.AliasName.Length > 0 Then
                     FieldName = aField.AliasName
@@ -594,8 +594,7 @@ Partial Public Class frm_DashAdHocs
 
                 'ok, now we have the QueryFileName
                 'let's load up the query
-                GlobalVariables.ThisQuery = New QDQuery
-                GlobalVariables.XMLToQuery(_FN)
+                PickedQuery = GlobalVariables.XMLToTmpQuery(_FN)
                 'fill the use combo boxes with the query's fields
                 FillAvailableFields()
                 ' This restores the columns already stored for this parent, after
