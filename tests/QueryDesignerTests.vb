@@ -34,6 +34,12 @@ Namespace Tests
                 Call New XmlSerializer(GetType(QueryDesigner.cDataConnections)).Serialize(w, cns)
             End Using
             StartAsTheSplashDoes()
+            AddHandler Application.ThreadException, AddressOf Thrown
+        End Sub
+
+        ' An exception in a window's message (a paint, a click) is a failure as a message box is.
+        Private Sub Thrown(sender As Object, e As ThreadExceptionEventArgs)
+            Boxes.Shown.Add("Exception: " & e.Exception.Message)
         End Sub
 
         ' Apart, so the designer's globals are first touched after COMMON_DOCUMENTS is set.
@@ -54,6 +60,7 @@ Namespace Tests
         End Sub
 
         <OneTimeTearDown> Public Sub CleanUp()
+            RemoveHandler Application.ThreadException, AddressOf Thrown
             Boxes.Dispose()
             If Designer IsNot Nothing Then Designer.Close()
             Directory.Delete(docs, True)
@@ -64,36 +71,77 @@ Namespace Tests
         End Function
 
         ''' <summary>
-        ''' frmNewQuery on EDPG, TableSelector listing the database's tables, customers added to the
-        ''' layout and two of its fields picked.
+        ''' Menu > New Query: frmNewQuery on EDPG, then customers added from the TableSelector, and
+        ''' two of its fields picked.
         ''' </summary>
         Private Sub NewCustomersQuery()
-            Dim nq As New frmNewQuery
-            nq.Show()
-            nq.txtQueryName.Text = "Customers"
-            nq.lb_Connections.SelectedIndex = nq.lb_Connections.FindStringExact("EDPG")
-            nq.Btn_OK.PerformClick()
-            Dim ts As New TableSelector(False)
-            ts.Show()
-            ts.ListBox1.SelectedIndex = ts.ListBox1.FindString("customers")
-            ts.btn_add.PerformClick()
-            AddTabletoLayout(TempTableName, Designer)
-            ThisQuery.AddSelectedField(TempTableName, "name", "(none)", True, "", "Group By", QDQuery.QDTable.FieldType.TextField)
-            ThisQuery.AddSelectedField(TempTableName, "city", "(none)", True, "", "Group By", QDQuery.QDTable.FieldType.TextField)
+            ' The open query's boxes go first: their painting needs the connection that New Query drops.
+            For Each Box As Q_Table In Designer.pnlLayout.Controls.OfType(Of Q_Table).ToArray()
+                Box.Dispose()
+            Next
+            Using a As New Answer("frmNewQuery", Sub(f)
+                                                     With CType(f, frmNewQuery)
+                                                         .txtQueryName.Text = "Customers"
+                                                         .lb_Connections.SelectedIndex = .lb_Connections.FindStringExact("EDPG")
+                                                         .Btn_OK.PerformClick()
+                                                     End With
+                                                 End Sub)
+                AddCustomers(AddressOf Designer.barNewQuery.PerformClick)
+            End Using
+            ThisQuery.AddSelectedField("customers", "name", "(none)", True, "", "Group By", QDQuery.QDTable.FieldType.TextField)
+            ThisQuery.AddSelectedField("customers", "city", "(none)", True, "", "Group By", QDQuery.QDTable.FieldType.TextField)
             RefillSelectedFields(Designer)
         End Sub
 
+        ''' <summary>
+        ''' The TableSelector that Click opens, painted: customers added, then Done when it shows again.
+        ''' </summary>
+        Private Sub AddCustomers(ByVal Click As Action)
+            Dim Added As Boolean
+            Using a As New Answer("TableSelector", Sub(f)
+                                                       Dim ts As TableSelector = CType(f, TableSelector)
+                                                       ts.Refresh()
+                                                       If Added Then ts.Btn_cancel.PerformClick() : Return
+                                                       ts.ListBox1.SelectedIndex = ts.ListBox1.FindString("customers")
+                                                       ts.btn_add.PerformClick()
+                                                       Added = True
+                                                   End Sub)
+                Click()
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' The start, and Test Connection from the Connections button before any query is open.
+        ''' </summary>
         <Test, Order(1)> Public Sub StartsAsEvaluationWithTheMainWindow()
             Assert.That(Boxes.Shown, [Is].Empty, "message boxes")
             Assert.That(LicenseType, [Is].EqualTo("Evaluation"))
             Assert.That(Designer IsNot Nothing AndAlso Designer.Visible, "main window shown")
+            Dim Status As String = ""
+            Using a As New Answer("ConnectionManagement", Sub(f)
+                                                              With CType(f, ConnectionManagement)
+                                                                  .lb_Connections.SelectedIndex = .lb_Connections.FindStringExact("EDPG")
+                                                                  .btn_TestConnection.PerformClick()
+                                                                  Status = .txt_Status.Text
+                                                                  .Close()
+                                                              End With
+                                                          End Sub)
+                Designer.barConnections.PerformClick()
+            End Using
+            StringAssert.Contains("Found 1 tables", Status)
         End Sub
 
         <Test, Order(2)> Public Sub NewQueryOnALocalTableGivesRunnableSql()
             NewCustomersQuery()
             Assert.That(Boxes.Shown, [Is].Empty, "message boxes")
             Assert.That(ThisConnection.Name, [Is].EqualTo("EDPG"))
-            Assert.That(Designer.pnlLayout.Controls.OfType(Of Q_Table).Single.Label1.Text, [Is].EqualTo(TempTableName))
+            Dim Title As Label = Designer.pnlLayout.Controls.OfType(Of Q_Table).Single.Label1
+            Assert.That(Title.Text, [Is].EqualTo("customers"))
+            ' The title is written in white: what is drawn behind it must not be white too.
+            Using b As New Drawing.Bitmap(Title.Width, Title.Height)
+                Title.DrawToBitmap(b, New Drawing.Rectangle(Drawing.Point.Empty, b.Size))
+                Assert.That(b.GetPixel(1, b.Height - 2).ToArgb, [Is].Not.EqualTo(Drawing.Color.White.ToArgb), "title bar")
+            End Using
             Dim sql As String = SqlBox()
             StringAssert.Contains("name", sql)
             StringAssert.Contains("customers", sql)
@@ -126,8 +174,9 @@ Namespace Tests
         End Sub
 
         ''' <summary>
-        ''' Answers the windows of one kind (message boxes unless told) shown while it lives, as a
-        ''' user would: a message box with the button given, another window with the action.
+        ''' Answers the windows of one kind (message boxes unless told) shown while it lives, once
+        ''' they are no longer busy, as a user would: a message box with the button given, another
+        ''' window with the action.
         ''' </summary>
         Private Class Answer
             Implements IDisposable
@@ -144,7 +193,7 @@ Namespace Tests
                 Ticker.Start()
             End Sub
             Private Sub Ticker_Tick(sender As Object, e As EventArgs) Handles Ticker.Tick
-                For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType.Name = Kind And x.Visible And Not Answered.Contains(x)).ToArray()
+                For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType.Name = Kind And x.Visible And x.Cursor IsNot Cursors.WaitCursor And Not Answered.Contains(x)).ToArray()
                     Answered.Add(f) : Asked.Add(f.Text)
                     Reply(f)
                 Next
@@ -197,13 +246,8 @@ Namespace Tests
         ''' the box removed again.
         ''' </summary>
         <Test, Order(6)> Public Sub TablesAreJoinedEditedRefreshedMovedAndRemoved()
-            Designer.pnlLayout.Controls.Clear()
             NewCustomersQuery()
-            Dim ts As New TableSelector(False)
-            ts.Show()
-            ts.ListBox1.SelectedIndex = ts.ListBox1.FindString("customers")
-            ts.btn_add.PerformClick()
-            AddTabletoLayout(TempTableName, Designer)
+            AddCustomers(AddressOf Designer.barAddTable.PerformClick)
             Dim t() As Q_Table = Designer.pnlLayout.Controls.OfType(Of Q_Table).ToArray()
             ' The press on a field fills tfpair and starts DoDragDrop, which waits for the mouse.
             tfpair = New TnFnPair With {.FieldName = "id", .TableName = t(1).Label1.Text, .TableGUID = t(1).TableID}
@@ -220,6 +264,7 @@ Namespace Tests
             StringAssert.Contains("LEFT", BuildSQLStatement(Designer).ToUpper)
             t(1).mnu_RefreshFieldNames.PerformClick()
             Assert.That(t(1).ListBox1.Items, Has.Member("city"))
+            Assert.That(t(1).FieldType, [Is].EqualTo({QDQuery.QDTable.FieldType.Unknown, QDQuery.QDTable.FieldType.NumberField, QDQuery.QDTable.FieldType.TextField, QDQuery.QDTable.FieldType.TextField}), "types of *, id, name, city")
             Using a As New Answer("frm_LibSelect", Sub(f)
                                                         CType(f, frm_LibSelect).lb_Libraries.SelectedIndex = 0
                                                         CType(f, frm_LibSelect).btn_OK.PerformClick()
@@ -227,7 +272,21 @@ Namespace Tests
                 t(1).mnu_ChangeLib.PerformClick()
                 Assert.That(t(1).Label1.Text, [Is].EqualTo("public.customers"))
             End Using
-            t(1).MenuItem1.PerformClick()
+            ' Remove Table with the mouse: a right click on the title, then the menu's last item.
+            Dim p As Drawing.Point = t(1).Label1.PointToScreen(New Drawing.Point(30, 8))
+            Dim Pick As New Windows.Forms.Timer With {.Interval = 300}
+            AddHandler Pick.Tick, Sub()
+                                      Pick.Stop()
+                                      ClickAt(p + New Drawing.Size(40, 56), 1)
+                                  End Sub
+            Pick.Start()
+            ClickAt(p, 3)
+            Dim Until As Date = Now.AddSeconds(10)
+            While Not t(1).IsDisposed And Now < Until
+                Application.DoEvents()
+            End While
+            Pick.Dispose()
+            Assert.That(t(1).IsDisposed, "box removed")
             Assert.That(ThisQuery.QDTables.Length, [Is].EqualTo(1))
             Assert.That(ThisQuery.QDRelationships, [Is].Null.Or.Empty)
             Assert.That(Boxes.Shown, [Is].Empty, "message boxes")
@@ -237,7 +296,6 @@ Namespace Tests
         ''' frmSummaryType from the main window's Summary Type button: Max for the focused field.
         ''' </summary>
         <Test, Order(7)> Public Sub SummaryTypeOfTheFocusedField()
-            Designer.pnlLayout.Controls.Clear()
             NewCustomersQuery()
             Designer.TreeList1.FocusedNode = Designer.TreeList1.Nodes(0)
             Using a As New Answer("frmSummaryType", Sub(f)
@@ -285,12 +343,15 @@ Namespace Tests
         End Sub
 
         ''' <summary>
-        ''' frm_DashAdHocs from the main window's Ad Hocs button: a drilldown to the saved customers
-        ''' query added and saved to the ad hoc file.
+        ''' The query saved by Menu > Save Query, then frm_DashAdHocs from the main window's Ad Hocs
+        ''' button: a drilldown to it added and saved to the ad hoc file, the designer's query kept.
         ''' </summary>
         <Test, Order(9)> Public Sub AdHocDrilldownIsAddedAndSaved()
             Directory.CreateDirectory(ExqlINI.DefaultFolderForEDQs)
-            QueryToXML(ExqlINI.DefaultFolderForEDQs & "\Customers.EDQ")
+            Using a As New Answer("DialogForm", Sub(f) CType(f.AcceptButton, Button).PerformClick())
+                Designer.barSaveQuery.PerformClick()
+            End Using
+            Dim Open As QDQuery = ThisQuery
             Using a As New Answer("frm_DashAdHocs", Sub(f)
                                                        With CType(f, frm_DashAdHocs)
                                                            .sb_New.PerformClick()
@@ -307,6 +368,7 @@ Namespace Tests
             Assert.That(Boxes.Shown, [Is].EqualTo({"Save Complete: OK"}))
             Boxes.Shown.Clear()
             Assert.That(EXQL.TheseAdhocs.DrillDowns.Single.DrilltoQueryName, [Is].EqualTo("Customers.EDQ"))
+            Assert.That(ThisQuery, [Is].SameAs(Open), "the designer's query")
             StringAssert.Contains("By city", File.ReadAllText(Directory.GetFiles(ExqlINI.ExqlMast, "EDashAdHocs*.xml").Single))
         End Sub
 
@@ -335,6 +397,26 @@ Namespace Tests
                 StringAssert.StartsWith("Query Designer V", a.Asked.Single)
             End Using
             Assert.That(Boxes.Shown, [Is].Empty, "message boxes")
+        End Sub
+
+        <Runtime.InteropServices.DllImport("libX11.so.6")> Private Shared Function XOpenDisplay(ByVal Name As IntPtr) As IntPtr
+        End Function
+        <Runtime.InteropServices.DllImport("libX11.so.6")> Private Shared Function XFlush(ByVal Display As IntPtr) As Integer
+        End Function
+        <Runtime.InteropServices.DllImport("libXtst.so.6")> Private Shared Function XTestFakeMotionEvent(ByVal Display As IntPtr, ByVal Screen As Integer, ByVal X As Integer, ByVal Y As Integer, ByVal Delay As ULong) As Integer
+        End Function
+        <Runtime.InteropServices.DllImport("libXtst.so.6")> Private Shared Function XTestFakeButtonEvent(ByVal Display As IntPtr, ByVal Button As UInteger, ByVal Press As Boolean, ByVal Delay As ULong) As Integer
+        End Function
+
+        ''' <summary>
+        ''' A click of a mouse button at a point of the screen, made by the X server (XTest) as a user's is.
+        ''' </summary>
+        Private Shared Sub ClickAt(ByVal p As Drawing.Point, ByVal Button As UInteger)
+            Static d As IntPtr = XOpenDisplay(IntPtr.Zero)
+            XTestFakeMotionEvent(d, -1, p.X, p.Y, 0)
+            XTestFakeButtonEvent(d, Button, True, 0)
+            XTestFakeButtonEvent(d, Button, False, 0)
+            XFlush(d)
         End Sub
 
         <Test> Public Sub NamesThatNeedBrackets()
