@@ -140,7 +140,7 @@ Namespace Tests
             ' The title is written in white: what is drawn behind it must not be white too.
             Using b As New Drawing.Bitmap(Title.Width, Title.Height)
                 Title.DrawToBitmap(b, New Drawing.Rectangle(Drawing.Point.Empty, b.Size))
-                Assert.That(b.GetPixel(1, b.Height - 2).ToArgb, [Is].Not.EqualTo(Drawing.Color.White.ToArgb), "title bar")
+                Assert.That(b.GetPixel(b.Width - 20, b.Height / 2).ToArgb, [Is].Not.EqualTo(Drawing.Color.White.ToArgb), "title bar")
             End Using
             Dim sql As String = SqlBox()
             StringAssert.Contains("name", sql)
