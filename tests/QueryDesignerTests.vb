@@ -96,12 +96,13 @@ Namespace Tests
         ''' <summary>
         ''' The TableSelector that Click opens, painted: customers added, then Done when it shows again.
         ''' </summary>
-        Private Sub AddCustomers(ByVal Click As Action)
+        Private Sub AddCustomers(ByVal Click As Action, Optional ByVal Library As String = Nothing)
             Dim Added As Boolean
             Using a As New Answer("TableSelector", Sub(f)
                                                        Dim ts As TableSelector = CType(f, TableSelector)
                                                        ts.Refresh()
                                                        If Added Then ts.Btn_cancel.PerformClick() : Return
+                                                       If Library IsNot Nothing Then ts.cboLibrary.Text = Library
                                                        ts.ListBox1.SelectedIndex = ts.ListBox1.FindString("customers")
                                                        ts.btn_add.PerformClick()
                                                        Added = True
@@ -516,16 +517,9 @@ Namespace Tests
         ''' A table picked in TableSelector with a library (schema) gets its fields in its box.
         ''' </summary>
         <Test, Order(32)> Public Sub TablePickedWithALibraryListsItsFields()
-            Designer.pnlLayout.Controls.Clear()
             NewCustomersQuery()
-            Dim ts As New TableSelector(False)
-            ts.Show()
-            ts.cboLibrary.Text = "public"
-            ts.ListBox1.SelectedIndex = ts.ListBox1.FindString("customers")
-            ts.btn_add.PerformClick()
-            AddTabletoLayout(TempTableName, Designer)
-            Dim t As Q_Table = Designer.pnlLayout.Controls.OfType(Of Q_Table).Last
-            Assert.That(t.Label1.Text, [Is].EqualTo("public.customers"))
+            AddCustomers(AddressOf Designer.barAddTable.PerformClick, "public")
+            Dim t As Q_Table = Designer.pnlLayout.Controls.OfType(Of Q_Table).Single(Function(b) b.Label1.Text = "public.customers")
             Assert.That(t.ListBox1.Items, Has.Member("city"))
             LastLib = ""
             Assert.That(Boxes.Shown, [Is].Empty, "message boxes")

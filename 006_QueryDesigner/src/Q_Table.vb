@@ -785,6 +785,8 @@ ExitThisSub:
             Dim sFormat1 As New StringFormat
             sFormat1.Alignment = StringAlignment.Near
             e.Graphics.DrawString(szTitle, TitleText, Brush, szText, sFormat1)
+            ' Released here: under Mono a font finalized on the finalizer thread while a paint runs crashes GDI+.
+            TitleText.Dispose() : Brush.Dispose() : sFormat1.Dispose()
             ' Keeps the Search label as wide as the title text area.
             Label2.Width = TextWidth
         Catch ex As Exception

@@ -145,7 +145,9 @@ Namespace DevExpress.XtraTreeList
             Dim node = TryCast(e.Node, TreeListNode), cols = ShownColumns()
             If node Is Nothing OrElse cols.Count = 0 OrElse e.Bounds.Height = 0 Then e.DrawDefault = True : Return
             Dim selected = node Is SelectedNode
-            e.Graphics.FillRectangle(If(selected, SystemBrushes.Highlight, New SolidBrush(BackColor)), New Rectangle(e.Bounds.X, e.Bounds.Y, Math.Max(0, ClientSize.Width - e.Bounds.X), e.Bounds.Height))
+            Using back As New SolidBrush(If(selected, SystemColors.Highlight, BackColor))
+                e.Graphics.FillRectangle(back, New Rectangle(e.Bounds.X, e.Bounds.Y, Math.Max(0, ClientSize.Width - e.Bounds.X), e.Bounds.Height))
+            End Using
             For k = 0 To cols.Count - 1
                 Dim r = CellBounds(e.Bounds.X, e.Bounds.Y, e.Bounds.Height, k, cols.Count)
                 TextRenderer.DrawText(e.Graphics, Convert.ToString(node.Item(cols(k))), Font, r, If(selected, SystemColors.HighlightText, ForeColor), TextFormatFlags.Left Or TextFormatFlags.VerticalCenter Or TextFormatFlags.EndEllipsis Or TextFormatFlags.NoPrefix)
