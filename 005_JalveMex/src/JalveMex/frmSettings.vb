@@ -297,12 +297,9 @@ Public Class frmSettings
     End Sub
 
     Private Sub OpenFileDialog1_FileOk(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles OpenFileDialog1.FileOk
-        If chk_EnforceFileSystemView.Checked = False Then
-            ' Keeps only the folder. For example, "C:\Data\exqlmast.mdb" becomes "C:\Data".
-            txt_MastLoc.Text = IO.Path.GetDirectoryName(OpenFileDialog1.FileName)
-        Else
-            txt_MastLoc.Text = IO.Path.GetDirectoryName(OpenFileDialog1.FileName)
-        End If
+        ' Keeps only the folder of exqlmast.mdb or, in file-system view, of QDConnections.xml. For example,
+        ' "C:\Data\exqlmast.mdb" becomes "C:\Data".
+        txt_MastLoc.Text = IO.Path.GetDirectoryName(OpenFileDialog1.FileName)
 
     End Sub
 
