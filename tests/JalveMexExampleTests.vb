@@ -10,7 +10,7 @@ Namespace Tests
             Dim dash As String = docs & "/Fabrikam Works/Executive Dash"
             JalveMexJobsTests.LayDownCustomersOnPostgres(dash)
 
-            Dim run As New ProcessStartInfo("mono", "JalveMexExample.exe EXQ Customers.edq Berlin") With {
+            Dim run As New ProcessStartInfo("mono", "JalveMexExample.exe EXQ Customers.EDQ Berlin") With {
                 .WorkingDirectory = TestContext.CurrentContext.TestDirectory, .UseShellExecute = False, .RedirectStandardOutput = True}
             run.EnvironmentVariables("COMMON_DOCUMENTS") = docs
             run.EnvironmentVariables("MONO_IOMAP") = "all"

@@ -74,12 +74,10 @@ Namespace Tests
         ''' Menu > New Query: frmNewQuery on EDPG, then customers added from the TableSelector, and
         ''' two of its fields picked.
         ''' </summary>
+        Private BoxesUnderTheDialog As Integer
         Private Sub NewCustomersQuery()
-            ' The open query's boxes go first: their painting needs the connection that New Query drops.
-            For Each Box As Q_Table In Designer.pnlLayout.Controls.OfType(Of Q_Table).ToArray()
-                Box.Dispose()
-            Next
             Using a As New Answer("frmNewQuery", Sub(f)
+                                                     BoxesUnderTheDialog = Designer.pnlLayout.Controls.OfType(Of Q_Table).Count
                                                      With CType(f, frmNewQuery)
                                                          .txtQueryName.Text = "Customers"
                                                          .lb_Connections.SelectedIndex = .lb_Connections.FindStringExact("EDPG")
@@ -400,6 +398,35 @@ Namespace Tests
             Assert.That(Boxes.Shown, [Is].Empty, "message boxes")
         End Sub
 
+        ''' <summary>
+        ''' Menu > New Query over an open query of two tables: its boxes go before the dialog drops their connection
+        ''' (left under the dialog, each repaint of theirs shows an error box).
+        ''' </summary>
+        <Test, Order(12)> Public Sub NewQueryOverAnOpenQueryClearsItsBoxes()
+            NewCustomersQuery()
+            AddCustomers(AddressOf Designer.barAddTable.PerformClick)
+            NewCustomersQuery()
+            Assert.That(BoxesUnderTheDialog, [Is].EqualTo(0), "boxes under the dialog")
+            Assert.That(Designer.pnlLayout.Controls.OfType(Of Q_Table).Count, [Is].EqualTo(1))
+            Assert.That(Boxes.Shown, [Is].Empty, "message boxes")
+        End Sub
+
+        ''' <summary>
+        ''' A table box paints a field's type tag TableSpacing pixels in, the spacing the start read from the ini.
+        ''' </summary>
+        <Test, Order(13)> Public Sub TypeTagsStartTableSpacingIn()
+            Assert.That(TableSpacing, [Is].EqualTo(CInt(ExqlINI.TableSpacing)).And.GreaterThan(20))
+            Dim lb As ListBox = Designer.pnlLayout.Controls.OfType(Of Q_Table).First.ListBox1
+            Dim row As Drawing.Rectangle = lb.GetItemRectangle(lb.FindStringExact("city"))
+            Using b As New Drawing.Bitmap(lb.Width, lb.Height)
+                lb.DrawToBitmap(b, New Drawing.Rectangle(Drawing.Point.Empty, b.Size))
+                Dim Back As Integer = b.GetPixel(row.Right - 2, row.Y + row.Height \ 2).ToArgb
+                Dim Ink = Function(x0 As Integer, x1 As Integer) Enumerable.Range(x0, x1 - x0).Any(Function(x) Enumerable.Range(row.Y, row.Height).Any(Function(y) b.GetPixel(x, y).ToArgb <> Back))
+                Assert.That(Ink(TableSpacing - 8, TableSpacing), [Is].False, "just before the tag")
+                Assert.That(Ink(TableSpacing, TableSpacing + 30), "the tag")
+            End Using
+        End Sub
+
         <Runtime.InteropServices.DllImport("libX11.so.6")> Private Shared Function XOpenDisplay(ByVal Name As IntPtr) As IntPtr
         End Function
         <Runtime.InteropServices.DllImport("libX11.so.6")> Private Shared Function XFlush(ByVal Display As IntPtr) As Integer
@@ -494,22 +521,35 @@ Namespace Tests
         End Sub
 
         ''' <summary>
-        ''' The selected-fields grid edited in place as a user does (a click on a cell of the focused
-        ''' row, the text, Enter): sort and criteria are read back into the SQL by Summary Type.
+        ''' Cells of a row of the selected-fields grid edited as a user does: a click on the focused row's first cell
+        ''' opens its editor, which Esc closes, then per cell the arrow keys to it, Enter, the text, Enter.
+        ''' </summary>
+        Private Sub EditRow(ByVal Row As Integer, ByVal ParamArray KeysAndTexts() As String)
+            Designer.TreeList1.FocusedNode = Designer.TreeList1.Nodes(Row)
+            Dim r As Drawing.Rectangle = Designer.TreeList1.RectangleToScreen(Designer.TreeList1.Nodes(Row).Bounds)
+            Xdo("mousemove " & r.X + 4 & " " & r.Y + 8 & " click 1", "key Escape")
+            For i As Integer = 0 To KeysAndTexts.Length - 1 Step 2
+                Xdo("key " & KeysAndTexts(i) & " Return", "type """ & KeysAndTexts(i + 1) & """", "key Return")
+            Next
+        End Sub
+
+        ''' <summary>
+        ''' The selected-fields grid edited in place (cells in the code's order: Type, Field, Table, Group By, Sort, Sort
+        ''' Order, Visible, Criteria, five Or, Alias): visibility, sort, criteria and alias are read back into the SQL by
+        ''' Summary Type.
         ''' </summary>
         <Test, Order(31)> Public Sub SelectedFieldsAreEditedInTheGrid()
-            Designer.pnlLayout.Controls.Clear()
             NewCustomersQuery()
-            Designer.TreeList1.FocusedNode = Designer.TreeList1.Nodes(1)
-            Dim r As Drawing.Rectangle = Designer.TreeList1.RectangleToScreen(Designer.TreeList1.Nodes(1).Bounds)
-            ' A click on a cell of the focused row (cells of 110 pixels: Sort is the fifth, Criteria the sixth).
-            Xdo("mousemove " & r.X + 4 * 110 + 20 & " " & r.Y + 8 & " click 1", "type Descending", "key Return")
-            Xdo("mousemove " & r.X + 5 * 110 + 20 & " " & r.Y + 8 & " click 1", "type ""= 'Rome'""", "key Return")
+            EditRow(0, "Right Right Right Right Right Right", "False")
+            EditRow(1, "Right Right Right Right", "Descending", "Right Right Right", "= 'Rome'", "Right Right Right Right Right Right", "town")
             Using a As New Answer("frmSummaryType", Sub(f) CType(f, frmSummaryType).btn_Done.PerformClick())
                 Designer.barSummaryType.PerformClick()
             End Using
-            StringAssert.Contains("customers.city = 'Rome'", SqlBox())
-            StringAssert.Contains("ORDER BY customers.city DESC", SqlBox())
+            Dim sql As String = SqlBox()
+            StringAssert.DoesNotContain("customers.name", sql.Substring(0, sql.IndexOf("FROM")))
+            StringAssert.Contains("customers.city AS town", sql)
+            StringAssert.Contains("customers.city = 'Rome'", sql)
+            StringAssert.Contains("ORDER BY customers.city DESC", sql)
             Assert.That(Boxes.Shown, [Is].Empty, "message boxes")
         End Sub
 

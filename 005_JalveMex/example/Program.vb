@@ -1,8 +1,8 @@
 ' Does Excel's part for 005's EXQLAction, on the Excel stand-in: Excel runs with a workbook (a range named DETAIL at
 ' A3:C3, A1 active), its add-in creates EXQLAction and asks for the licence, and the worksheet function or macro
 ' named on the command line is called; "+" joins calls made in the same Excel session. See the README.
-'   JalveMexExample.exe EXQ Customers.edq Berlin
-'   JalveMexExample.exe BuildDetailList Customers.edq "" + FillAtRangeNameEXETXT DETAIL Y N A3
+'   JalveMexExample.exe EXQ Customers.EDQ Berlin
+'   JalveMexExample.exe BuildDetailList Customers.EDQ "" + FillAtRangeNameEXETXT DETAIL Y N A3
 Imports Microsoft.Office.Interop
 
 Module Program

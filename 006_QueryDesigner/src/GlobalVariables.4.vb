@@ -543,6 +543,7 @@ Partial Module GlobalVariables
             ' Release the bold path and collect garbage
             frm1.gpBold = Nothing
             GC.Collect()
+            GC.WaitForPendingFinalizers() ' GDI+ objects finalized while this thread paints corrupt libgdiplus' heap under Mono
 
         Catch ex As Exception
         End Try

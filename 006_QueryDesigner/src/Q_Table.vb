@@ -1144,6 +1144,7 @@ ExitThisSub:
 
             ' trying to free up memory on scroll
             GC.Collect()
+            GC.WaitForPendingFinalizers() ' GDI+ objects finalized while this thread paints corrupt libgdiplus' heap under Mono
 
         Catch ex As Exception
             MsgBox("A Critical Error has occured drawing the table", MsgBoxStyle.Critical, "Error in Q_Table_MouseMove event")

@@ -199,16 +199,32 @@ Partial Class RibbonForm2
         Me.colSort.Visible = True
         Me.colSort.VisibleIndex = 4
         Me.colSortOrder.Caption = "Sort Order"
+        Me.colSortOrder.Visible = True
+        Me.colSortOrder.VisibleIndex = 5
         Me.colVisible.Caption = "Visible"
+        Me.colVisible.Visible = True
+        Me.colVisible.VisibleIndex = 6
         Me.colCriteria.Caption = "Criteria"
         Me.colCriteria.Visible = True
-        Me.colCriteria.VisibleIndex = 5
+        Me.colCriteria.VisibleIndex = 7
         Me.colOr1.Caption = "Or"
+        Me.colOr1.Visible = True
+        Me.colOr1.VisibleIndex = 8
         Me.colOr2.Caption = "Or"
+        Me.colOr2.Visible = True
+        Me.colOr2.VisibleIndex = 9
         Me.colOr3.Caption = "Or"
+        Me.colOr3.Visible = True
+        Me.colOr3.VisibleIndex = 10
         Me.colOr4.Caption = "Or"
+        Me.colOr4.Visible = True
+        Me.colOr4.VisibleIndex = 11
         Me.colOr5.Caption = "Or"
+        Me.colOr5.Visible = True
+        Me.colOr5.VisibleIndex = 12
         Me.colAlias.Caption = "Alias"
+        Me.colAlias.Visible = True
+        Me.colAlias.VisibleIndex = 13
         Me.colDescription.Caption = "Description"
         '
         'treelistParameters

@@ -45,6 +45,7 @@ Public Class RibbonForm2
 
     Private Sub barNewQuery_ItemClick(ByVal sender As Object, ByVal e As ItemClickEventArgs) Handles barNewQuery.ItemClick
         CancelFunction = False
+        For Each Box As Control In pnlLayout.Controls.OfType(Of Q_Table).ToArray() : Box.Dispose() : Next ' they can't paint once the dialog drops their connection
         Dim frm As New frmNewQuery
         frm.ShowDialog()
         If CancelFunction Or ThisConnection Is Nothing Then Exit Sub

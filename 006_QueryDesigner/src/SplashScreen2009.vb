@@ -146,6 +146,7 @@ Public Class SplashScreen2009
             Application.DoEvents()
 
             Dim ExqlIniFile As String = ExqlINI.LoadINI
+            TableSpacing = ExqlINI.TableSpacing ' how far in the table boxes and the table picker draw their tags
 
             If ExqlINI.OnlineTimeout.Length < 1 Then
                 ExqlINI.OnlineTimeout = "5"

@@ -121,7 +121,6 @@ Namespace DevExpress.XtraTreeList
         Public Shadows Property BorderStyle As XtraEditors.Controls.BorderStyles
         Public Event FocusedNodeChanged As FocusedNodeChangedEventHandler
 
-        Private Const CellWidth As Integer = 110
         Private _cell As Integer, _clickOnFocused As Boolean, _editNode As TreeListNode, _editColumn As TreeListColumn, _oldValue As Object
         Private WithEvents Editor As New TextBox With {.Visible = False}
 
@@ -136,9 +135,16 @@ Namespace DevExpress.XtraTreeList
             Return Columns.Where(Function(c) c.Visible AndAlso c.VisibleIndex >= 0).OrderBy(Function(c) c.VisibleIndex).ToList()
         End Function
 
+        ' Cells of 110 pixels, narrower where that would put shown columns past the right edge (all stay in view, as
+        ' with DevExpress' AutoWidth).
+        Private Function CellWidth(x As Integer, count As Integer) As Integer
+            Return Math.Max(1, Math.Min(110, (ClientSize.Width - x) \ Math.Max(1, count)))
+        End Function
+
         ' Cell k of a row whose text starts at x (the last cell reaches the right edge).
         Private Function CellBounds(x As Integer, y As Integer, height As Integer, k As Integer, count As Integer) As Rectangle
-            Return New Rectangle(x + k * CellWidth, y, If(k = count - 1, Math.Max(CellWidth, ClientSize.Width - x - k * CellWidth), CellWidth), height)
+            Dim w = CellWidth(x, count)
+            Return New Rectangle(x + k * w, y, If(k = count - 1, Math.Max(w, ClientSize.Width - x - k * w), w), height)
         End Function
 
         Protected Overrides Sub OnDrawNode(e As DrawTreeNodeEventArgs)
@@ -165,7 +171,7 @@ Namespace DevExpress.XtraTreeList
             MyBase.OnNodeMouseClick(e)
             Dim count = ShownColumns().Count
             If Not OptionsBehavior.Editable OrElse e.Button <> MouseButtons.Left OrElse count = 0 OrElse e.X < e.Node.Bounds.X Then Return
-            _cell = Math.Min((e.X - e.Node.Bounds.X) \ CellWidth, count - 1)
+            _cell = Math.Min((e.X - e.Node.Bounds.X) \ CellWidth(e.Node.Bounds.X, count), count - 1)
             Invalidate()
             If _clickOnFocused Then ShowEditor()
         End Sub
