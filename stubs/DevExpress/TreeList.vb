@@ -135,10 +135,10 @@ Namespace DevExpress.XtraTreeList
             Return Columns.Where(Function(c) c.Visible AndAlso c.VisibleIndex >= 0).OrderBy(Function(c) c.VisibleIndex).ToList()
         End Function
 
-        ' Cells of 110 pixels, narrower where that would put shown columns past the right edge (all stay in view, as
-        ' with DevExpress' AutoWidth).
+        ' Cells of 110 pixels, narrower where that would put the count shown columns (at least one) past the right edge
+        ' (all stay in view, as with DevExpress' AutoWidth).
         Private Function CellWidth(x As Integer, count As Integer) As Integer
-            Return Math.Max(1, Math.Min(110, (ClientSize.Width - x) \ Math.Max(1, count)))
+            Return Math.Max(1, Math.Min(110, (ClientSize.Width - x) \ count))
         End Function
 
         ' Cell k of a row whose text starts at x (the last cell reaches the right edge).
