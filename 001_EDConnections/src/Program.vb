@@ -101,6 +101,8 @@ Public Module GlobalFunctions
         Catch ex As Exception
 
             MessageBox.Show("Error saving connections to XML File", "XML Error")
+        Finally
+            If oConnSWriter IsNot Nothing Then oConnSWriter.Close()
         End Try
     End Sub
 End Module
