@@ -27,8 +27,8 @@ Public Class frmAS400Login
 
         Next counter
         ' Splitting an empty list still gives one blank entry, so index 0 always exists. The saved
-        ' LibaryName is not reselected; the first library is always shown.
-        cbo_DatabaseLibName.SelectedIndex = 0
+        ' LibaryName is reselected when it is in the list; otherwise the first library is shown.
+        cbo_DatabaseLibName.SelectedIndex = Math.Max(0, cbo_DatabaseLibName.Items.IndexOf(Trim(testconnection.LibaryName)))
     End Sub
 
     Private Sub btnLogin_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnLogin.Click
