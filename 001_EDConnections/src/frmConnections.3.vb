@@ -57,7 +57,7 @@ Partial Public Class frmConnections
     Sub FillSQLDatabases()
         cboDatasource.Items.Clear()
         Try
-            Dim NetCon As New SqlConnection
+            Using NetCon As New SqlConnection
             NetCon.ConnectionString = "Data Source=" + testconnection.Datasource + ";User ID=" + testconnection.UserName + ";Password=" + testconnection.Password + ";"
             Dim Cmd As New SqlCommand
             Cmd.CommandType = CommandType.StoredProcedure
@@ -75,6 +75,7 @@ Partial Public Class frmConnections
             R.Close()
             NetCon.Close()
             NetCon.Close()
+            End Using
 
         Catch ex As Exception
 
