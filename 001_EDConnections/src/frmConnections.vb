@@ -245,6 +245,7 @@ Partial Public Class frmConnections
                     ' SAP.Functions object can still be created.
                     If testconnection.SAP_SapFunctions.connection Is Nothing = False Then
                         If testconnection.SAP_SapFunctions.connection.isconnected = 1 Then
+                            Cursor = Cursors.Default
                             Exit Sub
                         End If
                     End If
@@ -268,7 +269,10 @@ Partial Public Class frmConnections
                 If objConn Then
                     If testconnection.SAPConnection.IsConnected <> 1 Then
                         picTestResult.Image = ImageList.Images(1)
-                        Throw New Exception("Error connecting to SAP via SAP Login dialog")
+                        btnLog.Visible = True
+                        objSettings.txtLog.Text = "Connection string: " & vbNewLine & strConnString & vbNewLine & vbNewLine & "Error connecting to SAP via SAP Login dialog"
+                        Cursor = Cursors.Default
+                        Exit Sub
                     Else
                         picTestResult.Image = ImageList.Images(0)
                         ' The function module is registered on the functions object only after a
