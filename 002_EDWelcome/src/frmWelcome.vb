@@ -109,7 +109,7 @@ Public Class frmWelcome
                                          QDFilePath)
         End If
 
-        If Not File.Exists(EXQLini.DefaultFolderForEDQs) And Not EXQLini.DefaultFolderForEDQs.Contains(CommonDocs) Then
+        If Not Directory.Exists(EXQLini.DefaultFolderForEDQs) And Not EXQLini.DefaultFolderForEDQs.Contains(CommonDocs) Then
             btnQueryLocation.Enabled = False
             blnQueries = False
             picQueryLocation.Image = ImageList.Images(0)
