@@ -87,7 +87,8 @@ Namespace Tests
 
         <TestCase("True", True)>
         <TestCase("False", False)>
-        <TestCase("true", False)>
+        <TestCase("true", True)>
+        <TestCase("", False)>
         Public Sub Load_ShowsDebugGroupWhenIniSaysDebugTrue(ByVal debug As String, ByVal shown As Boolean)
             Settings("Professional", debug)
             ribbon.RaiseLoad()

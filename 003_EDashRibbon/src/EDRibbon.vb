@@ -35,6 +35,7 @@ Public Class EDRibbon
         ' Load runs under en-US until CutPasteFixEnd at its end. Click handlers are not wrapped
         ' and run under whatever culture the thread has.
         CutPasteFixStart()
+        Try
 
         GetInstalledApps()
 
@@ -84,11 +85,11 @@ Public Class EDRibbon
         End If
 
         fileContents = My.Computer.FileSystem.ReadAllText(CommonDocs & "\exql.ini")
-        ' Takes the four characters right after the first "Debug=". "Debug=True" gives "True" and
-        ' shows the group; "Debug=False" gives "Fals" and "Debug=true" gives "true", and both hide
-        ' it. If "Debug=" is missing, IndexOf returns -1 and the read starts at index 5 of the
-        ' file. Fewer than four characters left throws ArgumentOutOfRangeException.
-        If fileContents.Substring(fileContents.IndexOf("Debug=") + 6, 4) = "True" Then
+        ' Takes the four characters right after the first "Debug=", ignoring case. "Debug=True" or
+        ' "Debug=true" shows the group; "Debug=False" gives "Fals" and hides it. If "Debug=" is
+        ' missing or fewer than four characters follow it, the group is hidden.
+        Dim debugAt As Integer = fileContents.IndexOf("Debug=")
+        If debugAt >= 0 AndAlso fileContents.Length >= debugAt + 10 AndAlso String.Equals(fileContents.Substring(debugAt + 6, 4), "True", StringComparison.OrdinalIgnoreCase) Then
             blnShowPurchase = 1
         Else
             blnShowPurchase = 0
@@ -103,7 +104,9 @@ Public Class EDRibbon
             Me.EDDebug.Visible = False
 
         End If
-        CutPasteFixEnd()
+        Finally
+            CutPasteFixEnd()
+        End Try
 
     End Sub
 
@@ -406,7 +409,8 @@ Public Class EDRibbon
 
         myApplication = Nothing
         fileContents = My.Computer.FileSystem.ReadAllText(CommonDocs & "\exql.ini")
-        If fileContents.Substring(fileContents.IndexOf("Debug=") + 6, 4) = "True" Then
+        Dim debugAt As Integer = fileContents.IndexOf("Debug=")
+        If debugAt >= 0 AndAlso fileContents.Length >= debugAt + 10 AndAlso String.Equals(fileContents.Substring(debugAt + 6, 4), "True", StringComparison.OrdinalIgnoreCase) Then
             blnShowPurchase = 1
         Else
             blnShowPurchase = 0
