@@ -464,9 +464,9 @@ Imports ExqlINIFile = JalveMex.cExqlINIFile
                + rm.GetString("ProductName") & "\exql.ini"
             End If
 
-            ' Only the first character of OSVersion is read, so "6.1.7601" gives 6. A value of 6
+            ' The number before the first dot of OSVersion is read, so "6.1.7601" gives 6. A value of 6
             ' or more is treated as Vista or later.
-            drive = CInt(Int((My.Computer.Info.OSVersion.Substring(0, 1))))
+            drive = CInt(My.Computer.Info.OSVersion.Split("."c)(0))
 
             ' xpNew is set here only when neither the public INI nor the Windows-folder INI
             ' exists. On Vista or later it stays False.
@@ -628,6 +628,7 @@ Imports ExqlINIFile = JalveMex.cExqlINIFile
                 Dim myReg1 As RegistryKey = _
                 Registry.LocalMachine.OpenSubKey("Software\Classes\ExcelWorksheet\Protocol\StdFileEditing\Server")
                 Dim sKey As String = myReg1.GetValue("")
+                myReg1.Close()
 
                 sw.WriteLine("Tstr = " & sKey)
                 sKey = sKey.Substring(0, sKey.LastIndexOf("\"))
@@ -677,7 +678,7 @@ Imports ExqlINIFile = JalveMex.cExqlINIFile
 
                 ' This waits up to 100000 ms (100 seconds) for regasm, with its window hidden. If
                 ' it runs longer, Install goes on without waiting for it to finish.
-                Shell("""" & strFramework & """ """ & SourcePath & """ /tlb: """ & DestPath & """", AppWinStyle.Hide, True, 100000)
+                Shell("""" & strFramework & """ """ & SourcePath & """ /tlb:""" & DestPath & """", AppWinStyle.Hide, True, 100000)
 
             Catch ex As Exception
                 sw.WriteLine("Error running Regasm " & ex.Message)
@@ -708,6 +709,7 @@ Imports ExqlINIFile = JalveMex.cExqlINIFile
             ' This matches the exact text thrown above. The new exception leaves Install so the
             ' installer rolls back; any other error is only logged and Install returns normally.
             If ex.Message = "Rollback" Then
+                sw.Close()
                 Throw New Exception("Installation was cancelled by user.")
             End If
             sw.WriteLine("Error in installation  : " & ex.Message)
@@ -745,6 +747,7 @@ Imports ExqlINIFile = JalveMex.cExqlINIFile
                 Exit For
             End If
         Next
+        temp.Close()
 
         ' Without an Options subkey no OPEN value is written, and the user is told to enable the
         ' add-in by hand.
@@ -767,6 +770,7 @@ Imports ExqlINIFile = JalveMex.cExqlINIFile
 
                     sw.WriteLine("   Create jalvemex subkey: " & temp.ToString)
                     sw.WriteLine("     Key: " & key)
+                    temp.Close()
 
                     xlApp = Nothing
                     Exit For
