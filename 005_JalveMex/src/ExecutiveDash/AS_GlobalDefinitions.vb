@@ -20,11 +20,12 @@ Module AS_GlobalDefinitions
 
             Dim serial As XmlSerializer
             serial = New XmlSerializer(GetType(cSecurity))
-            Dim fs As New System.IO.FileStream(filename, IO.FileMode.Open)
+            Using fs As New System.IO.FileStream(filename, IO.FileMode.Open)
 
-            AppSecurity = CType(serial.Deserialize(fs), cSecurity)
+                AppSecurity = CType(serial.Deserialize(fs), cSecurity)
 
-            fs.Close()
+                fs.Close()
+            End Using
 
 
         Catch ex As Exception
