@@ -64,6 +64,7 @@ Public Class CopyToExcel
 
         Catch ex As Exception
             MsgBox("Excel must be running to use this feature")
+            CutPasteFixEnd(tmpinifile.CutAndPasteEnglishLocale)
             myxl = Nothing
             Me.Close()
         End Try
@@ -157,6 +158,7 @@ Public Class CopyToExcel
                 ' Rough estimate at 12 ms per row, shown only above 1,000 rows. For example, 5,000
                 ' rows gives 5000 * 12 / 1000 / 60 = 1.0 minutes.
                 If MsgBox("This will take at least " & Format(((SGrid.SelectedRows.Count * 12) / 1000) / 60, "0.0") & " Mins to complete, Are you sure?", MsgBoxStyle.YesNo) = MsgBoxResult.No Then
+                    CutPasteFixEnd(tmpinifile.CutAndPasteEnglishLocale)
                     myxl.application.ScreenUpdating = True
                     Me.Cursor = Cursors.Default
                     Exit Sub
@@ -167,7 +169,7 @@ Public Class CopyToExcel
             WSName = cbo_SelectedSheet.Text
 
 
-            If WSName.Length > 0 Then
+            If WSName.Length > 0 AndAlso Me.TextBox1.Text.Length > 0 Then
                 WSName = GetWorksheetName(WSName)
                 ' The sheet exists at this point because GetWorksheetName adds it when missing.
                 myxl.Sheets(WSName).select()
@@ -221,7 +223,7 @@ Public Class CopyToExcel
                         ' The first sheet takes 64,000 rows. The row that pushes the count over
                         ' starts a new sheet, and the count restarts from that row.
                         If iRowCount > 64000 Then
-                            iRowCount = 0
+                            iRowCount = 1
                             RowIndex = RowIndex + 1
 
                             ' The new sheet is named after the base sheet with a running suffix,
@@ -233,6 +235,8 @@ Public Class CopyToExcel
 
                             myxl.Range(Me.TextBox1.Text).Select()
                             iRowIndex = 0 + iColIndex
+                            iNewSelHeadCol = 0
+                            iNewAllHeadCol = 0
                             If cb_IncludeHeadings.Checked Then
                                 iColIndex = 1
                                 If SGrid.SelRange Then
@@ -283,6 +287,7 @@ Public Class CopyToExcel
             GlobalDefResults.CutPasteFixEnd(tmpinifile.CutAndPasteEnglishLocale)
         Catch ex As Exception
             MsgBox("A Critical error has occured: " & ex.Message)
+            CutPasteFixEnd(tmpinifile.CutAndPasteEnglishLocale)
             myxl.application.ScreenUpdating = True
             Me.Cursor = Cursors.Default
 
@@ -401,9 +406,11 @@ Public Class CopyToExcel
             ' Every field is followed by a tab, including the last one, and every line ends with
             ' CRLF.
             Clipboard.SetDataObject(CR)
+            Me.Cursor = Cursors.Default
 
         Catch ex As Exception
             Me.Cursor = Cursors.Default
+            MessageBox.Show("Unable to copy the selected rows to the clipboard: " & ex.Message)
 
         End Try
 
