@@ -43,7 +43,7 @@ Namespace ExecutiveDash
     ' Remove a DrillDown
     Sub RemoveDrillDown(ByVal DrillDownNameToRemove As String)
         Dim LastIndex As Integer
-        Dim r As Integer = 0
+        Dim r As Integer = -1
         Dim i As Integer
 
         For i = 0 To DrillDowns.GetUpperBound(0)
@@ -51,6 +51,8 @@ Namespace ExecutiveDash
                 r = i
             End If
         Next i
+
+        If r = -1 Then Exit Sub
 
         LastIndex = DrillDowns.GetUpperBound(0)
 
@@ -73,7 +75,7 @@ Namespace ExecutiveDash
 
     End Sub
 
-    Public Class DrillDown
+    <Serializable()> Public Class DrillDown
         Public ID As String = System.Guid.NewGuid.ToString
         Public DrillDownName As String
         Public QueryName As String
@@ -90,7 +92,7 @@ Namespace ExecutiveDash
                 ReDim Preserve ColToParms(ParmNumber - 1)
                 ColToParms(ParmNumber - 1) &= FromQueryFieldName
             ElseIf ColToParms.GetUpperBound(0) >= ParmNumber - 1 Then
-                ColToParms(ParmNumber - 1) &= "," & FromQueryFieldName
+                ColToParms(ParmNumber - 1) = If(String.IsNullOrEmpty(ColToParms(ParmNumber - 1)), FromQueryFieldName, ColToParms(ParmNumber - 1) & "," & FromQueryFieldName)
             Else
                 ReDim Preserve ColToParms(ParmNumber - 1)
                 ColToParms(ParmNumber - 1) = FromQueryFieldName
