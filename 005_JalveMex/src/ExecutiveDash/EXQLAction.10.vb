@@ -210,6 +210,7 @@ Partial Public Class EXQLAction
                                     End If
                                 Catch ex As Exception
                                     My.Application.Log.WriteException(ex, TraceEventType.Error, vbCrLf & ex.StackTrace)
+                                    Throw
                                 End Try
 
                             Case ConnectionType.iSeriesNET
@@ -414,7 +415,7 @@ Partial Public Class EXQLAction
                                 AddToErrorLog(ExqlINI.InstalledPath, "Error in App Security in use NewSQL=  " & M)
                             End If
 
-                            Exit Function
+                            Throw
                         End Try
                     End If
 
@@ -454,7 +455,7 @@ Partial Public Class EXQLAction
 
                     Dim ra As New ADODB.Recordset
                     If uRecLimit > 0 Then
-                        uSql = uSql.Replace("SELECT", "SELECT TOP " & uRecLimit & " ")
+                        uSql = New System.Text.RegularExpressions.Regex("\bSELECT\b", System.Text.RegularExpressions.RegexOptions.IgnoreCase).Replace(uSql, "SELECT TOP " & uRecLimit & " ", 1)
                     End If
                     DataAdp = New System.Data.OleDb.OleDbDataAdapter
 
@@ -481,11 +482,11 @@ Partial Public Class EXQLAction
                     Dim ra As New ADODB.Recordset
                     If uRecLimit > 0 Then
                         If ThisConnection.ConnSyntax = cSyntaxType.DB2 Then
-                            uSql = uSql.Replace("SELECT", "SELECT TOP " & uRecLimit & " ")
+                            uSql += " FETCH FIRST " & uRecLimit & " ROWS ONLY"
                         Else
                             Select Case ThisConnection.ConnSyntax
                                 Case cSyntaxType.Access
-                                    uSql = uSql.Replace("SELECT", "SELECT TOP " & uRecLimit & " ")
+                                    uSql = New System.Text.RegularExpressions.Regex("\bSELECT\b", System.Text.RegularExpressions.RegexOptions.IgnoreCase).Replace(uSql, "SELECT TOP " & uRecLimit & " ", 1)
                                 Case cSyntaxType.DB2
                                     usql += " FETCH FIRST " & uRecLimit & " ROWS ONLY"
                                 Case cSyntaxType.Oracle
@@ -635,6 +636,8 @@ Partial Public Class EXQLAction
                     TmpDT = Nothing
                 Catch ex As Exception
                     MsgBox("There is an error in the SQL Statement, " & vbCrLf & ex.Message, , "Error in SQL")
+                    errorReturn = errorReturn & "Error executing SQL against iSeries ODBC " & ex.Message & vbCrLf
+                    Return errorReturn
                 End Try
             Case ConnectionType.iSeriesNET
                 Dim RI As Integer
@@ -712,6 +715,8 @@ Partial Public Class EXQLAction
                     TmpDT = Nothing
                 Catch ex As Exception
                     MsgBox("There is an error in the SQL Statement, " & vbCrLf & ex.Message, , "Error in SQL")
+                    errorReturn = errorReturn & "Error executing SQL against iSeries " & ex.Message & vbCrLf
+                    Return errorReturn
                 End Try
             Case ConnectionType.Oracle
                 If ThisConnection.OracleDirect Then
@@ -733,6 +738,8 @@ Partial Public Class EXQLAction
                         TmpDT = Nothing
                     Catch ex As Exception
                         MsgBox("There is an error in the SQL Statement, " & vbCrLf & ex.Message, , "Error in SQL")
+                        errorReturn = errorReturn & "Error executing SQL against Oracle " & ex.Message & vbCrLf
+                        Return errorReturn
                     End Try
                 Else
                     Try
@@ -754,6 +761,8 @@ Partial Public Class EXQLAction
                         TmpDT = Nothing
                     Catch ex As Exception
                         MsgBox("There is an error in the SQL Statement, " & vbCrLf & ex.Message, , "Error in SQL")
+                        errorReturn = errorReturn & "Error executing SQL against Oracle " & ex.Message & vbCrLf
+                        Return errorReturn
                     End Try
                 End If
             Case ConnectionType.AS400
@@ -779,6 +788,7 @@ Partial Public Class EXQLAction
 
                     uEXQCA.Open(uSql, ThisConnection.ADODB_CN, [ADODB].CursorTypeEnum.adOpenForwardOnly, [ADODB].LockTypeEnum.adLockReadOnly, [ADODB].CommandTypeEnum.adCmdText)
                     iser.Fill(TmpDT, uEXQCA)
+                    uEXQCA.Close()
 
                     ColCount = TmpDT.Columns.Count
                     I = 0
@@ -802,7 +812,11 @@ Partial Public Class EXQLAction
                             If Not aDCRow(RI) Is DBNull.Value Then
                                 CurType = aDCRow(RI).GetType
                                 If CurType.HasElementType Then
-                                    uniRow(RI) = CStr(aDCRow(RI))
+                                    Try
+                                        uniRow(RI) = CStr(aDCRow(RI))
+                                    Catch ex As Exception
+                                        uniRow(RI) = "Error Byte Data"
+                                    End Try
                                 Else
                                     If CurType.FullName = "System.Decimal" Then
                                         tempstr = CStr(aDCRow(RI))
@@ -823,9 +837,9 @@ Partial Public Class EXQLAction
                     TmpDT = Nothing
                     iser = Nothing
                 Catch ex As Exception
-                    If uACONADODB.State <> 0 Then
+                    If uEXQCA.State <> 0 Then
+                        uEXQCA.Close()
                         uEXQCA = Nothing
-                        uACONADODB.Close()
                     End If
                     errorReturn = errorReturn & "Error executing SQL against iSeries/AS400 " & ex.Message & vbCrLf
                     MsgBox("There is an error in the SQL Statement, " & ex.Message, , "Error in SQL")
@@ -844,7 +858,7 @@ Partial Public Class EXQLAction
             If File.Exists(TextPath) Then
                 File.Delete(TextPath)
             End If
-            Dim TextFile As New StreamWriter(TextPath)
+            Using TextFile As New StreamWriter(TextPath)
             Dim sotrcounter As Integer
             For sotrcounter = 0 To uniTable.Columns.Count - 1
                 TextFile.Write(uniTable.Columns(sotrcounter).ColumnName)
@@ -871,6 +885,7 @@ Partial Public Class EXQLAction
 
             Next
             TextFile.Close()
+            End Using
             errorReturn = TextPath
         Catch ex As Exception
             errorReturn = errorReturn & "Error  writing results to text file." & ex.Message & vbCrLf
