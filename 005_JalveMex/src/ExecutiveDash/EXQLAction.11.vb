@@ -314,7 +314,7 @@ Partial Public Class EXQLAction
 
                 If ExqlINI.Debug Then AddToErrorLog(ExqlINI.InstalledPath, "Checking for file to exist")
                 If System.IO.File.Exists(inistringdefault) = True Then
-                    Dim objReader As New System.IO.StreamReader(inistringdefault)
+                    Using objReader As New System.IO.StreamReader(inistringdefault)
                     If ExqlINI.Debug Then AddToErrorLog(ExqlINI.InstalledPath, "Reading file")
                     Dim mystring As String
                     Dim myary() As String
@@ -322,10 +322,12 @@ Partial Public Class EXQLAction
                     If IncludeHeadings = "N" Then
                         If ExqlINI.Debug Then AddToErrorLog(ExqlINI.InstalledPath, "Skiping headings")
                         ' The header line is read and dropped here. An empty file leaves mystring
-                        ' as Nothing, so Split throws and the outer Catch only logs it.
+                        ' as Nothing, and the loop below then finds no lines.
                         mystring = objReader.ReadLine()
-                        myary = mystring.Split("|")
-                        columncount = myary.GetUpperBound(0)
+                        If mystring IsNot Nothing Then
+                            myary = mystring.Split("|")
+                            columncount = myary.GetUpperBound(0)
+                        End If
                     End If
                     Do
                         If ExqlINI.Debug Then AddToErrorLog(ExqlINI.InstalledPath, "Reading line in loop")
@@ -395,6 +397,7 @@ Partial Public Class EXQLAction
                         AddToErrorLog(ExqlINI.InstalledPath, "Error deleting text file " & ex.Message)
 
                     End Try
+                    End Using
 
                 End If
             Else
