@@ -269,6 +269,7 @@ Partial Public Class EXQLAction
                  "Value " & arrlocstr(1) & " could not be converted to a number ", MsgBoxStyle.Critical, "Bad value for number of columns")
                 GlobalDefResults.AddToErrorLog(Me.ExqlINI.InstalledPath, "Error in FillAtActiveCellEXDTXT NumberOfColumnsFillDown bad value " & ex.Message)
                 connstr = CellStarting & "|" & ColItems
+                GlobalDefResults.CutPasteFixEnd(Me.ExqlINI.CutAndPasteEnglishLocale)
                 Return connstr
             End Try
         Else
