@@ -40,6 +40,7 @@ Partial Public Class EXQLAction
             xCmd.CommandText = "SELECT SQLName,SQLConnectionName,SQLDescription,SQLBody,SQLDetail, SQLConnectionType,SQLQueryConnectionString,EXDRecordLimit,FromWebService,SQLQueryFileName FROM exqlMAST ORDER BY SQLName"
             xCmd.Connection = xCon
             xCon.Open()
+            Try
             xDA = New OleDbDataAdapter(xCmd)
             xDA.Fill(DT)
             ' Column 0 is SQLName, so catalog rows are keyed by query name. A duplicate SQLName
@@ -54,7 +55,9 @@ Partial Public Class EXQLAction
             xDA.Fill(ParmsDT)
             xDA = Nothing
             xCmd = Nothing
+            Finally
             xCon.Close()
+            End Try
         End If
         ' Connections are reloaded even in file system view, since they do not come from the
         ' catalog.
@@ -88,6 +91,7 @@ Partial Public Class EXQLAction
                     xCmd.CommandText = "SELECT SQLName,SQLConnectionName,SQLDescription,SQLBody,SQLDetail, SQLConnectionType,SQLQueryConnectionString,FromWebService,EXDRecordLimit,SQLQueryFileName FROM exqlMAST ORDER BY SQLName"
                     xCmd.Connection = xCon
                     xCon.Open()
+                    Try
                     xDA = New OleDbDataAdapter(xCmd)
                     xDA.Fill(DT)
 
@@ -102,15 +106,17 @@ Partial Public Class EXQLAction
                         xDA = New OleDbDataAdapter(xCmd)
                         xDA.Fill(ParmsDT)
                     Catch ex As Exception
-                        ' When SQLParms cannot be read, ParmsDT becomes Nothing, and later code
-                        ' that uses it, such as the Clear in RefreshCatalog, will get a null
-                        ' reference.
-                        ParmsDT = Nothing
+                        ' When SQLParms cannot be read, ParmsDT is left as an empty table, so
+                        ' later code that uses it, such as the Clear in RefreshCatalog, still
+                        ' works.
+                        ParmsDT = New DataTable
                     End Try
 
                     xDA = Nothing
                     xCmd = Nothing
+                    Finally
                     xCon.Close()
+                    End Try
                 End If
             End If
         Catch exi As Exception
@@ -283,9 +289,9 @@ Partial Public Class EXQLAction
                         ndx2 = TheseConnections.AddConnection
                         cnt = cnt + 1
                         TheseConnections.Connections(ndx2).Name = row("ConnectionName")
-                        TheseConnections.Connections(ndx2).UserName = row("UserID")
-                        TheseConnections.Connections(ndx2).Password = row("UserPW")
-                        TheseConnections.Connections(ndx2).DatabasePassword = row("DatabasePW")
+                        TheseConnections.Connections(ndx2).UserName = row("UserID").ToString()
+                        TheseConnections.Connections(ndx2).Password = row("UserPW").ToString()
+                        TheseConnections.Connections(ndx2).DatabasePassword = row("DatabasePW").ToString()
                         ' Only an exact upper-case "Y" turns Prompt on; any other value leaves it
                         ' off.
                         If row("Prompt") = "Y" Then
@@ -352,8 +358,11 @@ Partial Public Class EXQLAction
             ' its previous value and the error is only logged.
             If File.Exists(filename) Then
                 inputStream = New System.IO.FileStream(filename, FileMode.Open, FileAccess.Read)
-                TheseAdhocs = CType(reader.Deserialize(inputStream), EDAdHoc)
-                inputStream.Close()
+                Try
+                    TheseAdhocs = CType(reader.Deserialize(inputStream), EDAdHoc)
+                Finally
+                    inputStream.Close()
+                End Try
             Else
                 TheseAdhocs = New EDAdHoc()
             End If
@@ -380,8 +389,11 @@ Partial Public Class EXQLAction
             Dim reader As New XmlSerializer(GetType(cDataConnections))
             If File.Exists(gConnectionsFile) Then
                 inputStream = New System.IO.FileStream(filename, FileMode.Open, FileAccess.Read)
-                TheseConnections = CType(reader.Deserialize(inputStream), cDataConnections)
-                inputStream.Close()
+                Try
+                    TheseConnections = CType(reader.Deserialize(inputStream), cDataConnections)
+                Finally
+                    inputStream.Close()
+                End Try
             Else
                 TheseConnections = New cDataConnections()
             End If
@@ -421,8 +433,12 @@ Partial Public Class EXQLAction
             If ExqlINI.Debug = True Then AddtoEventLog("GetQueryFromXML: Opening file: " & filename)
             Dim file As New System.IO.FileStream(filename, FileMode.Open, FileAccess.Read)
             If ExqlINI.Debug = True Then AddtoEventLog("GetQueryFromXML: Deserializing file: " & filename)
-            Dim toreturn As QDQuery = CType(reader.Deserialize(file), QDQuery)
-            file.Close()
+            Dim toreturn As QDQuery = Nothing
+            Try
+                toreturn = CType(reader.Deserialize(file), QDQuery)
+            Finally
+                file.Close()
+            End Try
             If ExqlINI.Debug = True Then AddtoEventLog("GetQueryFromXML: Stream Closed")
             ' The stored name is the resolved path, not the "...\" form that was passed in.
             toreturn.QueryfileName = filename
