@@ -69,6 +69,7 @@ Partial Public Class EXQLAction
                 'Find the table for this smart parm from the criteria
                 If ExqlINI.Debug Then GlobalDefResults.AddToErrorLog(ExqlINI.InstalledPath, "This blank parm or single * ")
                 For Each QDQSF In ThisQuery.QDSelectedFields
+                    If QDQSF.QDFieldCriteria IsNot Nothing Then
                     For Each QDQC In QDQSF.QDFieldCriteria
                         If QDQC.ExpString.ToUpper.IndexOf(SmartParm.ToUpper) >= 0 Then
                             'Check for field brackets [ ]
@@ -122,6 +123,7 @@ Partial Public Class EXQLAction
                             End If
                         End If
                     Next
+                    End If
                 Next
             End If
 
@@ -130,6 +132,7 @@ Partial Public Class EXQLAction
                 If Parmval.IndexOf(".") >= 0 Or Parmval.IndexOf("*") >= 0 Then 'this is a complex List
 
                     For Each QDQSF In ThisQuery.QDSelectedFields
+                        If QDQSF.QDFieldCriteria IsNot Nothing Then
                         For Each QDQC In QDQSF.QDFieldCriteria
                             If QDQC.ExpString.ToUpper.IndexOf(SmartParm.ToUpper) >= 0 Then
                                 tablename = QDQSF.TableName
@@ -142,6 +145,7 @@ Partial Public Class EXQLAction
                                 End If
                             End If
                         Next
+                        End If
                     Next
                     If String.IsNullOrEmpty(tblfieldval) Then
                         If ExqlINI.Debug Then GlobalDefResults.AddToErrorLog(ExqlINI.InstalledPath, "Unable to find the full field in the query")
@@ -292,7 +296,7 @@ SmartParmSingAst:
                                 tstring = "BETWEEN TO_DATE('" & EscapeLiteral(tarray(0)) & "' ,'MM/DD/YYYY') AND TO_DATE('" & EscapeLiteral(tarray(1)) & "' ,'MM/DD/YYYY')"
                             End If
                         Case "Access", "3" 'Access
-                            tstring = " BETWEEN #" & tarray(0) & "# AND #" & tarray(1) & "# "
+                            tstring = " BETWEEN #" & tarray(0).Replace("#", "") & "# AND #" & tarray(1).Replace("#", "") & "# "
                         Case Else
                             tstring = " BETWEEN DATE('" & EscapeLiteral(tarray(0)) & "') AND DATE('" & EscapeLiteral(tarray(1)) & "') "
                     End Select
@@ -310,7 +314,7 @@ SmartParmSingAst:
                                 tstring = " = TO_DATE('" & EscapeLiteral(parmval) & "' ,'MM/DD/YYYY')"
                             End If
                         Case "Access", "3" 'Access
-                            tstring = " = #" & parmval & "# "
+                            tstring = " = #" & parmval.Replace("#", "") & "# "
                         Case Else
                             tstring = " = DATE('" & EscapeLiteral(parmval) & "') "
                     End Select
