@@ -61,6 +61,8 @@ Partial Public Class EXQLAction
 
                 If ThisQuery Is Nothing Then
                     FoundQuery = False
+                    MsgBox("Unable to locate EXQ Query name: " & SQLName)
+                    GoTo EXS_Exit
                 Else
                     FoundQuery = True
                     If ThisQuery.DetailAutoGenerate Then
@@ -200,6 +202,7 @@ Partial Public Class EXQLAction
             Dim frm As New frmSelectdataItem(Me, ThisConnectionType, ConnectionString, SelectQuery, SQLConnectionName, gWebService)
 
             frm.ShowDialog()
+            frm.Dispose()
 
             TempSTR = gSelectedVal
             Return TempSTR
