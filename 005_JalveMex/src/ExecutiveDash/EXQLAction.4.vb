@@ -83,6 +83,7 @@ Partial Public Class EXQLAction
                 thisquery = GetThisQuery(SQLName, False)
                 If thisquery Is Nothing Then
                     bFoundDefinition = False
+                    Throw New Exception("Query definition not found: " & SQLName)
                 Else
                     bFoundDefinition = True
 
@@ -339,7 +340,7 @@ Partial Public Class EXQLAction
                                     Case 9
                                         sAddOn = "/1000000000"
                                     Case 10
-                                        sAddOn = "/1000000000"
+                                        sAddOn = "/10000000000"
                                     Case Else
                                         sAddOn = ""
                                 End Select
@@ -415,14 +416,16 @@ Partial Public Class EXQLAction
                             Exit For
                         End If
                     Catch exx As Exception
+                        If ssqlAlias IsNot Nothing AndAlso ssqlAlias.ToUpper = opercav.ToUpper Then Throw
                     End Try
                 Next
 
                 If OPER <> "EMBEDDED" Then
                     If sConnectionType = "Oracle" And OPER = "AVG" Then
-                        sOverrideQuery &= sAddOn & "),6 "
+                        sOverrideQuery &= sAddOn & "),6) " & sDB2Connect
+                    Else
+                        sOverrideQuery &= sAddOn & ") " & sDB2Connect   ' completes the reformatt of the sql to support the operator override
                     End If
-                    sOverrideQuery &= sAddOn & ") " & sDB2Connect   ' completes the reformatt of the sql to support the operator override
                 Else
                     sOverrideQuery &= sAddOn & " " & sDB2Connect
                 End If
@@ -527,8 +530,7 @@ Partial Public Class EXQLAction
 
             If ExqlINI.Debug = True Then
                 Dim secs As Single
-                secs = (Paraml_dtFinish.Minute * 60 + Paraml_dtFinish.Second + Paraml_dtFinish.Millisecond / 1000)
-                secs = secs - (Paraml_dtStart.Minute * 60 + Paraml_dtStart.Second + Paraml_dtStart.Millisecond / 1000)
+                secs = CSng((Paraml_dtFinish - Paraml_dtStart).TotalSeconds)
                 AddToErrorLog(ExqlINI.InstalledPath, "EXQ Query complete in " & secs & " sec")
             End If
 
