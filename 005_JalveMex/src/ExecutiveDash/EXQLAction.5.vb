@@ -268,11 +268,11 @@ Partial Public Class EXQLAction
 
             End If
             ' was a New password Entered? if so, then populate password
-            If connectionstring.IndexOf("Password=;") <= 0 And Not connectionstring.ToUpper.EndsWith("Password=") Then
+            If connectionstring.IndexOf("Password=;") <= 0 And Not connectionstring.ToUpper.EndsWith("PASSWORD=") Then
                 If ExqlINI.Debug Then GlobalDefResults.AddToErrorLog(ExqlINI.InstalledPath, "GetConnected  NET: a password is specified in the connection string")
 
                 Dim p As String = connectionstring.Substring(connectionstring.IndexOf("Password=") + 9)
-                p = p.Substring(0, p.IndexOf(";"))
+                If p.IndexOf(";") >= 0 Then p = p.Substring(0, p.IndexOf(";"))
                 ThisConnection.Password = p
             End If
         Catch ex As Exception
@@ -282,7 +282,7 @@ Partial Public Class EXQLAction
 
         End Try
         ' if still no User id or PassWord nothing in the connection string or a prompt desired then, need to invoke the form and re-connect.
-        If connectionstring.IndexOf("Datasource=;") > 0 Or connectionstring.IndexOf("User ID=;") > 0 Or connectionstring.IndexOf("Password=;") > 0 Or connectionstring.IndexOf("System=;") > 0 Or connectionstring.ToUpper.EndsWith("Password=") Or goback Then
+        If connectionstring.IndexOf("Datasource=;") > 0 Or connectionstring.IndexOf("User ID=;") > 0 Or connectionstring.IndexOf("Password=;") > 0 Or connectionstring.IndexOf("System=;") > 0 Or connectionstring.ToUpper.EndsWith("PASSWORD=") Or goback Then
             goback = False
             ValidLogin = False
             If ExqlINI.Debug Then GlobalDefResults.AddToErrorLog(ExqlINI.InstalledPath, "GetConnectedAS400 NET: About to call login")
@@ -360,7 +360,7 @@ Partial Public Class EXQLAction
                 If ExqlINI.Debug Then GlobalDefResults.AddToErrorLog(ExqlINI.InstalledPath, "GetConnected ODBC: a password is specified in the connection string")
 
                 Dim p As String = connectionstring.Substring(connectionstring.IndexOf("Pwd=") + 4)
-                p = p.Substring(0, p.IndexOf(";"))
+                If p.IndexOf(";") >= 0 Then p = p.Substring(0, p.IndexOf(";"))
                 ThisConnection.Password = p
             End If
         Catch ex As Exception
@@ -559,6 +559,7 @@ Partial Public Class EXQLAction
                     ConnectionStringCol.Add(ThisConnection)
 
                 Catch ex As Exception
+                    If Not ThisConnection.ADODB_CN Is Nothing AndAlso ThisConnection.ADODB_CN.State = 1 Then ThisConnection.ADODB_CN.Close()
                     MsgBox("Error: " & ControlChars.CrLf & ex.Message)
                     GoTo SkipConnect
                 End Try
