@@ -200,7 +200,14 @@ Partial Public Class EXQLAction
                     ConnectionStringCol.Add(ThisConnection)
 
                 Catch ex As Exception
-
+                    Try
+                        If ThisConnection.ADODB_CN IsNot Nothing AndAlso ThisConnection.ADODB_CN.State <> 0 Then ThisConnection.ADODB_CN.Close()
+                        If ThisConnection.OLEDB_CN IsNot Nothing Then ThisConnection.OLEDB_CN.Close()
+                        If ThisConnection.Corelab_Oracle_cn IsNot Nothing Then ThisConnection.Corelab_Oracle_cn.Close()
+                        If ThisConnection.OracleNet IsNot Nothing Then ThisConnection.OracleNet.Close()
+                    Catch closeEx As Exception
+                        ' The open error is the one reported below.
+                    End Try
 
                     ' The message box is shown whether or not Debug is on, and the call blocks
                     ' until the user closes it.
@@ -212,6 +219,7 @@ Partial Public Class EXQLAction
 
                 ' Reuse path: each cached connection is reopened only if it is not open. For
                 ' ADODB, state 1 is adStateOpen. MySQL and GenericODBC are used as they are.
+                ValidLogin = True
                 Try
                     Select Case QuerySource
                         Case EXQLAction.ConnectionType.SAP
@@ -452,11 +460,9 @@ Partial Public Class EXQLAction
                     Dim getScalar As String = oCmd.ExecuteScalar()
                     Dim Done3 As DateTime = Now
                     If ExqlINI.Debug Then
-                        ' Elapsed seconds from the minute, second and millisecond fields. For
-                        ' example, a start at 5:10.250 gives 310.25 and a finish at 5:12.750 gives
-                        ' 312.75, so 2.5 is logged.
-                        Dim TimeTaken3 As Single = (Done3.Minute * 60) + (Done3.Second) + (Done3.Millisecond / 1000)
-                        TimeTaken3 = TimeTaken3 - ((Start3.Minute * 60) + (Start3.Second) + (Start3.Millisecond / 1000))
+                        ' Elapsed seconds between the start and finish times. For example, a
+                        ' start at 5:10.250 and a finish at 5:12.750 log 2.5.
+                        Dim TimeTaken3 As Single = CSng((Done3 - Start3).TotalSeconds)
                         GlobalDefResults.AddToErrorLog(ExqlINI.InstalledPath, "     *** EXQ Query Time iSeriesNET = " & TimeTaken3)
                     End If
 
@@ -466,7 +472,8 @@ Partial Public Class EXQLAction
                     End If
                     Return 0
                 Catch ex As Exception
-                    ' Logs only in debug mode, then falls through to the final Return 0.
+                    ' Logs the error, adds the SQL text in debug mode, then falls through to the final Return 0.
+                    GlobalDefResults.AddToErrorLog(ExqlINI.InstalledPath, "Error executing iSeriesNET Query : " & ex.Message & vbCrLf)
                     If ExqlINI.Debug Then GlobalDefResults.AddToErrorLog(ExqlINI.InstalledPath, "Error Executing SQLtext = " & SQLText)
                 End Try
             Case EXQLAction.ConnectionType.iSeriesODBC
@@ -485,8 +492,7 @@ Partial Public Class EXQLAction
                     Dim getScalar As String = oCmd.ExecuteScalar()
                     Dim Done3 As DateTime = Now
                     If ExqlINI.Debug Then
-                        Dim TimeTaken3 As Single = (Done3.Minute * 60) + (Done3.Second) + (Done3.Millisecond / 1000)
-                        TimeTaken3 = TimeTaken3 - ((Start3.Minute * 60) + (Start3.Second) + (Start3.Millisecond / 1000))
+                        Dim TimeTaken3 As Single = CSng((Done3 - Start3).TotalSeconds)
                         GlobalDefResults.AddToErrorLog(ExqlINI.InstalledPath, "     *** EXQ Query Time iSeriesODBC = " & TimeTaken3)
                     End If
                     If getScalar IsNot Nothing Then
@@ -495,6 +501,7 @@ Partial Public Class EXQLAction
                     End If
                     Return 0
                 Catch ex As Exception
+                    GlobalDefResults.AddToErrorLog(ExqlINI.InstalledPath, "Error executing iSeriesODBC Query : " & ex.Message & vbCrLf)
                     If ExqlINI.Debug Then GlobalDefResults.AddToErrorLog(ExqlINI.InstalledPath, "Error Executing SQLtext = " & SQLText)
                 End Try
 
@@ -619,8 +626,9 @@ Partial Public Class EXQLAction
                                     End If
                                 End If
                             Else
-                                ' A null is written as empty text in both the source and the copy.
-                                drwSource(colCount) = ""
+                                ' A null is written as empty text in the copy, and in the source only
+                                ' when its column holds text.
+                                If destTable.Columns(colCount).DataType Is GetType(String) Then drwSource(colCount) = ""
                                 drwNew(colCount) = ""
                             End If
 
@@ -644,9 +652,9 @@ Partial Public Class EXQLAction
                     Return 0
 
                 Catch ex As Exception
-                    If cntmp.State <> 0 Then
+                    If rstCrnt IsNot Nothing AndAlso rstCrnt.State <> 0 Then
+                        rstCrnt.Close()
                         rstCrnt = Nothing
-                        cntmp.Close()
                     End If
 
                     GlobalDefResults.AddToErrorLog(ExqlINI.InstalledPath, "Error executing iSeries Query : " & ex.Message & vbCrLf)
