@@ -262,12 +262,22 @@ Partial Public Class EXQLAction
                                     ThisConnection.Corelab_Oracle_cn.Open()
                                     ' Pre-exec SQL has to run after Open on the connection that
                                     ' matches OracleDirect.
-                                    RunPostConnectionSQL()
+                                    Try
+                                        RunPostConnectionSQL()
+                                    Catch
+                                        ThisConnection.Corelab_Oracle_cn.Close()
+                                        Throw
+                                    End Try
                                 Else
                                     ThisConnection.OracleNet = New OracleClient.OracleConnection()
                                     ThisConnection.OracleNet.ConnectionString = ThisConnection.connectionstring
                                     ThisConnection.OracleNet.Open()
-                                    RunPostConnectionSQL()
+                                    Try
+                                        RunPostConnectionSQL()
+                                    Catch
+                                        ThisConnection.OracleNet.Close()
+                                        Throw
+                                    End Try
                                 End If
 
 
@@ -531,7 +541,7 @@ Partial Public Class EXQLAction
                         Do While Not r.EOF
                             ' Only tables and views are listed.
                             If UCase(r.Fields("TABLE_TYPE").Value) = "TABLE" Or UCase(r.Fields("TABLE_TYPE").Value) = "VIEW" Then
-                                AddAvailTable(AvailTables, r.Fields("TABLE_NAME").Value, r.Fields("DESCRIPTION").Value)
+                                AddAvailTable(AvailTables, r.Fields("TABLE_NAME").Value, If(IsDBNull(r.Fields("DESCRIPTION").Value), "", r.Fields("DESCRIPTION").Value))
                                 icnt = icnt + 1
                             End If
                             r.MoveNext()
@@ -541,6 +551,9 @@ Partial Public Class EXQLAction
                     End If
 
                 Catch ex As Exception
+                Finally
+                    If r IsNot Nothing AndAlso r.State = ObjectStateEnum.adStateOpen Then r.Close()
+                    If cn.State = ObjectStateEnum.adStateOpen Then cn.Close()
                 End Try
             Case ConnectionType.SystemDSN
                 Dim cn As New ADODB.Connection
@@ -569,6 +582,9 @@ Partial Public Class EXQLAction
                     cn.Close()
                 Catch ex As Exception
 
+                Finally
+                    If r IsNot Nothing AndAlso r.State = ObjectStateEnum.adStateOpen Then r.Close()
+                    If cn.State = ObjectStateEnum.adStateOpen Then cn.Close()
                 End Try
 
         End Select
