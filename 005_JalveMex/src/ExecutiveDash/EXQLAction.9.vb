@@ -48,14 +48,16 @@ Partial Public Class EXQLAction
             sqlCMD.Connection = myConnection
 
             myConnection.Open()
+            Try
+                reader = sqlCMD.ExecuteReader()
 
-            reader = sqlCMD.ExecuteReader()
-
-            While reader.Read()
-                AddAvailFields(AvailFields, CStr(reader(0)), "")
-            End While
-            reader.Close()
-            myConnection.Close()
+                While reader.Read()
+                    AddAvailFields(AvailFields, CStr(reader(0)), "")
+                End While
+                reader.Close()
+            Finally
+                myConnection.Close()
+            End Try
 
             '--------------------------------------------------------   AS400
         ElseIf QuerySource = ConnectionType.AS400 Then
@@ -68,12 +70,14 @@ Partial Public Class EXQLAction
             If connectionAccess.State = 0 Then
                 connectionAccess.CursorLocation = ADODB.CursorLocationEnum.adUseServer
                 connectionAccess.Open(ConnectionString)
+                Try
                 Dim SearchLib As String
                 SearchLib = inLib
                 ' Upper-casing comes before the prefix is stripped, so with inLib "MYLIB" the name
                 ' "mylib.orders" becomes "ORDERS" and the library goes to the schema filter
                 ' instead.
                 tn = tn.ToUpper
+                If SearchLib = "" AndAlso tn.IndexOf(".") > 0 Then SearchLib = tn.Substring(0, tn.IndexOf("."))
                 tn = tn.Replace(SearchLib + ".", "")
                 ' The restriction order is catalog, schema, table; Nothing leaves that level
                 ' unfiltered.
@@ -92,6 +96,10 @@ Partial Public Class EXQLAction
                 Loop
                 rsAccessFromMainframe.Close()
                 connectionAccess.Close()
+                Finally
+                    If rsAccessFromMainframe.State <> 0 Then rsAccessFromMainframe.Close()
+                    If connectionAccess.State <> 0 Then connectionAccess.Close()
+                End Try
             End If
 
             '---------------------------------------------------------   SYSTEM DSN
@@ -122,7 +130,8 @@ Partial Public Class EXQLAction
                 connectionAccess.Close()
             Catch ex As Exception
             Finally
-
+                If rsAccessFromMainframe.State <> 0 Then rsAccessFromMainframe.Close()
+                If connectionAccess.State <> 0 Then connectionAccess.Close()
             End Try
         End If
     End Sub
