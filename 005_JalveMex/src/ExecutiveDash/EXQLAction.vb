@@ -397,6 +397,7 @@ Partial Public Class EXQLAction
         Dim frm As frmSettings
         frm = New frmSettings(Me)
         frm.ShowDialog()
+        frm.Dispose()
         Me.tempSSPersonalSettings = SSPersonalIni
         ' The INI is reloaded after the dialog closes, so the SharedConnections choice made there
         ' decides which QDConnections.xml is read below.
@@ -419,6 +420,7 @@ Partial Public Class EXQLAction
         Dim frm As frmSettings
         frm = New frmSettings(Me)
         frm.ShowDialog()
+        frm.Dispose()
         Me.tempSSPersonalSettings = SSPersonalIni
         ExqlINI.LoadINI()
 
@@ -625,6 +627,7 @@ Partial Public Class EXQLAction
             'if FUND = *
         Else
             'OK
+            Return SegmentValue
         End If
     End Function
 
@@ -654,8 +657,11 @@ Partial Public Class EXQLAction
                 xmlfilename = Me.PublicDocumentsPath & "\Contoso Labs\Executive Dash\Application Data\" & Environment.UserName & "_tempEDQ.xml"
             End If
             fStream = New System.IO.FileStream(xmlfilename, IO.FileMode.Open, IO.FileAccess.Read)
-            runquery = CType(sReader.Deserialize(fStream), QDQuery)
-            fStream.Close()
+            Try
+                runquery = CType(sReader.Deserialize(fStream), QDQuery)
+            Finally
+                fStream.Close()
+            End Try
             q = Me.GetIndexOfQuery(QueryFileName)
             ' Removing before Add keeps a single entry for this query in the collection.
             If Not q = -1 Then Me.CurrentlyRunningQueries.Remove(q)
