@@ -87,7 +87,7 @@ Module GlobalDefResults
 
                     If aryCommaList.Length > 0 Then
                         Dim g As Integer
-                        For g = 0 To ret.Columns.Count - 1
+                        For g = 0 To Math.Min(ret.Columns.Count, aryCommaList.Length) - 1
                             ret.Columns(g).ColumnName = aryCommaList(g).TrimStart(CType(Nothing, Char())).TrimEnd(CType(Nothing, Char()))
 
                         Next
@@ -161,7 +161,7 @@ Module GlobalDefResults
     End Function
 
     Public Sub AddToErrorLog(ByVal FilePath As String, ByVal S As String)
-        ExecutiveDash.ErrorEventLog.AddToErrorLog("Unknown:Unknown> " & S, TraceEventType.Information)
+        ExecutiveDash.ErrorEventLog.AddToErrorLog("Unknown:Unknown> " & If(IsNumeric(S), FilePath, S), TraceEventType.Information)
     End Sub
 
     Dim oldCI As System.Globalization.CultureInfo = System.Threading.Thread.CurrentThread.CurrentCulture
