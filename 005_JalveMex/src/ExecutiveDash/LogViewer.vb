@@ -243,6 +243,7 @@ Public Class LogViewer
 
         ' Passing Nothing with append False truncates the log file to empty.
         My.Computer.FileSystem.WriteAllText(strFile, Nothing, False)
+        strFileContents = String.Empty
 
         lvwErrorLog.Items.Clear()
         LinesToolStripStatusLabel.Text = "0 Entries"
