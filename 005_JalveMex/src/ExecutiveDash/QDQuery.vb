@@ -255,6 +255,7 @@ Public Class QDQuery
         ' Create table, insert into array
         QDSelectedFields(QDSelectedFields.GetUpperBound(0)) = New QDSelectedField(Tn, Fn, Vis)
         QDSelectedFields(QDSelectedFields.GetUpperBound(0)).ID = System.Guid.NewGuid.ToString
+        QDSelectedFields(QDSelectedFields.GetUpperBound(0)).SortOrder = SO
         ' Add own alias and optional group by
         QDSelectedFields(QDSelectedFields.GetUpperBound(0)).AliasName = AliasName
         ' GB defaults to an empty string here, which replaces the class default "Group By".
