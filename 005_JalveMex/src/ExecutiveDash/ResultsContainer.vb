@@ -62,6 +62,7 @@ Public Class ResultsContainer
     Public Sub AddTabResult(ByRef cfrm As EXQLAction, ByVal cQuerySource As EXQLAction.ConnectionType, ByVal cConnectionString As String, ByVal cSQLTEXT As String, ByVal cGetRecords As Integer, Optional ByVal cWebServiceAddress As String = "", Optional ByVal qname As String = "")
         Dim MyObject As New frmQueryResultsV2(cfrm, cQuerySource, cConnectionString, cSQLTEXT, cGetRecords, cWebServiceAddress)
         MyObject.ThisQueriesName = qname
+        MyObject.HideExportOptions = HideExportOptions
         Dim MyNewTab As MdiTabControl.TabPage = TabControl1.TabPages.Add(MyObject)
         ' Tag holds a reference back to this container, set after the view is added as a tab.
         MyObject.Tag = Me
