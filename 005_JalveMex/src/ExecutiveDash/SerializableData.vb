@@ -4,15 +4,14 @@ Public Class SerializableData
     Public Sub Save(ByVal fileName As String)
         Try
             ' Create overwrites any existing file.
-            Dim SW As New System.IO.FileStream(fileName, IO.FileMode.Create)
+            Using SW As New System.IO.FileStream(fileName, IO.FileMode.Create)
 
             'Invoke .NET serialization.
             Dim xs As New System.Xml.Serialization.XmlSerializer(Me.GetType)
             ' Uses the runtime type, so Load must be given that same derived type.
             xs.Serialize(SW, Me)
 
-            SW.Close()
-            SW.Dispose()
+            End Using
         Catch ex As Exception
 
             Throw New Exception(ex.Message)
@@ -26,14 +25,13 @@ Public Class SerializableData
         Try
 
             If System.IO.File.Exists(fileName) Then
-                Dim SR As New System.IO.FileStream(fileName, IO.FileMode.Open)
+                Using SR As New System.IO.FileStream(fileName, IO.FileMode.Open)
 
                 'Invoke .NET deserialization.
                 Dim xs As New System.Xml.Serialization.XmlSerializer(objectType)
                 Load = xs.Deserialize(SR)
 
-                SR.Close()
-                SR.Dispose()
+                End Using
             Else
                 Load = Activator.CreateInstance(objectType)
 
@@ -41,7 +39,7 @@ Public Class SerializableData
                 ' the same file name in the public documents folder.
                 Load.UpgradeComponent()
                 'save value into file so we’ll find it next time
-                Load.Save(GlobalDefResults.gPublicDocumentsPath & fileName.Substring(fileName.LastIndexOf("\")))
+                Load.Save(GlobalDefResults.gPublicDocumentsPath & "\" & fileName.Substring(fileName.LastIndexOf("\") + 1))
             End If
 
         Catch ex As Exception
