@@ -171,12 +171,14 @@ Public Class cDataConnections
     End Function
 
     Sub RemoveConnection(ByVal ID As String)
-        Dim intIndexToRemove As Integer = 0
+        Dim intIndexToRemove As Integer = -1
+        If Connections Is Nothing Then Exit Sub
         For intCounter As Integer = 0 To Connections.GetUpperBound(0)
             If Connections(intCounter).ID = ID Then
                 intIndexToRemove = intCounter
             End If
         Next
+        If intIndexToRemove = -1 Then Exit Sub
         Dim tgHold As Integer
         tgHold = Connections.GetUpperBound(0)
 
