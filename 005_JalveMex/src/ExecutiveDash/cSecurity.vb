@@ -32,9 +32,11 @@ Namespace ExecutiveDash
         id = IndexOf(Username)
         If id >= 0 Then
             CurrentUser = Users(id)
+            Return True
         Else
             MsgBox("Unable to find User: " & Username & "  In security module")
             CurrentUser = Nothing
+            Return False
         End If
     End Function
 
