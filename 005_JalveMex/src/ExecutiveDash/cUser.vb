@@ -100,7 +100,7 @@ Namespace ExecutiveDash
             End If
         Else
             If RestrictionsRequired Is Nothing = False Then
-                WhereClause &= " AND "
+                WhereClause = WhereClause.Substring(0, 6) & "(" & WhereClause.Substring(6) & ") AND "
             End If
         End If
 
