@@ -332,7 +332,7 @@ OnErrorGoTo:
                 CycleCellLocks = "$"
             End If
 
-            CycleCellLocks = CycleCellLocks & Chr(Asc(alpha))
+            CycleCellLocks = CycleCellLocks & alpha
 
             ' The "$" before the row is added only when neither lock is set or only the column is
             ' locked.
@@ -646,6 +646,7 @@ OnErrorGoTo:
         WebForm = New frmWebSearch(ExqlINI)
         WebForm.ShowDialog()
         WebForm.BringToFront()
+        WebForm.Dispose()
         ' The search form is modal. A non-empty gRetrievedQuery after it closes is loaded just
         ' like a file chosen in the dialog.
         If gRetrievedQuery <> "" Then
