@@ -175,7 +175,7 @@ Partial Public Class frmFormulaAssist
                                 Case 24
                                     Me.Label28.Text = strDefaultPrompt
                                     Me.Label28.Enabled = True
-                                    Me.TextBox25.Enabled = True
+                                    Me.TextBox24.Enabled = True
                                 Case 25
                                     Me.Label29.Text = strDefaultPrompt
                                     Me.Label29.Enabled = True
@@ -353,7 +353,7 @@ Partial Public Class frmFormulaAssist
                         Case 24
                             Me.Label28.Text = strDefaultPrompt
                             Me.Label28.Enabled = True
-                            Me.TextBox25.Enabled = True
+                            Me.TextBox24.Enabled = True
                         Case 25
                             Me.Label29.Text = strDefaultPrompt
                             Me.Label29.Enabled = True
@@ -386,7 +386,7 @@ Partial Public Class frmFormulaAssist
             ' A query picked by name replaces any file-based selection.
             txt_QueryFileName.Text = ""
 
-            Dim nfi As New System.Globalization.NumberFormatInfo
+            Dim nfi As System.Globalization.NumberFormatInfo = System.Globalization.NumberFormatInfo.CurrentInfo
             If nfi.NumberDecimalSeparator = "," Then
                 'Use a Semicolon instead of a Comma
                 strSep = ";"
@@ -423,12 +423,12 @@ Partial Public Class frmFormulaAssist
                             strParmName = "&PARM" & dr.Item("ParmNum")
                             ' The SQL is upper-cased so the marker matches whatever case the query
                             ' uses. InStr returns 0 when the marker is absent.
-                            intLocation = InStr(txt_SQL.Text.ToUpper, strParmName)
+                            intLocation = FindParmMarker(txt_SQL.Text.ToUpper, strParmName)
                             ' Staging parameters are written as &SPARMn instead of &PARMn.
                             If intLocation = 0 Then
                                 ' this is a Staging Parm
                                 strParmName = "&SPARM" & dr.Item("ParmNum")
-                                intLocation = InStr(txt_SQL.Text.ToUpper, strParmName)
+                                intLocation = FindParmMarker(txt_SQL.Text.ToUpper, strParmName)
                             End If
 
                             ' Parameters whose marker is not found in the SQL are left out, so the
@@ -470,6 +470,21 @@ Partial Public Class frmFormulaAssist
             Call BuildFormula()
         End If
     End Sub
+
+    ''' <summary>
+    ''' Returns the 1-based position of the marker where it is not followed by a digit, or 0.
+    ''' </summary>
+    Private Function FindParmMarker(ByVal strSQL As String, ByVal strMarker As String) As Integer
+        Dim intPos As Integer = InStr(strSQL, strMarker)
+        Do While intPos > 0
+            Dim intNext As Integer = intPos + strMarker.Length
+            If intNext > strSQL.Length OrElse Not Char.IsDigit(strSQL.Chars(intNext - 1)) Then
+                Return intPos
+            End If
+            intPos = InStr(intNext, strSQL, strMarker)
+        Loop
+        Return 0
+    End Function
 
     ''' <summary>
     ''' With no file name the query file comes from the DT row for the selected name. Otherwise it
