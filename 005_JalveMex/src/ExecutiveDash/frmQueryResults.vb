@@ -311,7 +311,7 @@ Public Class frmQueryResults
             row = Nothing
             SQLDA = Nothing
             Return (mCount)
-        Catch exp As Odbc.OdbcException
+        Catch exp As OracleClient.OracleException
             MsgBox(exp.Message)
             Return (0)
         End Try
@@ -385,11 +385,11 @@ Public Class frmQueryResults
                     Try
                         Dim Thisresultset As New ADODB.Recordset
                         Dim thisoleadapter As New OleDbDataAdapter
-                        ' Replace changes every occurrence of upper-case "SELECT", including
-                        ' subqueries, and ignores lower-case "select". Example with 50: "SELECT a
+                        ' Only the first upper-case word "SELECT" is changed, and lower-case
+                        ' "select" is ignored. Example with 50: "SELECT a
                         ' FROM t" becomes "SELECT TOP 50  a FROM t".
                         If GetRecords > 0 Then
-                            SQLTEXT = SQLTEXT.Replace("SELECT", "SELECT TOP " & GetRecords & " ")
+                            SQLTEXT = (New System.Text.RegularExpressions.Regex("\bSELECT\b")).Replace(SQLTEXT, "SELECT TOP " & GetRecords & " ", 1)
                         End If
 
                         ' Forward-only, read-only cursor; option 1 is adCmdText. The recordset
@@ -414,9 +414,10 @@ Public Class frmQueryResults
                         End If
                     End Try
                 Case EXQLAction.ConnectionType.SystemDSN
+                    Dim RS As ADODB.Recordset = Nothing
                     Try
                         Dim DSNCN As ADODB.Connection = New ADODB.ConnectionClass
-                        Dim RS As ADODB.Recordset = New ADODB.RecordsetClass
+                        RS = New ADODB.RecordsetClass
                         Dim thisoleadapter As New OleDbDataAdapter
 
 
@@ -439,8 +440,8 @@ Public Class frmQueryResults
                                     ' (<query>) WHERE ROWNUM <=100".
                                     SQLTEXT = "SELECT * FROM (" & SQLTEXT & ") WHERE ROWNUM <=" & GetRecords
                                 Case EXQLAction.cSyntaxType.SQLServer
-                                    ' SET ROWCOUNT stays in effect for the session. On this shared
-                                    ' connection it also caps later statements until reset.
+                                    ' SET ROWCOUNT stays in effect for the session, so it is reset
+                                    ' to 0 on the shared connection once this query has finished.
                                     SQLTEXT = "SET ROWCOUNT " & GetRecords & " " & SQLTEXT
                                 Case EXQLAction.cSyntaxType.MySql
                                     SQLTEXT = SQLTEXT & " LIMIT " & GetRecords
@@ -478,6 +479,7 @@ Public Class frmQueryResults
                         thisoleadapter = Nothing
                         Me.Cursor = Cursors.Default
                     Catch exp As OleDb.OleDbException
+                        MsgBox("Error executing SQL against DSN " + exp.Message)
                         AddToErrorLog(frm.ExqlINI.InstalledPath, "Error executing DSN Query OleDb.OleDbException: " & exp.Message & vbCrLf)
                     Catch ex As Exception
                         If ex.Message = "Thread was being aborted." Then
@@ -486,7 +488,17 @@ Public Class frmQueryResults
                             MsgBox("Error executing SQL against DSN " + ex.Message)
                             AddToErrorLog(frm.ExqlINI.InstalledPath, ex.Message & vbCrLf & SQLTEXT)
                         End If
-                        MsgBox("Error executing SQL against DSN " + ex.Message)
+                    Finally
+                        If Not RS Is Nothing AndAlso RS.State <> 0 Then
+                            RS.Close()
+                        End If
+                        If GetRecords > 0 And frm.ThisConnection.ConnSyntax = EXQLAction.cSyntaxType.SQLServer Then
+                            Try
+                                frm.ThisConnection.ADODB_CN.Execute("SET ROWCOUNT 0")
+                            Catch resetEx As Exception
+                                AddToErrorLog(frm.ExqlINI.InstalledPath, resetEx.Message)
+                            End Try
+                        End If
                     End Try
 
                 Case EXQLAction.ConnectionType.SQLServer
@@ -607,12 +619,11 @@ Public Class frmQueryResults
                         End If
                         etime = Now
                         Dim stime_seconds, etime_seconds As Int32
-                        ' Only minute, second and millisecond enter the result. Example:
-                        ' 10:15:20.250 to 10:15:23.750 gives 920.25 and 923.75, so 3.5 seconds.
+                        ' The result is the full difference between the two times. Example:
+                        ' 10:15:20.250 to 10:15:23.750 gives 3.5 seconds.
                         stime_seconds = (CInt(stime.Minute) * 60) + CInt(stime.Second)
                         etime_seconds = (CInt(etime.Minute) * 60) + CInt(etime.Second)
-                        qtime = (etime_seconds + (etime.Millisecond / 1000))
-                        qtime = qtime - (stime_seconds + (stime.Millisecond / 1000))
+                        qtime = CSng(etime.Subtract(stime).TotalSeconds)
 
                         Me.Text = ThisQueriesName & "   Results retrieved in " & qtime & " Seconds"
                         System.Windows.Forms.Application.DoEvents()
@@ -690,8 +701,7 @@ Public Class frmQueryResults
                         Dim stime_seconds, etime_seconds As Int32
                         stime_seconds = (CInt(stime.Minute) * 60) + CInt(stime.Second)
                         etime_seconds = (CInt(etime.Minute) * 60) + CInt(etime.Second)
-                        qtime = (etime_seconds + (etime.Millisecond / 1000))
-                        qtime = qtime - (stime_seconds + (stime.Millisecond / 1000))
+                        qtime = CSng(etime.Subtract(stime).TotalSeconds)
 
                         Me.Text = ThisQueriesName & "   Results retrieved in " & qtime & " Seconds"
 
@@ -881,7 +891,7 @@ Public Class frmQueryResults
                                     ' Null source cells get 0 or "". Any exception from these
                                     ' assignments is swallowed and the target cell stays null.
                                     Try
-                                        AType = row(i).GetType
+                                        AType = DT.Columns(i).DataType
                                         If AType.FullName = "System.Decimal" Then
                                             row(i) = 0
                                             thisRow(i) = 0
@@ -908,19 +918,19 @@ Public Class frmQueryResults
 
                         Me.Cursor = Cursors.Default
                     Catch ex As Exception
-                        If thisADODBCN.State <> 0 Then
+                        If thisADODBRS.State <> 0 Then
+                            thisADODBRS.Close()
                             thisADODBRS = Nothing
-                            thisADODBCN.Close()
                         End If
                         If ex.Message = "Thread was being aborted." Or ex.Message = "Results Aborted" Then
 
                         Else
                             MsgBox("There is an error in the SQL Statement, " & vbCrLf & ex.Message, , "Error in SQL")
-                            If thisADODBCN.Errors.Count > 0 Then
+                            If frm.ThisConnection.ADODB_CN.Errors.Count > 0 Then
                                 Dim strError As String
                                 Dim i As Integer = 0
-                                For i = 0 To thisADODBCN.Errors.Count
-                                    strError &= vbCrLf & "#" & thisADODBCN.Errors(i).Number & "  " & thisADODBCN.Errors(i).Description
+                                For i = 0 To frm.ThisConnection.ADODB_CN.Errors.Count - 1
+                                    strError &= vbCrLf & "#" & frm.ThisConnection.ADODB_CN.Errors(i).Number & "  " & frm.ThisConnection.ADODB_CN.Errors(i).Description
                                 Next
                                 MsgBox("Error message from Connection: " & strError, , "Additional information")
                             End If
@@ -1255,8 +1265,8 @@ Public Class frmQueryResults
                                 i += 1
                             Next
                         End If
+                        stream.WriteLine()
                     End If
-                    stream.WriteLine()
 
                     If DataGrid1.SelectedRows.Count > 0 Then
                         Dim Rowsofar As Integer = 0 + Headercount
@@ -1269,14 +1279,14 @@ Public Class frmQueryResults
                             ' row 64001 with the headings repeated.
                             If TotalCount > 64000 And multifile Then
                                 FileCounter = FileCounter + 1
-                                TotalCount = 0
+                                TotalCount = 1
                                 stream.Close()
                                 Dim tempFileName As String
-                                ' The name is cut at the first "." in the whole path. Example:
+                                ' The name is cut at the last "." in the whole path. Example:
                                 ' C:\data\Results.csv gives C:\data\Results_1.csv.
-                                tempFileName = SaveFileDialog1.FileName.Substring(0, SaveFileDialog1.FileName.IndexOf("."))
+                                tempFileName = SaveFileDialog1.FileName.Substring(0, SaveFileDialog1.FileName.LastIndexOf("."))
                                 tempFileName = tempFileName & "_" & FileCounter
-                                tempFileName = tempFileName & SaveFileDialog1.FileName.Substring(SaveFileDialog1.FileName.IndexOf("."))
+                                tempFileName = tempFileName & SaveFileDialog1.FileName.Substring(SaveFileDialog1.FileName.LastIndexOf("."))
 
                                 stream = New StreamWriter(tempFileName, False)
                                 If Not Headercount = 0 Then
@@ -1398,6 +1408,7 @@ Public Class frmQueryResults
             Me.Cursor = Cursors.Default
         Catch exp As Exception
             Me.Cursor = Cursors.Default
+            MsgBox("Error trying to save layout:" & vbCrLf & exp.Message)
         End Try
         Me.Cursor = Cursors.Default
     End Sub
@@ -1445,6 +1456,7 @@ Public Class frmQueryResults
         ' *************************************************************
         ' * Build array (dataitem) of selected row
         ' *************************************************************
+        DataGrid1.Row = DataGrid1.SelectedRows(0)
         Dim mRowData As String = buildrowdata()
         Dim dataitems() As String
         If mRowData <> "" Then
@@ -1580,7 +1592,7 @@ Public Class frmQueryResults
                 End Select
             Next
             ' Makes the first selected row current before the drilldown starts. The parameter
-            ' values above were read from whatever row was current while the loop ran.
+            ' values above were read from that same row.
             DataGrid1.Row = DataGrid1.SelectedRows(0)
             tempAction.TheseConnections = frm.TheseConnections
             tempAction.ConnectionStringCol = frm.ConnectionStringCol
