@@ -151,10 +151,10 @@ Public Class frmQueryResultsV2
                     Try
                         Dim mdb As New ADODB.Recordset, oleDA As New OleDb.OleDbDataAdapter
                         ' The row limit is added by rewriting the SQL text, turning "SELECT" into
-                        ' "SELECT TOP n ". String.Replace is case-sensitive and changes every
-                        ' occurrence. Example: with GetRecords = 500, "SELECT a FROM t" becomes
+                        ' "SELECT TOP n ". The match is case-sensitive and changes only the first
+                        ' whole word. Example: with GetRecords = 500, "SELECT a FROM t" becomes
                         ' "SELECT TOP 500  a FROM t".
-                        If GetRecords > 0 Then SQLTEXT = SQLTEXT.Replace("SELECT", "SELECT TOP " & GetRecords & " ")
+                        If GetRecords > 0 Then SQLTEXT = (New System.Text.RegularExpressions.Regex("\bSELECT\b")).Replace(SQLTEXT, "SELECT TOP " & GetRecords & " ", 1)
                         Try
                             ' The SQL text as sent, with its row limit, is left on the clipboard.
                             ' Clipboard failures are swallowed so they never stop the query.
@@ -170,12 +170,10 @@ Public Class frmQueryResultsV2
                         oleDA.Fill(thisDT, mdb)
                         mdb.Close()
                         etime = Now()
-                        ' Elapsed time uses only minutes, seconds and milliseconds, so it is the
-                        ' difference of two positions within the hour. Example: a start at
-                        ' 10:02:05.250 gives 125.25 and an end at 10:03:07.500 gives 187.5, so
-                        ' 62.25 seconds elapsed.
-                        qtime = etime.Minute * 60 + etime.Second + (etime.Millisecond / 1000)
-                        qtime = qtime - (stime.Minute * 60 + stime.Second + (stime.Millisecond / 1000))
+                        ' Elapsed time is the difference of the two timestamps in seconds.
+                        ' Example: a start at 10:02:05.250 and an end at 10:03:07.500 give 62.25
+                        ' seconds elapsed.
+                        qtime = CSng((etime - stime).TotalSeconds)
                         tmpSecs = qtime
                         Application.DoEvents()
                         DataGrid1.DataSource = thisDT
@@ -194,12 +192,13 @@ Public Class frmQueryResultsV2
                         End If
                     End Try
                 Case EXQLAction.ConnectionType.SystemDSN
+                    Dim rec As New ADODB.Recordset
                     Try
-                        Dim msDSN As New ADODB.Connection, rec As New ADODB.Recordset, adp As New OleDb.OleDbDataAdapter
+                        Dim msDSN As New ADODB.Connection, adp As New OleDb.OleDbDataAdapter
                         If frm.ExqlINI.Debug = True Then AddToErrorLog(frm.ExqlINI.InstalledPath, "SystemDSN query setup")
                         If GetRecords > 0 Then
                             Select Case frm.ThisConnection.ConnSyntax
-                                Case EXQLAction.cSyntaxType.DB2 : SQLTEXT = SQLTEXT.Replace("SELECT", "SELECT TOP " & GetRecords & " ")
+                                Case EXQLAction.cSyntaxType.DB2 : SQLTEXT = SQLTEXT & " FETCH FIRST " & GetRecords & " ROWS ONLY"
                                 Case EXQLAction.cSyntaxType.Access : SQLTEXT = SQLTEXT.Replace("SELECT", "SELECT TOP " & GetRecords & " ")
                                 Case EXQLAction.cSyntaxType.DB2 : SQLTEXT = SQLTEXT & " FETCH FIRST " & GetRecords & " ROWS ONLY"
                                 ' Oracle has no TOP, so the query is wrapped and cut by ROWNUM.
@@ -220,11 +219,11 @@ Public Class frmQueryResultsV2
                         stime = Now()
                         rec.Open(SQLTEXT, frm.ThisConnection.ADODB_CN, 0, 1, 1)
                         adp.Fill(thisDT, rec)
+                        thisDT.EndLoadData()
                         If frm.ExqlINI.Debug = True And Not thisDT Is Nothing Then AddToErrorLog(frm.ExqlINI.InstalledPath, "DSN Table filled: " & thisDT.Rows.Count)
                         rec.Close()
                         etime = Now()
-                        qtime = etime.Minute * 60 + etime.Second + (etime.Millisecond / 1000)
-                        qtime = qtime - (stime.Minute * 60 + stime.Second + (stime.Millisecond / 1000))
+                        qtime = CSng((etime - stime).TotalSeconds)
                         tmpSecs = qtime
                         Application.DoEvents()
                         DataGrid1.DataSource = thisDT
@@ -232,6 +231,7 @@ Public Class frmQueryResultsV2
                         adp = Nothing
                         Me.Cursor = Cursors.Default
                     Catch OLeEX As OleDb.OleDbException            'COM error
+                        MsgBox("Error executing SQL against DSN " & OLeEX.Message)
                         AddToErrorLog(frm.ExqlINI.InstalledPath, "Error executing DSN Query OleDb.OleDbException: " & OLeEX.Message & vbCrLf)
                     Catch ex As Exception
                         If ex.Message = "Thread was being aborted." Then
@@ -240,7 +240,15 @@ Public Class frmQueryResultsV2
                             MsgBox("Error executing SQL against DSN " & ex.Message)
                             AddToErrorLog(frm.ExqlINI.InstalledPath, ex.Message & vbCrLf & SQLTEXT)
                         End If
-                        MsgBox("Error executing SQL against DSN " & ex.Message)
+                    Finally
+                        If rec.State <> 0 Then rec.Close()
+                        If GetRecords > 0 And frm.ThisConnection.ConnSyntax = EXQLAction.cSyntaxType.SQLServer Then
+                            Try
+                                frm.ThisConnection.ADODB_CN.Execute("SET ROWCOUNT 0")
+                            Catch resetEx As Exception
+                                AddToErrorLog(frm.ExqlINI.InstalledPath, resetEx.Message)
+                            End Try
+                        End If
                     End Try
 
                 Case EXQLAction.ConnectionType.SQLServer
@@ -271,8 +279,7 @@ Public Class frmQueryResultsV2
                         stime = Now()
                         da.Fill(thisDT)
                         etime = Now()
-                        qtime = etime.Minute * 60 + etime.Second + (etime.Millisecond / 1000)
-                        qtime = qtime - (stime.Minute * 60 + stime.Second + (stime.Millisecond / 1000))
+                        qtime = CSng((etime - stime).TotalSeconds)
                         tmpSecs = qtime
                         Application.DoEvents()
                         DataGrid1.DataSource = thisDT
@@ -310,8 +317,7 @@ Public Class frmQueryResultsV2
                         da.Fill(tmpDT)
                         tmpDT.EndLoadData()
                         etime = Now()
-                        qtime = etime.Minute * 60 + etime.Second + (etime.Millisecond / 1000)
-                        qtime = qtime - (stime.Minute * 60 + stime.Second + (stime.Millisecond / 1000))
+                        qtime = CSng((etime - stime).TotalSeconds)
                         tmpSecs = qtime
                         Application.DoEvents()
                         ' thisDT and tmpDT now name one table. Setting tmpDT to Nothing below only
@@ -361,8 +367,7 @@ Public Class frmQueryResultsV2
                         tmpDT.EndLoadData()
                         etime = Now()
 
-                        qtime = etime.Minute * 60 + etime.Second + (etime.Millisecond / 1000)
-                        qtime = qtime - (stime.Minute * 60 + stime.Second + (stime.Millisecond / 1000))
+                        qtime = CSng((etime - stime).TotalSeconds)
                         tmpSecs = qtime
                         Application.DoEvents()
                         thisDT = tmpDT
@@ -416,8 +421,7 @@ Public Class frmQueryResultsV2
                             da.Fill(thisDT)   'This is direct, v9.2.0.0 default
                             thisDT.EndLoadData()
                             etime = Now()
-                            qtime = etime.Minute * 60 + etime.Second + (etime.Millisecond / 1000)
-                            qtime = qtime - (stime.Minute * 60 + stime.Second + (stime.Millisecond / 1000))
+                            qtime = CSng((etime - stime).TotalSeconds)
                             tmpSecs = qtime
                             da.Dispose() : cmd.Dispose()
                             cmd = Nothing : da = Nothing
@@ -467,8 +471,7 @@ Public Class frmQueryResultsV2
                         da.Fill(thisDT)   'This is direct, v9.2.0.0 default
                         thisDT.EndLoadData()
                         etime = Now()
-                        qtime = etime.Minute * 60 + etime.Second + (etime.Millisecond / 1000)
-                        qtime = qtime - (stime.Minute * 60 + stime.Second + (stime.Millisecond / 1000))
+                        qtime = CSng((etime - stime).TotalSeconds)
                         tmpSecs = qtime
                         tmpDT.Dispose()
                         da.Dispose()
@@ -514,8 +517,7 @@ Public Class frmQueryResultsV2
                         etime = Now()
 
                         tmpMDB.Close()
-                        qtime = etime.Minute * 60 + etime.Second + (etime.Millisecond / 1000)
-                        qtime = qtime - (stime.Minute * 60 + stime.Second + (stime.Millisecond / 1000))
+                        qtime = CSng((etime - stime).TotalSeconds)
                         tmpSecs = qtime
                         Application.DoEvents()
                         ' In the rebuilt table every column allows nulls. Decimal columns keep
@@ -559,7 +561,7 @@ Public Class frmQueryResultsV2
                                 Else
                                     Try
                                         Dim mytype As Type
-                                        mytype = thisrowitem(c).GetType()
+                                        mytype = tmpDT.Columns(c).DataType
                                         If mytype.FullName = "System.Decimal" Then
                                             thisrowitem(c) = 0
                                             TestRow(c) = 0
@@ -584,6 +586,7 @@ Public Class frmQueryResultsV2
                         tmpCount = thisDT.Rows.Count
                         Me.Cursor = Cursors.Default
                     Catch ex As Exception
+                        If (tmpMDB.State And CInt(ADODB.ObjectStateEnum.adStateOpen)) <> 0 Then tmpMDB.Close()
                         tmpMDB = Nothing
                         If ex.Message = "Thread was being aborted." Or ex.Message = "Results Aborted" Then
                         Else
@@ -1151,10 +1154,13 @@ Public Class frmQueryResultsV2
             Clipboard.SetDataObject(tmpData)
         Catch ex As Exception
             Me.Cursor = Cursors.Default
+            Me.lbl_RowsCopied.Text = ""
+            MessageBox.Show("Error copying rows to the Window's Clipboard: " & ex.Message)
+            Exit Sub
         End Try
         Me.Cursor = Cursors.Default
         ' AllCount is the number of rows written. The message and the clearing of the selection
-        ' follow any attempt that passed the checks above.
+        ' follow a copy that completed.
         MessageBox.Show(AllCount & " rows copied to the Window's Clipboard.")
         DataGrid1.SelectedRows.Clear()
     End Sub
@@ -1225,8 +1231,8 @@ Public Class frmQueryResultsV2
                             tmpDisplayCount = tmpDisplayCount + 1
                         Next
                     End If
+                    thisSW.WriteLine()
                 End If
-                thisSW.WriteLine()
 
                 If CType(Me.DataGrid1.SelectedRows, System.Collections.ICollection).Count > 0 Then
                     Dim rownum As Integer = 0 + z
@@ -1243,7 +1249,7 @@ Public Class frmQueryResultsV2
                         ' repeated in it.
                         If RowCount > 64000 And Me.multifile = True Then
                             FileCount += 1
-                            RowCount = 0
+                            RowCount = 1
                             thisSW.Close()
 
                             ThisPath = Me.SaveFileDialog1.FileName.Substring(0, Me.SaveFileDialog1.FileName.LastIndexOf("."))
@@ -1424,6 +1430,7 @@ Public Class frmQueryResultsV2
             MsgBox("No row selected!")
             Exit Sub
         End If
+        DataGrid1.Row = DataGrid1.SelectedRows(0)
         Dim thisRowData As String = buildrowdata()
 
         Dim thisParams() As String
@@ -1443,6 +1450,7 @@ Public Class frmQueryResultsV2
                         ' columns numbered from 1. Example: "2|7,8" offers the drill only when the
                         ' second cell, trimmed, is "7" or "8". A column number beyond the row
                         ' keeps the drill hidden.
+                        tmpRowOK = True
                         If frm.TheseAdhocs.DrillDowns(x).ExecuteIf.Length > 0 Then
                             tmpRowOK = False
                             Dim tmpColToNum As String = frm.TheseAdhocs.DrillDowns(x).ExecuteIf.Substring(0, frm.TheseAdhocs.DrillDowns(x).ExecuteIf.IndexOf("|"))
@@ -1542,6 +1550,8 @@ Public Class frmQueryResultsV2
                 "^", "^", "^", "^", "^", "^", "^", "^", "^",
                 "^", "^", "^", "^", "^")
             NewQueryDetail.AddToMDITabYN = False
+            Me.Cursor = Cursors.Default
+        Else
             Me.Cursor = Cursors.Default
         End If
     End Sub
