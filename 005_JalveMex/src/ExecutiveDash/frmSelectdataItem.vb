@@ -128,6 +128,7 @@ Public Class frmSelectdataItem
                     ' same name reuse it.
                     frm.ConnectionStringCol.Add(frm.ThisConnection)
                 Catch ex As Exception
+                    If frm.ThisConnection.ADODB_CN IsNot Nothing AndAlso frm.ThisConnection.ADODB_CN.State = ADODB.ObjectStateEnum.adStateOpen Then frm.ThisConnection.ADODB_CN.Close()
                     MsgBox("Error: " & vbCrLf & ex.Message)
                     Exit Sub
                 End Try
@@ -359,21 +360,16 @@ noconnectionneeded:
                         tnewrow = ThisDT.NewRow
                         RowCnt += 1
                         For J = 0 To ncols - 1
-                            ' Nulls become empty strings so the list shows a blank cell. The write
-                            ' to tRow changes only the buffer table DT, which is thrown away
-                            ' afterwards.
+                            ' Nulls are kept as DBNull, which the list shows as a blank cell.
                             If tRow(J) Is DBNull.Value Then
-                                tRow(J) = ""
-                                tnewrow(J) = ""
+                                tnewrow(J) = DBNull.Value
                             Else
                                 tDatatType = tRow(J).GetType
-                                ' HasElementType is true for array values such as Byte(). In the
-                                ' ODBC branches these show as the text "Error Byte Data" instead
-                                ' of the data.
+                                ' HasElementType is true for array values such as Byte(). These
+                                ' are copied into ThisDT as they are.
                                 If tDatatType.HasElementType Then
                                     'Is Data Binary 
-                                    tRow(J) = "Error Byte Data"
-                                    tnewrow(J) = CStr(tRow(J))
+                                    tnewrow(J) = tRow(J)
                                 Else
                                     ' Decimals are copied through text and then Double. Every "D"
                                     ' is stripped before the conversion, so precision beyond
@@ -436,14 +432,12 @@ noconnectionneeded:
                         RowCnt += 1
                         For J = 0 To ncols - 1
                             If tRow(J) Is DBNull.Value Then
-                                tRow(J) = ""
-                                tnewrow(J) = ""
+                                tnewrow(J) = DBNull.Value
                             Else
                                 tDatatType = tRow(J).GetType
                                 If tDatatType.HasElementType Then
                                     'Is Data Binary 
-                                    tRow(J) = "Error Byte Data"
-                                    tnewrow(J) = CStr(tRow(J))
+                                    tnewrow(J) = tRow(J)
                                 Else
                                     If tDatatType.FullName = "System.Decimal" Then
                                         'Dirty hack may not work for all types of Decimals ....
@@ -534,12 +528,11 @@ noconnectionneeded:
                                     tnewrow(J) = ""
                                 Else
                                     tdatatype = tRow(J).GetType
-                                    ' Unlike the ODBC branches, the AS400 branch keeps array
-                                    ' values as they are and passes them through CStr.
+                                    ' The AS400 branch keeps array values as they are.
                                     If tdatatype.HasElementType Then
                                         'Is Data Binary 
                                         tRow(J) = tRow(J)
-                                        tnewrow(J) = CStr(tRow(J))
+                                        tnewrow(J) = tRow(J)
                                     Else
                                         If tdatatype.FullName = "System.Decimal" Then
                                             'Dirty hack may not work for all types of Decimals ....
@@ -580,6 +573,9 @@ noconnectionneeded:
             ' it again after each of them.
             System.Threading.Thread.ResetAbort()
             Me.Close()
+        Catch ex As Exception
+            Me.Cursor = Cursors.Default
+            MsgBox("There is an error in the SQL Statement, " & ex.Message, MsgBoxStyle.OkOnly, "Error in SQL")
         End Try
     End Sub
     ''' <summary>
@@ -652,7 +648,7 @@ noconnectionneeded:
         RunQuery()
         '***********************INITIAIIZE IS TEXT***********************5
         isText = False 'default is not Text wait to see if data is Text
-        If Not (ThisDT.Rows Is Nothing) Then
+        If Not (ThisDT.Rows Is Nothing) AndAlso ThisDT.Columns.Count > 0 Then
             ' Only String and Byte() first columns count as text. Any other array type is caught
             ' by the HasElementType test below.
             Select Case ThisDT.Columns(0).DataType.FullName
@@ -670,7 +666,7 @@ noconnectionneeded:
                     isText = True
             End Select
         End If
-        If ThisDT.Columns(0).DataType.HasElementType Then
+        If ThisDT.Columns.Count > 0 AndAlso ThisDT.Columns(0).DataType.HasElementType Then
             isText = True
         End If
         '****************************************************************
@@ -772,6 +768,7 @@ noconnectionneeded:
             Me.Close()
         Catch ex As Exception
             frm.gSelectedVal = ""
+            CutPasteFixEnd(tmpinifile.CutAndPasteEnglishLocale)
             Me.Close()
         End Try
     End Sub
@@ -786,7 +783,10 @@ noconnectionneeded:
                 If isText Then
                     ' Answering No leaves with the dialog still open, so the user can pick a
                     ' different format.
-                    If MsgBox("Value(s) appear to be text, continue with IN(a,b,c) format?", MsgBoxStyle.YesNo, "Check format of IN list") = MsgBoxResult.No Then Exit Sub
+                    If MsgBox("Value(s) appear to be text, continue with IN(a,b,c) format?", MsgBoxStyle.YesNo, "Check format of IN list") = MsgBoxResult.No Then
+                        CutPasteFixEnd(tmpinifile.CutAndPasteEnglishLocale)
+                        Exit Sub
+                    End If
                 End If
 
                 If ListView1.SelectedItems.Count > 1 Then
@@ -807,6 +807,7 @@ noconnectionneeded:
             Me.Close()
         Catch ex As Exception
             frm.gSelectedVal = ""
+            CutPasteFixEnd(tmpinifile.CutAndPasteEnglishLocale)
             Me.Close()
         End Try
     End Sub
@@ -819,7 +820,10 @@ noconnectionneeded:
                 If Not isText Then
                     ' Answering No leaves with the dialog still open, and gSelectedVal is not
                     ' changed.
-                    If MsgBox("Value(s) appear to be numeric continue with IN('1','2','3') format?", MsgBoxStyle.YesNo, "Check format of IN list") = MsgBoxResult.No Then Exit Sub
+                    If MsgBox("Value(s) appear to be numeric continue with IN('1','2','3') format?", MsgBoxStyle.YesNo, "Check format of IN list") = MsgBoxResult.No Then
+                        CutPasteFixEnd(tmpinifile.CutAndPasteEnglishLocale)
+                        Exit Sub
+                    End If
                 End If
                 If ListView1.SelectedItems.Count > 1 Then
                     Dim ForText As String = " IN("
@@ -841,6 +845,7 @@ noconnectionneeded:
             Me.Close()
         Catch ex As Exception
             frm.gSelectedVal = ""
+            CutPasteFixEnd(tmpinifile.CutAndPasteEnglishLocale)
             Me.Close()
         End Try
     End Sub
