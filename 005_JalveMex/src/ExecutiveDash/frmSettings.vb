@@ -251,7 +251,7 @@ Public Class frmSettings
         If bchkState = False Then
             strData = MyInputDialog.InputBox("Enter Password:", "Enter Password to Disable Security", "", True)
             outEncryptdata = EncryptPassword.EncryptString(strData)
-            If outEncryptdata = frm.ExqlINI.CBS_pw Or strData.ToUpper = "<MASTER_PASSWORD>" Or strData.ToUpper.StartsWith("IXTADOR") Then
+            If outEncryptdata = frm.ExqlINI.CBS_pw Then
                 chk_Secure.Checked = False
                 txt_Password.Enabled = False
                 If strData.ToUpper = "<MASTER_PASSWORD>" Or strData.ToUpper.StartsWith("IXTADOR") Then
@@ -375,7 +375,7 @@ Public Class frmSettings
         If bchkState = False Then
             strData = MyInputDialog.InputBox("Enter Password:", "Enter Password to Disable Application Security", "", True)
             outEncryptdata = EncryptPassword.EncryptString(strData)
-            If outEncryptdata = frm.ExqlINI.CBS_pw Or strData.ToUpper = "<MASTER_PASSWORD>" Or strData.ToUpper.StartsWith("IXTADOR") Then
+            If outEncryptdata = frm.ExqlINI.CBS_pw Then
                 If strData.ToUpper = "<MASTER_PASSWORD>" Or strData.ToUpper.StartsWith("IXTADOR") Then
                     txt_Password.Text = ""
                     chk_Secure.Checked = False
