@@ -28,7 +28,7 @@ Public Class frmWebSearch
             End If
             Me.webBrowser1.Navigate(Location)
         Catch ex As Exception
-
+            MsgBox("Unable to load the online page, " & ex.Message, MsgBoxStyle.Critical, "Unable to load")
         End Try
     End Sub
     ' This is a callback function from Javascript, calling ExexDash.Selected(eid)
@@ -59,6 +59,7 @@ Public Class frmWebSearch
         requestStream.Close()
         'Get the response from the server into a "WebResponse" object
         Dim response As System.Net.WebResponse = request.GetResponse()
+        Try
         'Retrieve the response data stream
         Dim responseStream As System.IO.Stream = response.GetResponseStream()
         'Convert the stream data to string data
@@ -71,6 +72,9 @@ Public Class frmWebSearch
         readStream.Dispose()
         encode = Nothing
         responseStream.Dispose()
+        Finally
+            response.Close()
+        End Try
         response = Nothing
         requestStream.Dispose()
         request = Nothing
