@@ -62,6 +62,7 @@ Public Class CopyToExcel
             End If
             GlobalDefResults.CutPasteFixEnd(tmpinifile.CutAndPasteEnglishLocale)
         Catch ex As Exception
+            GlobalDefResults.CutPasteFixEnd(tmpinifile.CutAndPasteEnglishLocale)
             MsgBox("Excel must be running to use this feature")
             myxl = Nothing
             Me.Close()
@@ -137,14 +138,15 @@ Public Class CopyToExcel
                 If MsgBox("This will take at least " & Format((SGrid.SelectedRows.Count * 12) / 1000 / 60, "0.0") & " Mins to complete, Are you sure?", MsgBoxStyle.YesNo) = MsgBoxResult.No Then
                     myxl.application.ScreenUpdating = True
                     Me.Cursor = Cursors.Default
+                    GlobalDefResults.CutPasteFixEnd(tmpinifile.CutAndPasteEnglishLocale)
                     Exit Sub
                 End If
             End If
             Me.Cursor = Cursors.WaitCursor
 
-            ' An empty sheet name skips the export and shows the message below.
+            ' An empty sheet name or starting cell skips the export and shows the message below.
             Dim WorksheetName As String = cbo_SelectedSheet.Text
-            If WorksheetName.Length > 0 Then
+            If WorksheetName.Length > 0 AndAlso TextBox1.Text.Length > 0 Then
                 WorksheetName = GetWorksheetName(WorksheetName)
                 myxl.Sheets(WorksheetName).select
 
@@ -199,7 +201,7 @@ Public Class CopyToExcel
                         ' output moves to a new sheet named "<sheet>_<n>", for example "Data_1",
                         ' and restarts at the anchor cell.
                         If Column > 64000 Then
-                            Column = 0
+                            Column = 1
                             Sheets += 1
                             Dim newSheet As String = WorksheetName & "_" & Sheets
                             newSheet = AddWorksheet(newSheet)
@@ -255,6 +257,7 @@ Public Class CopyToExcel
             Me.Cursor = Cursors.Default
             GlobalDefResults.CutPasteFixEnd(tmpinifile.CutAndPasteEnglishLocale)
         Catch ex As Exception
+            GlobalDefResults.CutPasteFixEnd(tmpinifile.CutAndPasteEnglishLocale)
             MsgBox("A Critical error has occured: " & ex.Message)
             myxl.application.ScreenUpdating = True
             Me.Cursor = Cursors.Default
