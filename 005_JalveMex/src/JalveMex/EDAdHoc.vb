@@ -48,7 +48,11 @@ Namespace JalveMex
             Else
                 'If we increased the number of columns on the drill to
                 If ColToParms.GetUpperBound(0) >= ParmNumber - 1 Then
-                    ColToParms(ParmNumber - 1) &= "," & FromQueryFieldName
+                    If String.IsNullOrEmpty(ColToParms(ParmNumber - 1)) Then
+                        ColToParms(ParmNumber - 1) = FromQueryFieldName
+                    Else
+                        ColToParms(ParmNumber - 1) &= "," & FromQueryFieldName
+                    End If
                 Else
                     ReDim Preserve ColToParms(ParmNumber - 1)
                     ColToParms(ParmNumber - 1) = FromQueryFieldName
@@ -85,7 +89,7 @@ Namespace JalveMex
     End Function
     Public Sub RemoveDrillDown(ByVal DrillDownNameToRemove As String)
         Dim intIndex As Integer = 0
-        Dim intItemToRemoveIndex As Integer = 0
+        Dim intItemToRemoveIndex As Integer = -1
 
         'Find the Item to remove
         For intIndex = 0 To Me.DrillDowns.GetUpperBound(0)
@@ -93,6 +97,7 @@ Namespace JalveMex
                 intItemToRemoveIndex = intIndex
             End If
         Next
+        If intItemToRemoveIndex = -1 Then Exit Sub
         Dim TopE As Integer = Me.DrillDowns.GetUpperBound(0)
         'If we are trying to delete the only Drilldown we must set to nothing
         If Me.DrillDowns.GetUpperBound(0) = 0 Then
