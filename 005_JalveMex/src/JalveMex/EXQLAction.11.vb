@@ -78,6 +78,7 @@ Partial Public Class EXQLAction
             Catch ex As Exception
                 MsgBox("Error in Number of Columns to fill down, the value must be an integer value" & vbCrLf & "Value " & ValueArray(1) & " could not be converted to a number ", MsgBoxStyle.Critical, "Bad value for number of columns")
                 AddToErrorLog(ExqlINI.InstalledPath, "Error in FillAtActiveCellEXDTXT NumberOfColumnsFillDown bad value " & ex.Message, TraceEventType.Information)
+                GlobalDefResults.CutPasteFixEnd(ExqlINI.CutAndPasteEnglishLocale)
                 Return CStr(rowcount) & "|" & CStr(columncount)
             End Try
         Else
@@ -205,9 +206,9 @@ Partial Public Class EXQLAction
             If IncludeHeadings = "Y" Then
                 ' With headings, the first written line is the header row, so row numbering starts
                 ' one row above the range.
-                actualrow = oRng.row - 1
+                actualrow = oRng.row - 1 + origrowcount
             Else
-                actualrow = oRng.row
+                actualrow = oRng.row + origrowcount
             End If
 
         Else
@@ -272,7 +273,7 @@ Partial Public Class EXQLAction
                 xApp.Range("A1").Offset(oRng.row - 1 + origrowcount, oRng.column - 1).Select()
             End If
             If ExqlINI.Debug Then AddToErrorLog(ExqlINI.InstalledPath, "actualrow= " & CStr(actualrow), TraceEventType.Information)
-            actualrow = oRng.row
+            actualrow = oRng.row + origrowcount
 
         End If
 
@@ -300,8 +301,10 @@ Partial Public Class EXQLAction
 
                         If ExqlINI.Debug Then AddToErrorLog(ExqlINI.InstalledPath, "Skiping headings", TraceEventType.Information)
                         line = objReader.ReadLine()
-                        LineValueArray = line.Split("|")
-                        linecount = LineValueArray.GetUpperBound(0)
+                        If Not line Is Nothing Then
+                            LineValueArray = line.Split("|")
+                            linecount = LineValueArray.GetUpperBound(0)
+                        End If
                     End If
                     Do
 
@@ -404,6 +407,9 @@ Partial Public Class EXQLAction
 
         Catch ex As Exception
             AddToErrorLog(ExqlINI.InstalledPath, "Error in FillAtActiveCellEXDTXT " & ex.Message, TraceEventType.Information)
+            If UsedCalculation = True Then
+                xApp.Calculation = Microsoft.Office.Interop.Excel.XlCalculation.xlCalculationAutomatic
+            End If
         End Try
 
         If IsItAList = True Then
