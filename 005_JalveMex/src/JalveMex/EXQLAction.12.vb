@@ -64,6 +64,8 @@ Partial Public Class EXQLAction
 
         End If
 
+        x.Application.ScreenUpdating = True
+        x.Application.EnableEvents = True
         x = Nothing
         If ExqlINI.Debug Then GlobalDefResults.AddToErrorLog(ExqlINI.InstalledPath, "Exit  ClearAndResizeListObject", TraceEventType.Information)
     End Sub
