@@ -60,6 +60,7 @@ Partial Public Class EXQLAction
         MsgBox("Error in Number of Columns to fill down, the value must be an integer value" & vbCrLf & "Value " & StartFromRefreshCell(1) & " could not be converted to a number ", MsgBoxStyle.Critical, "Bad value for number of columns")
         AddToErrorLog(ExqlINI.InstalledPath, "Error in FillAtActiveCellEXDTXT NumberOfColumnsFillDown bad value " & ex.Message, TraceEventType.Information)
         ' Returns "0|0" without reading the file.
+        CutPasteFixEnd(ExqlINI.CutAndPasteEnglishLocale)
         Return RowsFilledDown & "|" & MaxColumn
       End Try
     Else
@@ -204,6 +205,7 @@ Partial Public Class EXQLAction
       ' LoadCatalog does not matter.
       Comm.CommandText = "SELECT SQLName,SQLConnectionName,SQLDescription,SQLBody,SQLDetail, SQLConnectionType,SQLQueryConnectionString,EXDRecordLimit,FromWebService,SQLQueryFileName FROM exqlMAST ORDER BY SQLName"
       Comm.Connection = conn
+      Try
       conn.Open()
       Dim da As OleDb.OleDbDataAdapter = New OleDb.OleDbDataAdapter(Comm)
       da.Fill(DT)
@@ -218,7 +220,9 @@ Partial Public Class EXQLAction
 
       da = Nothing
       Comm = Nothing
+      Finally
       conn.Close()
+      End Try
     End If
 
 
@@ -244,6 +248,7 @@ Partial Public Class EXQLAction
           conn.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;" & "Data Source=" & ExqlINI.ExqlMast & "\exqlmast.mdb;" & "Jet OLEDB:Database Password=<database-password>"
           Comm.CommandText = "SELECT SQLName,SQLConnectionName,SQLDescription,SQLBody,SQLDetail, SQLConnectionType,SQLQueryConnectionString,FromWebService,EXDRecordLimit,SQLQueryFileName FROM exqlMAST ORDER BY SQLName"
           Comm.Connection = conn
+          Try
           conn.Open()
           Dim da As OleDb.OleDbDataAdapter = New OleDb.OleDbDataAdapter(Comm)
           da.Fill(DT)
@@ -258,14 +263,16 @@ Partial Public Class EXQLAction
             da = New OleDb.OleDbDataAdapter(Comm)
             da.Fill(ParmsDT)
           Catch ex As Exception
-            ' A failed parameter load leaves ParmsDT as Nothing and does not stop the catalog
+            ' A failed parameter load leaves ParmsDT empty and does not stop the catalog
             ' load.
-            ParmsDT = Nothing
+            ParmsDT.Clear()
           End Try
 
           da = Nothing
           Comm = Nothing
+          Finally
           conn.Close()
+          End Try
         End If
       End If
 
