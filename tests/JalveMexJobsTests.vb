@@ -140,6 +140,24 @@ Namespace Tests
             End Using
         End Sub
 
+        <Test> Public Sub Db2SyntaxLimitsTheRowsWithFetchFirst()
+            Dim kept As cDataConnections.cDataConnection() = EXQL.TheseConnections.Connections
+            Dim i As Integer = EXQL.TheseConnections.AddConnection()
+            With EXQL.TheseConnections.Connections(i)
+                .Name = "PGDB2" : .DatabaseType = cDataConnections.cDatabaseType.SystemDSN : .Syntaxtype = cDataConnections.cSyntaxType.DB2
+                .SYSTEMDSN = "EDPG" : .UserName = "edtest" : .Password = "edtest"
+            End With
+            Try
+                Using watch As New MessageBoxWatch
+                    Dim ds As DataSet = EXQL.QueryDatabaseForDataset(EXQLAction.ConnectionType.SystemDSN, EXQL.TheseConnections.Connections(i).ConnectionString, "SELECT name FROM customers ORDER BY id", 2, "PGDB2")
+                    Assert.That(ds.Tables(0).Rows.Cast(Of DataRow).Select(Function(r) r("name")), [Is].EqualTo({"Alice", "Bob"}))
+                    Assert.That(watch.Shown, [Is].Empty)
+                End Using
+            Finally
+                EXQL.TheseConnections.Connections = kept
+            End Try
+        End Sub
+
         <Test> Public Sub ExsPicksValuesFromTheQueryRows()
             Answers.Enqueue("0,2")
             Answerer.Start()

@@ -1,5 +1,5 @@
 ' Stands in for ADODB, the COM ActiveX Data Objects library, as 001, 005 and 006 call it: Connection (Open, Close,
-' State, ConnectionString, CursorLocation, Execute, OpenSchema of tables/columns, Errors), Recordset (Open, EOF,
+' State, ConnectionString, CursorLocation, Execute, OpenSchema of tables/columns, Errors), Recordset (Open, State, EOF,
 ' MoveNext, Fields("x").Value, Close), Command and the enums they pass. The work is handed on to System.Data.Odbc:
 ' an ODBC string ("DSN=..." or "Driver={...};...", as ADO's MSDASQL provider takes it) reaches a database through
 ' unixODBC. OLE DB providers (Provider=IBMDA400, Microsoft.Jet...) can't be had here: Open says so.
@@ -233,12 +233,13 @@ Namespace ADODB
         Friend Table As New DataTable
         Friend Position As Integer
         Public ReadOnly Fields As New Fields With {.Rs = Me}
+        Public State As Integer = ObjectStateEnum.adStateClosed
 
         Public Sub Open(Source As Object, ActiveConnection As Object, Optional CursorType As CursorTypeEnum = CursorTypeEnum.adOpenForwardOnly, Optional LockType As LockTypeEnum = LockTypeEnum.adLockReadOnly, Optional Options As Integer = -1)
             Dim cn As Connection = TryCast(ActiveConnection, Connection)
             If cn Is Nothing Then cn = New Connection : cn.Open(CStr(ActiveConnection))
             Table = cn.Execute(CStr(Source)).Table
-            Position = 0
+            Position = 0 : State = ObjectStateEnum.adStateOpen
         End Sub
 
         Public ReadOnly Property EOF As Boolean
@@ -252,7 +253,7 @@ Namespace ADODB
         End Sub
 
         Public Sub Close()
-            Table = New DataTable : Position = 0
+            Table = New DataTable : Position = 0 : State = ObjectStateEnum.adStateClosed
         End Sub
     End Class
 

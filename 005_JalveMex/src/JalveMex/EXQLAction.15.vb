@@ -20,6 +20,7 @@ Partial Public Class EXQLAction
                 If ConnectionStringCol(I).ConnectionName = tConnectionName Then
                     NewConnection = False
                     ThisConnection = ConnectionStringCol.Item(I)
+                    ValidLogin = True
                 End If
             Next
             If (NewConnection) Then
@@ -76,7 +77,12 @@ Partial Public Class EXQLAction
                             ' same string.
                             ThisConnection.OLEDB_CN = New System.Data.OleDb.OleDbConnection
                             ThisConnection.OLEDB_CN.ConnectionString = ThisConnection.connectionstring
-                            ThisConnection.OLEDB_CN.Open()
+                            Try
+                                ThisConnection.OLEDB_CN.Open()
+                            Catch
+                                ThisConnection.ADODB_CN.Close()
+                                Throw
+                            End Try
                         Case ConnectionType.SQLServer
                             ThisConnection.SQL_CN = New System.Data.SqlClient.SqlConnection
                             ThisConnection.SQL_CN.ConnectionString = ThisConnection.connectionstring
@@ -207,10 +213,10 @@ Partial Public Class EXQLAction
                         Dim ADOR2 As New ADODB.Recordset
                         Dim ADODA2 As New ADODB.RecordsetAdapter
                         If GetRecords > 0 Then
-                            ' Every upper-case "SELECT" is replaced, subqueries included. With 10,
-                            ' "SELECT Name FROM T" becomes "SELECT TOP 10  Name FROM T".
-                            ' Lower-case "select" gets no limit.
-                            SQLTEXT = SQLTEXT.Replace("SELECT", "SELECT TOP " & GetRecords & " ")
+                            ' Only the first whole-word "SELECT", in any case, gets the limit, so
+                            ' subqueries are left as written. With 10, "SELECT Name FROM T" becomes
+                            ' "SELECT TOP 10  Name FROM T".
+                            SQLTEXT = New System.Text.RegularExpressions.Regex("\bSELECT\b", System.Text.RegularExpressions.RegexOptions.IgnoreCase).Replace(SQLTEXT, "SELECT TOP " & GetRecords & " ", 1)
                         End If
                         ADOR2.Open(SQLTEXT, ThisConnection.ADODB_CN, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockReadOnly, ADODB.CommandTypeEnum.adCmdText)
                         ADODA2.Fill(TempDataTable, ADOR2)
@@ -231,11 +237,11 @@ Partial Public Class EXQLAction
                         ' A syntax not handled here runs the query without a limit.
                         If GetRecords > 0 Then
                             If ThisConnection.ConnSyntax = cSyntaxType.DB2 Then
-                                SQLTEXT = SQLTEXT.Replace("SELECT", "SELECT TOP " & GetRecords & " ")
+                                SQLTEXT = SQLTEXT & " FETCH FIRST " & GetRecords & " ROWS ONLY"
                             Else
                                 Select Case ThisConnection.ConnSyntax
                                     Case cSyntaxType.Access
-                                        SQLTEXT = SQLTEXT.Replace("SELECT", "SELECT TOP " & GetRecords & " ")
+                                        SQLTEXT = New System.Text.RegularExpressions.Regex("\bSELECT\b", System.Text.RegularExpressions.RegexOptions.IgnoreCase).Replace(SQLTEXT, "SELECT TOP " & GetRecords & " ", 1)
                                     Case cSyntaxType.DB2
                                         SQLTEXT = SQLTEXT & " FETCH FIRST " & GetRecords & " ROWS ONLY"
                                     Case cSyntaxType.Oracle
@@ -431,7 +437,6 @@ Partial Public Class EXQLAction
                                     End If
 
                                 Else
-                                    NewRow(I2) = ""
                                     CompositeRow(I2) = ""
                                 End If
                             Next
@@ -445,9 +450,9 @@ Partial Public Class EXQLAction
 
                         Return (TDS)
                     Catch ex As Exception
-                        If ADOCN.State <> ADODB.ObjectStateEnum.adStateClosed Then
+                        If ADOR.State <> ADODB.ObjectStateEnum.adStateClosed Then
+                            ADOR.Close()
                             ADOR = Nothing
-                            ADOCN.Close()
                         End If
                         MsgBox("There is an error in the SQL Statement, " & ex.Message, MsgBoxStyle.OkOnly, "Error in SQL")
                     End Try
