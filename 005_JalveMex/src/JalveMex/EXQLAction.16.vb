@@ -196,8 +196,10 @@ Partial Public Class EXQLAction
         ' WMI is not there under Mono (SelectQuery throws NotImplementedException): the user name below is used then.
         Try
         Dim objSelectQuery As New System.Management.SelectQuery("Win32_Process")
-        Dim objSearcher As New System.Management.ManagementObjectSearcher(objSelectQuery)
-        For Each objManagement As System.Management.ManagementObject In objSearcher.Get()
+        Using objSearcher As New System.Management.ManagementObjectSearcher(objSelectQuery)
+        Using objResults As System.Management.ManagementObjectCollection = objSearcher.Get()
+        For Each objManagement As System.Management.ManagementObject In objResults
+            Try
             If objManagement.Item("Name").ToString.ToUpper = "EXPLORER.EXE" Then
                 If ExqlINI.Debug Then
                     GlobalDefResults.AddToErrorLog(ExqlINI.InstalledPath, "GetCurrentUser Proc: " & objManagement.Item("Name"), TraceEventType.Information)
@@ -210,7 +212,12 @@ Partial Public Class EXQLAction
                 CurrentUser = args(0)
                 Exit For
             End If
+            Finally
+                objManagement.Dispose()
+            End Try
         Next
+        End Using
+        End Using
         Catch ex As Exception
             AddtoEventLog("EXQLAction: WMI " & ex.Message)
         End Try
@@ -387,9 +394,10 @@ Partial Public Class EXQLAction
             Next
             'create key if not found
             If sKeyFound = False Then
-                rKey.CreateSubKey("Excel")
+                rKey.CreateSubKey("Excel").Close()
             End If
             sKeyFound = False
+            rKey.Close()
             rKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Office\Excel", True)
             For i As Integer = 0 To rKey.SubKeyCount - 1
                 If rKey.GetSubKeyNames(i) = "Addins" Then
@@ -399,9 +407,10 @@ Partial Public Class EXQLAction
             Next
             'create key if not found
             If sKeyFound = False Then
-                rKey.CreateSubKey("Addins")
+                rKey.CreateSubKey("Addins").Close()
             End If
             sKeyFound = False
+            rKey.Close()
             rKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Office\Excel\Addins", True)
             For i As Integer = 0 To rKey.SubKeyCount - 1
                 If rKey.GetSubKeyNames(i) = rm.GetString("Registry_RibbonName") Then
@@ -411,12 +420,13 @@ Partial Public Class EXQLAction
             Next
             'create key if not found
             If sKeyFound = False Then
-                rKey.CreateSubKey(rm.GetString("Registry_RibbonName"))
+                rKey.CreateSubKey(rm.GetString("Registry_RibbonName")).Close()
             End If
             sKeyFound = False
             sKey = Microsoft.Win32.Registry.GetValue("HKEY_CURRENT_USER\Software\Microsoft\Office\Excel\Addins\" & rm.GetString("Registry_RibbonName"), "Description", Nothing)
             'create key if not found
             If sKey Is Nothing Then
+                rKey.Close()
                 rKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Office\Excel\Addins\" & rm.GetString("Registry_RibbonName"), True)
                 rKey.SetValue("Description", rm.GetString("Registry_RibbonName") & " - Excel Add-in created with Visual Studio Tools for Office", Microsoft.Win32.RegistryValueKind.String)
             Else
@@ -425,6 +435,7 @@ Partial Public Class EXQLAction
             sKey = Microsoft.Win32.Registry.GetValue("HKEY_CURRENT_USER\Software\Microsoft\Office\Excel\Addins\" & rm.GetString("Registry_RibbonName"), "FriendlyName", Nothing)
             'create key if not found
             If sKey Is Nothing Then
+                rKey.Close()
                 rKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Office\Excel\Addins\" & rm.GetString("Registry_RibbonName"), True)
                 rKey.SetValue("FriendlyName", rm.GetString("Registry_RibbonName"), Microsoft.Win32.RegistryValueKind.String)
             Else
@@ -433,6 +444,7 @@ Partial Public Class EXQLAction
             sKey = Microsoft.Win32.Registry.GetValue("HKEY_CURRENT_USER\Software\Microsoft\Office\Excel\Addins\" & rm.GetString("Registry_RibbonName"), "LoadBehavior", Nothing)
             'create key if not found
             If sKey Is Nothing Then
+                rKey.Close()
                 rKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Office\Excel\Addins\" & rm.GetString("Registry_RibbonName"), True)
                 rKey.SetValue("LoadBehavior", 3, Microsoft.Win32.RegistryValueKind.DWord)
             Else
@@ -442,6 +454,7 @@ Partial Public Class EXQLAction
             sKey = Microsoft.Win32.Registry.GetValue("HKEY_CURRENT_USER\Software\Microsoft\Office\Excel\Addins\" & rm.GetString("Registry_RibbonName"), "Manifest", Nothing)
             'create key if not found
             If sKey Is Nothing Then
+                rKey.Close()
                 rKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Office\Excel\Addins\" & rm.GetString("Registry_RibbonName"), True)
                 rKey.SetValue("Manifest", My.Application.Info.DirectoryPath & "\" & rm.GetString("Registry_RibbonName") & ".vsto|vstolocal", Microsoft.Win32.RegistryValueKind.String)
             Else
@@ -452,6 +465,8 @@ Partial Public Class EXQLAction
             AddtoEventLog("Ribbon created and will be loaded after Excel restart")
         Catch ex As Exception
             AddtoEventLog("Ribbon creation failed: " & ex.Message)
+        Finally
+            If rKey IsNot Nothing Then rKey.Close()
         End Try
 
     End Sub
