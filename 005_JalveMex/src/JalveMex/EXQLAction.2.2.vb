@@ -24,25 +24,30 @@ Partial Public Class EXQLAction
         AddAvailFields(AvailFields, "*", "All Fields")
         '------------------------------------------------------------------------------------------------
         Select Case QuerySource
-            ' This branch has no Try, so connection or query errors reach the caller.
+            ' This branch has no Catch, so connection or query errors reach the caller.
             Case ConnectionType.SQLServer
                 Dim ShowTables As ConnectionType
                 Dim CN As New SqlConnection
                 CN.ConnectionString = ConnectionString
-                Dim VRS As SqlDataReader
+                Dim VRS As SqlDataReader = Nothing
                 Dim CMD As New SqlCommand
                 ' Matches on table name alone, so same-named tables in several schemas all
                 ' contribute columns.
                 CMD.CommandText = "Select Column_name FROM information_schema.columns WHERE table_name = @tn"
                 CMD.Parameters.AddWithValue("@tn", tn)
                 CMD.Connection = CN
-                CN.Open()
-                VRS = CMD.ExecuteReader()
-                Do While VRS.Read
-                    AddAvailFields(AvailFields, VRS.Item(0), "")
-                Loop
-                VRS.Close()
-                CN.Close()
+                Try
+                    CN.Open()
+                    VRS = CMD.ExecuteReader()
+                    Do While VRS.Read
+                        AddAvailFields(AvailFields, VRS.Item(0), "")
+                    Loop
+                    VRS.Close()
+                    CN.Close()
+                Finally
+                    If VRS IsNot Nothing Then VRS.Close()
+                    CN.Close()
+                End Try
             Case ConnectionType.AS400
                 '---------------------------------------------------------------------------------------------
                 'Get Available Fields
@@ -55,12 +60,15 @@ Partial Public Class EXQLAction
                     'inLib : Used to read from specific Libraries on CUBE
                     '-------------------------------------------------------------------------------------------------
                     conn.CursorLocation = ADODB.CursorLocationEnum.adUseServer
+                    Try
                     conn.Open(ConnectionString)
                     Dim CurrentLib As String = inLib
                     ' The name is uppercased before the prefix is removed, so inLib must be
                     ' uppercase to match; with inLib "LIB1", "lib1.orders" becomes "ORDERS". When
-                    ' inLib is empty every dot is removed.
-                    tn = tn.ToUpper.Replace(CurrentLib & ".", "")
+                    ' inLib is empty the name's own prefix is the library.
+                    tn = tn.ToUpper
+                    If CurrentLib = "" AndAlso tn.IndexOf(".") > 0 Then CurrentLib = tn.Substring(0, tn.IndexOf("."))
+                    tn = tn.Replace(CurrentLib & ".", "")
                     ' Restrictions are catalog, schema, table; Nothing leaves the catalog
                     ' unfiltered.
                     rsCol = conn.OpenSchema(ADODB.SchemaEnum.adSchemaColumns, New Object() {Nothing, CurrentLib, tn})
@@ -75,6 +83,10 @@ Partial Public Class EXQLAction
                     Loop
                     rsCol.Close()
                     conn.Close()
+                    Finally
+                        If rsCol IsNot Nothing AndAlso rsCol.State <> ADODB.ObjectStateEnum.adStateClosed Then rsCol.Close()
+                        If conn.State <> ADODB.ObjectStateEnum.adStateClosed Then conn.Close()
+                    End Try
                 End If
             Case ConnectionType.SystemDSN
                 '---------------------------------------------------------------------------------------------
@@ -105,6 +117,8 @@ Partial Public Class EXQLAction
                 Catch ex As Exception
 
                 Finally
+                    If rsCol IsNot Nothing AndAlso rsCol.State <> ADODB.ObjectStateEnum.adStateClosed Then rsCol.Close()
+                    If Sconn.State <> ADODB.ObjectStateEnum.adStateClosed Then Sconn.Close()
                 End Try
         End Select
     End Sub
