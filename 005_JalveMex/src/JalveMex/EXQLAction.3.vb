@@ -74,7 +74,7 @@ Partial Public Class EXQLAction
                 Dim CurrentQuery As QDQuery = GetThisQuery(SQLName, False)
                 If CurrentQuery Is Nothing Then
                     ExistingQuery = False
-
+                    Throw New Exception("Query not found: " & SQLName)
                 Else
                     ExistingQuery = True
                     If CurrentQuery.DetailAutoGenerate Then
@@ -98,6 +98,7 @@ Partial Public Class EXQLAction
                         End If
 
                     Next
+                    If ConnectionString Is Nothing Then GoTo MissingConnectionstring
                 End If
             Else
 
@@ -216,8 +217,9 @@ Partial Public Class EXQLAction
 
             myXCell = P25
             '-----------------------
-            Dim objfrmDisplayData As New frmSelectdataItem(Me, ThisType, ConnectionString, SQLDetail, ConnectionName, WebServiceName) ' 06/09/2014 - Added the Web Service Name 
-            objfrmDisplayData.ShowDialog()
+            Using objfrmDisplayData As New frmSelectdataItem(Me, ThisType, ConnectionString, SQLDetail, ConnectionName, WebServiceName) ' 06/09/2014 - Added the Web Service Name 
+                objfrmDisplayData.ShowDialog()
+            End Using
             TextResult = gSelectedVal
             '----------------------
             GoTo cont
@@ -235,6 +237,7 @@ MissingConnectionstring:
             THisFrm.txtErrors.Text = ErrorString
             THisFrm.Text &= " " & SQLName
             THisFrm.ShowDialog()
+            THisFrm.Dispose()
         End Try
 cont:
         Return TextResult
