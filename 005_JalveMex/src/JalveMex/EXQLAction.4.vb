@@ -77,6 +77,7 @@ Partial Public Class EXQLAction
 
                 If ThisQDFile Is Nothing Then
                     GotConnection = False
+                    Throw New Exception("Query not found: " & SQLName)
                 Else
                     GotConnection = True
 
@@ -116,6 +117,10 @@ Partial Public Class EXQLAction
                             Exit For
                         End If
                     Next
+                    If ThisAddress Is Nothing Then
+                        MsgBox("The connection String in the Catalog is missing!")
+                        Exit Try
+                    End If
 
                     'GetThisQuery updates TheseConnections(ThisConnection) with the EDQ file's connection string if that was where it derived from
                 End If
@@ -155,7 +160,7 @@ Partial Public Class EXQLAction
 
                 If ExqlINI.Debug Then GlobalDefResults.AddToErrorLog(ExqlINI.InstalledPath, "EXQ Connection String length= " & Len(ThisAddress), System.Diagnostics.TraceEventType.Information)
 
-                If ThisAddress.Length = 0 Then
+                If String.IsNullOrEmpty(ThisAddress) Then
                     MsgBox("The connection String in the Catalog is missing!")
                     Exit Try
                 End If
@@ -292,7 +297,7 @@ Partial Public Class EXQLAction
                                     Case 7 : Factor = "/10000000"
                                     Case 8 : Factor = "/100000000"
                                     Case 9 : Factor = "/1000000000"
-                                    Case 10 : Factor = "/1000000000"
+                                    Case 10 : Factor = "/10000000000"
                                     Case Else : Factor = ""
                                 End Select
                                 Dim NeedBracket1 As Boolean = False
@@ -352,15 +357,16 @@ Partial Public Class EXQLAction
                             Exit For
                         End If
                     Catch ex As Exception
-
+                        If DQD.AliasName IsNot Nothing AndAlso DQD.AliasName.Replace("""", "").Replace("[", "").Replace("]", "").Replace("'", "").ToUpper = SmartField.ToUpper Then Throw
                     End Try
                 Next
 
                 If SmartAlias <> "EMBEDDED" Then
                     If ThisType = "Oracle" And SmartAlias = "AVG" Then
-                        field = field & Factor & "),6 "
+                        field = field & Factor & "),6) " & Table
+                    Else
+                        field = field & Factor & ") " & Table
                     End If
-                    field = field & Factor & ") " & Table
 
                 Else
                     field = field & Factor & " " & Table
@@ -441,8 +447,7 @@ Partial Public Class EXQLAction
             QueryEndTime = Now
             If ExqlINI.Debug Then
                 Dim TotalQueryTime As Single
-                TotalQueryTime = CSng(((QueryEndTime.Minute * 60) + QueryEndTime.Second) + (QueryEndTime.Millisecond / 1000))
-                TotalQueryTime = CSng(TotalQueryTime - (((QueryStartTime.Minute * 60) + QueryStartTime.Second) + (QueryStartTime.Millisecond / 1000)))
+                TotalQueryTime = CSng((QueryEndTime - QueryStartTime).TotalSeconds)
                 GlobalDefResults.AddToErrorLog(ExqlINI.InstalledPath, "EXQ Query complete in " & TotalQueryTime & " sec", System.Diagnostics.TraceEventType.Information)
             End If
 
