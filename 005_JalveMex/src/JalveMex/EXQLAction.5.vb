@@ -100,6 +100,12 @@ Partial Public Class EXQLAction
                             Exit For
                         End If
                     Next
+                    If connection Is Nothing Then
+                        MsgBox("The connection String in the Catalog is missing!")
+                        Exit Sub
+                    End If
+                Else
+                    Throw New Exception("Query not found: " & SQLName)
                 End If
                 CurrentDetailQueryName = SQLName
 
@@ -290,7 +296,7 @@ Partial Public Class EXQLAction
         JustLoginAgain = False
 
         Try
-            If connectionstring.IndexOf("Datasource=;") <= 0 Then
+            If connectionstring.IndexOf("Datasource=;") <= 0 And connectionstring.IndexOf("Datasource=") >= 0 Then
                 If ExqlINI.Debug = True Then
                     AddToErrorLog(ExqlINI.InstalledPath, "GetConnected NET: a datasource is specified in the connection string", TraceEventType.Information)
                 End If
@@ -310,12 +316,12 @@ Partial Public Class EXQLAction
             End If
 
 
-            If connectionstring.IndexOf("Password=;") <= 0 And connectionstring.ToUpper.EndsWith("Password=") = False Then
+            If connectionstring.IndexOf("Password=;") <= 0 And connectionstring.ToUpper.EndsWith("PASSWORD=") = False Then
                 If ExqlINI.Debug = True Then
                     AddToErrorLog(ExqlINI.InstalledPath, "GetConnected  NET: a password is specified in the connection string", TraceEventType.Information)
                 End If
                 SS = connectionstring.Substring(connectionstring.IndexOf("Password=") + 9)
-                SS = SS.Substring(0, SS.IndexOf(";"))
+                If SS.IndexOf(";") >= 0 Then SS = SS.Substring(0, SS.IndexOf(";"))
                 ThisConnection.Password = SS
             End If
 
@@ -326,7 +332,7 @@ Partial Public Class EXQLAction
             End If
         End Try
 
-        If connectionstring.IndexOf("Datasource=;") > 0 Or connectionstring.IndexOf("User ID=;") > 0 Or connectionstring.IndexOf("Password=;") > 0 Or connectionstring.IndexOf("System=;") > 0 Or connectionstring.ToUpper.EndsWith("Password=") = True Or JustLoginAgain = True Then
+        If connectionstring.IndexOf("Datasource=;") > 0 Or connectionstring.IndexOf("User ID=;") > 0 Or connectionstring.IndexOf("Password=;") > 0 Or connectionstring.IndexOf("System=;") > 0 Or connectionstring.ToUpper.EndsWith("PASSWORD=") = True Or JustLoginAgain = True Then
 
             JustLoginAgain = False
             ValidLogin = False
@@ -400,7 +406,7 @@ Partial Public Class EXQLAction
         JustLoginAgain = False
 
         Try
-            If connectionstring.IndexOf("Data Source=;") <= 0 Then
+            If connectionstring.IndexOf("System=;") <= 0 And connectionstring.IndexOf("System=") >= 0 Then
                 If ExqlINI.Debug = True Then
                     AddToErrorLog(ExqlINI.InstalledPath, "GetConnected ODBC: a datasource is specified in the connection string", TraceEventType.Information)
                 End If
@@ -425,7 +431,7 @@ Partial Public Class EXQLAction
                     AddToErrorLog(ExqlINI.InstalledPath, "GetConnected ODBC: a password is specified in the connection string", TraceEventType.Information)
                 End If
                 SS = connectionstring.Substring(connectionstring.IndexOf("Pwd=") + 4)
-                SS = SS.Substring(0, SS.IndexOf(";"))
+                If SS.IndexOf(";") >= 0 Then SS = SS.Substring(0, SS.IndexOf(";"))
                 ThisConnection.Password = SS
             End If
 
