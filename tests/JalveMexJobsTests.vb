@@ -568,7 +568,7 @@ Namespace Tests
                 Using watch As New MessageBoxWatch
                     ' No host, user or password in the string: the sign-on prompt asks; no iSeries answers.
                     EXQL.GetConnected(EXQLAction.ConnectionType.AS400, "Provider=IBMDA400;Data Source=;User ID=;Password=", "AS4", "")
-                    Assert.That(EXQL.ValidLogin)
+                    Assert.That(EXQL.ValidLogin, [Is].False)
                     Assert.That(watch.Shown, [Is].EqualTo({"JalveMex: OK"}))
                 End Using
                 Assert.That(EXQL.ThisConnection.LibaryName, [Is].EqualTo("QGPL"))

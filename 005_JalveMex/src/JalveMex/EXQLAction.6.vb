@@ -89,7 +89,7 @@ Partial Public Class EXQLAction
                                 ThisConnection.ADODB_CN.Open()
 
                                 ' AS400 opens the same connection string through both ADODB and
-                                ' OleDb. If the second open fails, the first stays open, and the
+                                ' OleDb. If the second open fails, the first is closed below, and the
                                 ' connection is not cached.
                                 ThisConnection.OLEDB_CN = New System.Data.OleDb.OleDbConnection
                                 ThisConnection.OLEDB_CN.ConnectionString = ThisConnection.connectionstring
@@ -118,6 +118,8 @@ Partial Public Class EXQLAction
 
                     Catch ex As Exception
                         ' After an error, ThisConnection still refers to the new, uncached object.
+                        If Not ThisConnection.ADODB_CN Is Nothing AndAlso ThisConnection.ADODB_CN.State = ConnectionState.Open Then ThisConnection.ADODB_CN.Close()
+                        ValidLogin = False
                         MsgBox("Error: " & vbCrLf & ex.Message)
 
                         Exit Function
@@ -240,9 +242,9 @@ Partial Public Class EXQLAction
 
                 If ThisConnection.SAPConnection.Logon(0, True) Then
                     If ThisConnection.SAPConnection.IsConnected = LONG_LOGON Then
-                        ' If SAP_objZLanriDex is still Nothing, this path does not return. The code
-                        ' below then logs on again even though this logon succeeded.
-                        If Not ThisConnection.SAP_SapFunctions Is Nothing And Not ThisConnection.SAP_objZLanriDex Is Nothing Then
+                        ' The function object is added on the new SAP.Functions object before
+                        ' this path returns.
+                        If Not ThisConnection.SAP_SapFunctions Is Nothing Then
                             ThisConnection.SAP_objZLanriDex = ThisConnection.SAP_SapFunctions.add("/ZLANRIDEX/SSRV_SQL_SELECT_OPEN")
 
                             Exit Sub
@@ -278,11 +280,13 @@ Partial Public Class EXQLAction
             Else
                 ThisConnection.SAP_objZLanriDex = ThisConnection.SAP_SapFunctions.add("/ZLANRIDEX/SSRV_SQL_SELECT_OPEN")
             End If
+        Else
+            Throw New Exception("Error connecting to SAP via SAP Login dialog")
         End If
 
         'Save for next connection
         SavedSAPClient = ThisConnection.SAPConnection.client
-        ' These are saved even when Logon returned False. The password is kept too, so that the
+        ' These are saved only after Logon returned True. The password is kept too, so that the
         ' reuse path can set it before logging on.
         SavedSAPUser = ThisConnection.SAPConnection.user
         SavedSAPLanguage = ThisConnection.SAPConnection.Language
