@@ -33,6 +33,7 @@ Partial Public Class EXQLAction
                     End If
                     FirstTime = False
                     ThisConnection = ConnectionStringCol(n)
+                    ValidLogin = True
 
                 End If
             Next n
@@ -181,6 +182,9 @@ Partial Public Class EXQLAction
                         ' failed open is not cached, so it is retried on the next call.
                         ConnectionStringCol.Add(ThisConnection)
                     Catch ex As Exception
+                        If ThisConnection.ADODB_CN IsNot Nothing AndAlso ThisConnection.ADODB_CN.State <> ADODB.ObjectStateEnum.adStateClosed Then ThisConnection.ADODB_CN.Close()
+                        If ThisConnection.Corelab_Oracle_cn IsNot Nothing AndAlso ThisConnection.Corelab_Oracle_cn.State = ConnectionState.Open Then ThisConnection.Corelab_Oracle_cn.Close()
+                        If ThisConnection.OracleNet IsNot Nothing AndAlso ThisConnection.OracleNet.State = ConnectionState.Open Then ThisConnection.OracleNet.Close()
 
                         ' The message box blocks the calling UI until dismissed, and the function
                         ' then returns "0".
@@ -264,8 +268,8 @@ Partial Public Class EXQLAction
         End If
 
 
-        ' On the reuse path ValidLogin is not reset, so it holds whatever the last login or call
-        ' set.
+        ' On the reuse path ValidLogin is reset to True, because only connections that passed
+        ' login are cached.
         If ValidLogin = False Then Return CStr(0)
         '  Get connected, now query the system
 
@@ -329,7 +333,7 @@ Partial Public Class EXQLAction
                     If dt.Rows.Count > 0 Then Return CStr(dt.Rows(0).Item(0))
                     Return CStr(0)
                 Catch ex As Exception
-                    GlobalDefResults.AddToErrorLog("GlobalDefinitions:ExecuteSQLCustomGL> " & ex.Message & ", " & ex.StackTrace, CStr(2), TraceEventType.Information)
+                    GlobalDefResults.AddToErrorLog(ExqlINI.InstalledPath, "GlobalDefinitions:ExecuteSQLCustomGL> " & ex.Message & ", " & ex.StackTrace, TraceEventType.Information)
                 End Try
 
             Case ConnectionType.SystemDSN
@@ -424,16 +428,16 @@ Partial Public Class EXQLAction
                     Dim e2 As DateTime = Now
                     If ExqlINI.Debug Then
                         Dim sec As Single
-                        ' Only minutes, seconds and milliseconds enter the sum. For example, a
-                        ' start of 12:05:10.250 gives 310.25, an end of 12:05:12.750 gives 312.75,
-                        ' and the logged time is 2.5 seconds.
-                        sec = e2.Minute * 60 + e2.Second + e2.Millisecond / 1000
-                        sec = sec - (e.Minute * 60 + e.Second + (e.Millisecond / 1000))
+                        ' The elapsed time is the difference of the two timestamps. For example, a
+                        ' start of 12:05:10.250 and an end of 12:05:12.750 give a logged time of
+                        ' 2.5 seconds.
+                        sec = CSng((e2 - e).TotalSeconds)
                         GlobalDefResults.AddToErrorLog(ExqlINI.InstalledPath, "     *** EXQ Query Time iSeriesNET = " & CStr(sec), TraceEventType.Information)
                     End If
                     If Not s Is Nothing Then Return s
                     Return CStr(0)
                 Catch ex As Exception
+                    GlobalDefResults.AddToErrorLog(ExqlINI.InstalledPath, "Error executing iSeriesNET Query : " & ex.Message & vbCrLf, TraceEventType.Information)
                     If ExqlINI.Debug Then
                         GlobalDefResults.AddToErrorLog(ExqlINI.InstalledPath, "Error Executing SQLtext = " & SQLText, TraceEventType.Information)
                     End If
@@ -456,13 +460,13 @@ Partial Public Class EXQLAction
                     Dim e2 As DateTime = Now
                     If ExqlINI.Debug Then
                         Dim sec As Single
-                        sec = e2.Minute * 60 + e2.Second + e2.Millisecond / 1000
-                        sec = sec - (e.Minute * 60 + e.Second + (e.Millisecond / 1000))
+                        sec = CSng((e2 - e).TotalSeconds)
                         GlobalDefResults.AddToErrorLog(ExqlINI.InstalledPath, "     *** EXQ Query Time iSeriesODBC = " & CStr(sec), TraceEventType.Information)
                     End If
                     If Not s Is Nothing Then Return s
                     Return CStr(0)
                 Catch ex As Exception
+                    GlobalDefResults.AddToErrorLog(ExqlINI.InstalledPath, "Error executing iSeriesODBC Query : " & ex.Message & vbCrLf, TraceEventType.Information)
                     If ExqlINI.Debug Then
                         GlobalDefResults.AddToErrorLog(ExqlINI.InstalledPath, "Error Executing SQLtext = " & SQLText, TraceEventType.Information)
                     End If
@@ -577,7 +581,7 @@ Partial Public Class EXQLAction
                                     row.Item(CurrentColumn) = dr.Item(CurrentColumn)
                                 End If
                             Else
-                                dr.Item(CurrentColumn) = ""
+                                dr.Item(CurrentColumn) = DBNull.Value
                                 row.Item(CurrentColumn) = ""
                             End If
                         Next CurrentColumn
@@ -595,9 +599,9 @@ Partial Public Class EXQLAction
                     End If
 
                 Catch ex As Exception
-                    If Not cntmp.State = CInt(ADODB.ObjectStateEnum.adStateClosed) Then
+                    If Not rstmp.State = CInt(ADODB.ObjectStateEnum.adStateClosed) Then
+                        rstmp.Close()
                         rstmp = Nothing
-                        cntmp.Close()
                     End If
 
                     GlobalDefResults.AddToErrorLog(ExqlINI.InstalledPath, "Error executing iSeries Query : " & ex.Message & vbCrLf, TraceEventType.Information)
