@@ -59,8 +59,9 @@ Partial Public Class EXQLAction
                 Dim sTableName As String
                 Dim sFieldname As String
                 For Each ThisQDField As QDQuery.QDSelectedField In thisEDQuery.QDSelectedFields
+                    If ThisQDField.QDFieldCriteria Is Nothing Then Continue For
                     For Each ThisQDFC As QDQuery.QDCriteria In ThisQDField.QDFieldCriteria
-                        If ThisQDFC.ExpString.ToUpper.IndexOf(SmartParm.ToUpper) >= 0 Then
+                        If ThisQDFC.ExpString IsNot Nothing AndAlso ThisQDFC.ExpString.ToUpper.IndexOf(SmartParm.ToUpper) >= 0 Then
 
                             Dim NeedBR As Boolean = False
 
@@ -132,8 +133,9 @@ Partial Public Class EXQLAction
                 Dim FirstParmval As String = ""
                 If Parmval.IndexOf(".") >= 0 Or Parmval.IndexOf("*") >= 0 Then
                     For Each ThisQDField As QDQuery.QDSelectedField In thisEDQuery.QDSelectedFields
+                        If ThisQDField.QDFieldCriteria Is Nothing Then Continue For
                         For Each ThisQDFC As QDQuery.QDCriteria In ThisQDField.QDFieldCriteria
-                            If ThisQDFC.ExpString.ToUpper.IndexOf(SmartParm.ToUpper) >= 0 Then
+                            If ThisQDFC.ExpString IsNot Nothing AndAlso ThisQDFC.ExpString.ToUpper.IndexOf(SmartParm.ToUpper) >= 0 Then
                                 Dim FieldName As String
                                 Dim TableName As String
                                 TableName = ThisQDField.TableName
