@@ -79,11 +79,11 @@ Public Module GlobalDefResults
                 Clipboard.SetDataObject(SQLText, False)
             Catch ecx As Exception
                 ' 4 is TraceEventType.Warning. A clipboard failure does not stop execution.
-                AddToErrorLog("GlobalDefinitions:ExecuteSQL_SAPGlobal> " & ecx.Message & ", " & ecx.StackTrace, 4)
+                AddToErrorLog(String.Empty, "GlobalDefinitions:ExecuteSQL_SAPGlobal> " & ecx.Message & ", " & ecx.StackTrace, 4)
             End Try
             System.Windows.Forms.Application.DoEvents()
         Catch ex As Exception
-            AddToErrorLog("GlobalDefinitions:ExecuteSQL_SAPGlobal> " & ex.Message & ", " & ex.StackTrace, 2)
+            AddToErrorLog(String.Empty, "GlobalDefinitions:ExecuteSQL_SAPGlobal> " & ex.Message & ", " & ex.StackTrace, 2)
         End Try
 
         Try
@@ -116,10 +116,10 @@ Public Module GlobalDefResults
             If ExecuteSQL_SAPGlobal IsNot Nothing Then
 
                 If SQLText.IndexOf("/*") > -1 And SQLText.IndexOf("*/") > -1 Then
-                    Dim ColLine As String = SQLText.Substring(SQLText.IndexOf("/*") + 2, SQLText.IndexOf("*/") - 2)
+                    Dim ColLine As String = SQLText.Substring(SQLText.IndexOf("/*") + 2, SQLText.IndexOf("*/") - SQLText.IndexOf("/*") - 2)
                     Dim ColNames() As String = ColLine.Split(",")
                     If ColNames.Length > 0 Then
-                        For kc As Integer = 0 To ExecuteSQL_SAPGlobal.Columns.Count - 1
+                        For kc As Integer = 0 To Math.Min(ExecuteSQL_SAPGlobal.Columns.Count, ColNames.Length) - 1
                             ExecuteSQL_SAPGlobal.Columns(kc).ColumnName = ColNames(kc).TrimStart.TrimEnd
                         Next
                     End If
@@ -127,7 +127,7 @@ Public Module GlobalDefResults
             End If
 
         Catch ex As Exception
-            AddToErrorLog("GlobalDefinitions:ExecuteSQL_SAPGlobal> " & ex.Message & ", " & ex.StackTrace, 2)
+            AddToErrorLog(String.Empty, "GlobalDefinitions:ExecuteSQL_SAPGlobal> " & ex.Message & ", " & ex.StackTrace, 2)
         End Try
         System.Windows.Forms.Application.DoEvents()
 
@@ -175,7 +175,7 @@ Public Module GlobalDefResults
             Next
         Catch ex As Exception
             MsgBox("Error converting Z Table to DT " & ex.Message)
-            AddToErrorLog("GlobalDefinitions:ConvertOutTable> " & ex.Message & ", " & ex.StackTrace, 2)
+            AddToErrorLog(String.Empty, "GlobalDefinitions:ConvertOutTable> " & ex.Message & ", " & ex.StackTrace, 2)
         End Try
     End Function
 
