@@ -119,7 +119,7 @@ Public Class LogViewer
             srErrorFile.Close()
             srErrorFile.Dispose()
         Catch ioE As IO.IOException
-            AddToErrorLog("LogViewer:LogViewer_Load> " & ioE.Message & ", " & ioE.StackTrace, 2, TraceEventType.Information)
+            AddToErrorLog("", "LogViewer:LogViewer_Load> " & ioE.Message & ", " & ioE.StackTrace, TraceEventType.Information)
         End Try
 
         LoadLogRecords()
@@ -186,7 +186,7 @@ Public Class LogViewer
                 .Display(Me)
             End With
         Catch ex As Exception
-            AddToErrorLog("LogViewer:btnEmailLog_Click> " & ex.Message & ", " & ex.StackTrace, 2, TraceEventType.Information)
+            AddToErrorLog("", "LogViewer:btnEmailLog_Click> " & ex.Message & ", " & ex.StackTrace, TraceEventType.Information)
             MessageBox.Show("Unable to generate an email message with the log file attached." & ControlChars.NewLine & _
                             "Please send an email message to " & rm.GetString("url_Helpdesk") & ControlChars.NewLine & _
                             "with the following file attached " & ControlChars.NewLine & strFile, _
@@ -199,6 +199,7 @@ Public Class LogViewer
     Private Sub btnClearLog_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClearLog.Click
         ' Clear file contents
         My.Computer.FileSystem.WriteAllText(strFile, Nothing, False)
+        strFileContents = String.Empty
         lvwErrorLog.Items.Clear()
         ' Display number of errors
         LinesToolStripStatusLabel.Text = "0 Entries"
@@ -276,7 +277,7 @@ Public Class LogViewer
         If blnFound = False Then
             MessageBox.Show("End of log reached.", My.Application.Info.Title, MessageBoxButtons.OK, MessageBoxIcon.Information)
             ' After a miss, the previous match is selected again.
-            If intSavFindIndex <> -1 Then
+            If intSavFindIndex <> -1 AndAlso intSavFindIndex < lvwErrorLog.Items.Count Then
                 lvwErrorLog.Items(intSavFindIndex).Selected = True
                 lvwErrorLog.Select()
             End If
