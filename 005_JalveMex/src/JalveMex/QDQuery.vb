@@ -207,6 +207,7 @@ Public Class QDQuery
         QDSelectedFields(QDSelectedFields.GetUpperBound(0)) = New QDSelectedField(Tn, Fn, Vis, -1)
         QDSelectedFields(QDSelectedFields.GetUpperBound(0)).ID = Guid.NewGuid.ToString
         QDSelectedFields(QDSelectedFields.GetUpperBound(0)).AliasName = AliasName
+        QDSelectedFields(QDSelectedFields.GetUpperBound(0)).SortOrder = SO
         ' GB defaults to "", so this overwrites the "Group By" value set by the constructor unless
         ' the caller passes one.
         QDSelectedFields(QDSelectedFields.GetUpperBound(0)).GroupBy = GB
