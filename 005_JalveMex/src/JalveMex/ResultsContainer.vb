@@ -73,6 +73,7 @@ Public Class ResultsContainer
         ' Each call adds a separate tab with its own query form.
         Dim NewFrm As New frmQueryResultsV2(cfrm, cQuerySource, cConnectionString, cSQLTEXT, cGetRecords, cWebServiceAddress)
         NewFrm.ThisQueriesName = qname
+        NewFrm.HideExportOptions = Me.HideExportOptions
         Dim newtp As MdiTabControl.TabPage = TabControl1.TabPages.Add(NewFrm)
 
         NewFrm.Tag = Me
@@ -98,8 +99,7 @@ Public Class ResultsContainer
 
 
         Catch exp As Exception
-            GlobalDefResults.AddToErrorLog(frm.ExqlINI.InstalledPath, " Results Container Load  Exception in New Results Container", Diagnostics.TraceEventType.Information)
-            Me.TabControl1 = Nothing
+            GlobalDefResults.AddToErrorLog(frm.ExqlINI.InstalledPath, " Results Container Load  Exception in New Results Container: " & exp.ToString(), Diagnostics.TraceEventType.Information)
 
         End Try
 
