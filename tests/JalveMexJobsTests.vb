@@ -136,6 +136,10 @@ Namespace Tests
             Using watch As New MessageBoxWatch
                 Dim ds As DataSet = EXQL.QueryDatabaseForDataset(EXQLAction.ConnectionType.SystemDSN, EXQL.TheseConnections.Connections(0).ConnectionString, sql, 0, "PG")
                 Assert.That(ds.Tables(0).Rows.Cast(Of DataRow).Select(Function(r) r("name")), [Is].EqualTo({"Alice", "Bob"}), sql)
+                ' The query's own OR stays inside its condition, so the restriction holds for both branches.
+                sql = user.SecureSQL("SELECT name FROM customers WHERE city = 'Rome' OR city = 'Berlin' ORDER BY id")
+                ds = EXQL.QueryDatabaseForDataset(EXQLAction.ConnectionType.SystemDSN, EXQL.TheseConnections.Connections(0).ConnectionString, sql, 0, "PG")
+                Assert.That(ds.Tables(0).Rows.Cast(Of DataRow).Select(Function(r) r("name")), [Is].EqualTo({"Alice"}), sql)
                 Assert.That(watch.Shown, [Is].Empty)
             End Using
         End Sub

@@ -1,4 +1,5 @@
 Imports System.Security.Cryptography
+Imports System.Text.RegularExpressions
 Namespace JalveMex
 <Serializable()> Public Class cSecurity
     Public AdminPW As String = ""
@@ -25,10 +26,12 @@ Namespace JalveMex
         m_CUserIndex = IndexOf(Username)
         If m_CUserIndex >= 0 Then
             Me.CurrentUser = Me.Users(m_CUserIndex)
+            Return True
 
         Else
             MsgBox("Unable to find User: " & Username & "  In security module")
             Me.CurrentUser = Nothing
+            Return False
         End If
 
     End Function
@@ -87,7 +90,9 @@ End Class
         Dim RestrictionWhere As String
         Dim ReturnSQL As String
         Dim iPosW As Integer = SQL.ToUpper.IndexOf("WHERE ")
-        Dim iPosF As Integer = SQL.ToUpper.IndexOf("FROM ")
+        Dim mFrom As Match = Regex.Match(SQL, "FROM\s", RegexOptions.IgnoreCase)
+        Dim iPosF As Integer = -1
+        If mFrom.Success Then iPosF = mFrom.Index
         Dim iPosG As Integer = SQL.ToUpper.IndexOf("GROUP BY ")
         Dim iPosH As Integer = SQL.ToUpper.IndexOf("HAVING ")
         Dim iPosO As Integer = SQL.ToUpper.IndexOf("ORDER BY ")
@@ -144,7 +149,7 @@ End Class
             End If
         Else
             If Not RestrictionWhere Is Nothing Then
-                Where_Clause &= " AND "
+                Where_Clause = " WHERE (" & Where_Clause.Substring(6) & ") AND "
             End If
         End If
 
