@@ -164,7 +164,7 @@ Partial Public Class frmFormulaAssist
 
         ' This is reset before counting because the selection handler sizes the form from it.
         NumOfParmsInQuery = 0
-        Dim NumFormat As New System.Globalization.NumberFormatInfo
+        Dim NumFormat As System.Globalization.NumberFormatInfo = System.Globalization.NumberFormatInfo.CurrentInfo
         ' When the decimal separator is a comma, arguments are separated by ";". This keeps a
         ' decimal value inside a parameter from being read as an argument break.
         If NumFormat.NumberDecimalSeparator = ","c Then
@@ -262,7 +262,7 @@ Partial Public Class frmFormulaAssist
                                 Case 21 : Me.Label25.Text = ParmDscrToPrint : Me.Label25.Enabled = True : Me.TextBox21.Enabled = True
                                 Case 22 : Me.Label26.Text = ParmDscrToPrint : Me.TextBox22.Enabled = True : Me.Label26.Enabled = True
                                 Case 23 : Me.Label27.Text = ParmDscrToPrint : Me.Label27.Enabled = True : Me.TextBox23.Enabled = True
-                                Case 24 : Me.Label28.Text = ParmDscrToPrint : Me.Label28.Enabled = True : Me.TextBox25.Enabled = True
+                                Case 24 : Me.Label28.Text = ParmDscrToPrint : Me.Label28.Enabled = True : Me.TextBox24.Enabled = True
                                 Case 25 : Me.Label29.Text = ParmDscrToPrint : Me.Label29.Enabled = True : Me.TextBox25.Enabled = True
                             End Select
                             ' Arguments are appended in the order the parameter rows come, not
@@ -294,7 +294,7 @@ Partial Public Class frmFormulaAssist
         ListSeparator = ","
 
         NumOfParmsInQuery = 0
-        Dim NumFormat As New System.Globalization.NumberFormatInfo
+        Dim NumFormat As System.Globalization.NumberFormatInfo = System.Globalization.NumberFormatInfo.CurrentInfo
         If NumFormat.NumberDecimalSeparator = ","c Then
             ListSeparator = ";"
         Else ' do nothing
@@ -371,7 +371,7 @@ Partial Public Class frmFormulaAssist
                         Case 21 : Me.Label25.Text = ParmDscrToPrint : Me.Label25.Enabled = True : Me.TextBox21.Enabled = True
                         Case 22 : Me.Label26.Text = ParmDscrToPrint : Me.TextBox22.Enabled = True : Me.Label26.Enabled = True
                         Case 23 : Me.Label27.Text = ParmDscrToPrint : Me.Label27.Enabled = True : Me.TextBox23.Enabled = True
-                        Case 24 : Me.Label28.Text = ParmDscrToPrint : Me.Label28.Enabled = True : Me.TextBox25.Enabled = True
+                        Case 24 : Me.Label28.Text = ParmDscrToPrint : Me.Label28.Enabled = True : Me.TextBox24.Enabled = True
                         Case 25 : Me.Label29.Text = ParmDscrToPrint : Me.Label29.Enabled = True : Me.TextBox25.Enabled = True
                     End Select
                     EXQStr = EXQStr & ListSeparator & """" & ParmDscr & """"
@@ -395,7 +395,7 @@ Partial Public Class frmFormulaAssist
             Dim TempListSeparator As String
             TempListSeparator = ","
 
-            Dim NumFormat As New System.Globalization.NumberFormatInfo
+            Dim NumFormat As System.Globalization.NumberFormatInfo = System.Globalization.NumberFormatInfo.CurrentInfo
             If NumFormat.NumberDecimalSeparator = ","c Then
                 TempListSeparator = ";"
             Else ' do nothing
@@ -442,15 +442,16 @@ Partial Public Class frmFormulaAssist
                                 JalveMex.GlobalDefResults.AddToErrorLog(ExqlINI.InstalledPath, "Found Parm for this Query", TraceEventType.Information)
                             End If
                             TempParmDescr = "&PARM" & TableRow("ParmNum")
-                            ' InStr is 1-based and returns 0 when the text is absent. The SQL is
+                            ' RowCount is 1 when the placeholder is in the SQL and not followed by a
+                            ' digit ("&PARM1" does not match "&PARM10"), else 0. The SQL is
                             ' upper-cased, so "&parm2" in the SQL still matches "&PARM2".
-                            RowCount = InStr(Me.txt_SQL.Text.ToUpper, TempParmDescr)
+                            RowCount = If(System.Text.RegularExpressions.Regex.IsMatch(Me.txt_SQL.Text.ToUpper, System.Text.RegularExpressions.Regex.Escape(TempParmDescr) & "(?!\d)"), 1, 0)
                             ' If the plain placeholder is not in the SQL, the "&SPARM" form is
                             ' tried. A parameter found under neither form is left out of the
                             ' formula.
                             If RowCount = 0 Then
                                 TempParmDescr = "&SPARM" & TableRow("ParmNum")
-                                RowCount = InStr(Me.txt_SQL.Text.ToUpper, TempParmDescr)
+                                RowCount = If(System.Text.RegularExpressions.Regex.IsMatch(Me.txt_SQL.Text.ToUpper, System.Text.RegularExpressions.Regex.Escape(TempParmDescr) & "(?!\d)"), 1, 0)
 
                             End If
                             If RowCount > 0 Then
