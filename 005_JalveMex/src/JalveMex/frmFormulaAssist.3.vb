@@ -92,7 +92,7 @@ Partial Public Class frmFormulaAssist
                     If StartCellOK = False Then
                         If MsgBox("Unable find a Table or Range Name for this Starting Cell" + vbCrLf + "Would you like to Create an Excel 2007 Table?", MsgBoxStyle.YesNo, "Un-known Name or Table") = MsgBoxResult.Yes Then
                             tCell = InputBox("Where would you like the table to start (i.e. A10)", "Top Left Corner of Table")
-                            If IsACellRef(tCell) Then
+                            If tCell.Length > 0 AndAlso IsACellRef(tCell) Then
                                 AddATable(txt_EXD_StartingCell.Text, tCell)
                             Else
                                 MsgBox("Bad cell")
@@ -137,6 +137,7 @@ Partial Public Class frmFormulaAssist
 ' Every validation failure lands here and shows the form again on top so the user can correct the
 ' input.
 NoQuerySelected:
+        CutPasteFixEnd(ExqlINI.CutAndPasteEnglishLocale)
         Me.TopMost = True
         Me.Show()
 
@@ -554,7 +555,7 @@ NoQuerySelected:
         ' two never collide.
         Dim sexweb As String = ","
 
-        Dim nmbFmt As New System.Globalization.NumberFormatInfo()
+        Dim nmbFmt As System.Globalization.NumberFormatInfo = System.Globalization.NumberFormatInfo.CurrentInfo
 
         If nmbFmt.NumberDecimalSeparator = "," Then
             'Playing with fire Eh?
@@ -652,6 +653,7 @@ NoQuerySelected:
         Dim WebSearchForm As New frmWebSearch(ExqlINI)
         WebSearchForm.ShowDialog()
         WebSearchForm.BringToFront()
+        WebSearchForm.Dispose()
         ' An empty gRetrievedQuery means nothing was chosen online.
         If gRetrievedQuery <> "" Then
             NewFileSelected(gRetrievedQuery)
