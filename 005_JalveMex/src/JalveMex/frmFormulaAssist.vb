@@ -66,7 +66,7 @@ Partial Public Class frmFormulaAssist
 
         cbo_AliasFunction.Text = ""
         cbo_Aliases.Text = ""
-        TextSplitter = ","
+        TextSplitter = System.Globalization.CultureInfo.CurrentCulture.TextInfo.ListSeparator
         cbo_QueryNames.SelectedIndex = -1 'Have to reset it the first time thru
         Dim iAddLabel As Integer
         cbo_QueryNames.SelectedIndex = -1
@@ -102,11 +102,12 @@ Partial Public Class frmFormulaAssist
                     If ExqlINI.Debug Then AddToErrorLog(ExqlINI.InstalledPath, "Extracting name splitedFormula(0)=" & splitedFormula(0), TraceEventType.Information)
                     ' Takes everything from the first quote on, then strips the quotes, so
                     ' =EXQ("Sales" gives Sales. With no quote, IndexOf is -1 and Substring throws.
-                    ' The catch only logs, so qname keeps its previous value.
+                    ' The catch logs and clears qname, so no earlier query name is carried over.
                     qname = splitedFormula(0).Substring(splitedFormula(0).IndexOf(""""))
                     qname = qname.Replace("""", "")
                 Catch ex As Exception
                     If ExqlINI.Debug Then AddToErrorLog(ExqlINI.InstalledPath, "Error parsing qname splitedFormula(0)=" & splitedFormula(0), TraceEventType.Information)
+                    qname = ""
                 End Try
                 ' When the file-system view is enforced, bare names become query file names. Sales
                 ' becomes Sales.EDQ, and Sales|F|A becomes Sales.EDQ|F|A, with the suffix put
@@ -333,6 +334,7 @@ Partial Public Class frmFormulaAssist
     ''' </summary>
     Private Sub RefreshQueries()
 
+        Dim myConn As New OleDb.OleDbConnection
         Try
             Me.Cursor = Cursors.WaitCursor
             cbo_QueryNames.Text = ""
@@ -342,7 +344,6 @@ Partial Public Class frmFormulaAssist
             ' Fill appends to existing rows, so both tables are emptied before reloading.
             DT.Clear()
             ParmsDT.Clear()
-            Dim myConn As New OleDb.OleDbConnection
             Dim cmd As OleDb.OleDbCommand
             Me.Cursor = Cursors.WaitCursor
             cmd = New OleDb.OleDbCommand
@@ -389,6 +390,9 @@ Partial Public Class frmFormulaAssist
             Me.Cursor = Cursors.Default
         Catch ex As Exception
             MsgBox("Error retrieving Queries from Catalog" & ex.Message, , "Error in Catalog")
+        Finally
+            myConn.Close()
+            Me.Cursor = Cursors.Default
         End Try
 
     End Sub
