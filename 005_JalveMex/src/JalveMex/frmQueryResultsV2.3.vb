@@ -67,16 +67,16 @@ Partial Public Class frmQueryResultsV2
             Application.DoEvents()
             Cursor = Cursors.Default
           Catch ex As Exception
-            GlobalDefResults.AddToErrorLog("GlobalDefinitions:ExecuteSQLCustomGL> " & ex.Message & ", " & ex.StackTrace, CStr(2), TraceEventType.Information)
+            GlobalDefResults.AddToErrorLog("", "GlobalDefinitions:ExecuteSQLCustomGL> " & ex.Message & ", " & ex.StackTrace, TraceEventType.Information)
           End Try
 
         Case EXQLAction.ConnectionType.Access
           Try
             Dim MyAdapterADO As New ADODB.Recordset
             Dim thisAdapter As New ADODB.RecordsetAdapter
-            ' Replace is case-sensitive and acts on every "SELECT", including subqueries. A query
-            ' written as "select" gets no TOP cap.
-            If GetRecords > 0 Then SQLTEXT = SQLTEXT.Replace("SELECT", "SELECT TOP " & GetRecords & " ")
+            ' The match is case-sensitive and caps only the first whole-word "SELECT", so subqueries
+            ' are left as written. A query written as "select" gets no TOP cap.
+            If GetRecords > 0 Then SQLTEXT = New System.Text.RegularExpressions.Regex("\bSELECT\b").Replace(SQLTEXT, "SELECT TOP " & GetRecords & " ", 1)
             Try
               ' The clipboard can be held by another process. Copying is best effort and must not
               ' stop the query.
@@ -92,11 +92,11 @@ Partial Public Class frmQueryResultsV2
             thisAdapter.Fill(thisDT, MyAdapterADO)
             MyAdapterADO.Close()
             etime = Now
-            ' Elapsed seconds are built from minutes, seconds and milliseconds, leaving out the
-            ' hour, so the result holds only when both stamps fall in the same hour. For example,
-            ' start xx:02:05.250 and end xx:02:07.750 give 127.75 - 125.25 = 2.5.
-            qtime = (etime.Minute * 60 + etime.Second) + (etime.Millisecond / 1000)
-            qtime -= stime.Minute * 60 + stime.Second + (stime.Millisecond / 1000)
+            ' Elapsed seconds are built from hours, minutes, seconds and milliseconds, leaving out
+            ' the date, so the result holds only when both stamps fall on the same day. For example,
+            ' start 10:02:05.250 and end 10:02:07.750 give 2.5.
+            qtime = (etime.Hour * 3600 + etime.Minute * 60 + etime.Second) + (etime.Millisecond / 1000)
+            qtime -= stime.Hour * 3600 + stime.Minute * 60 + stime.Second + (stime.Millisecond / 1000)
             qrytime = qtime
             Application.DoEvents()
             DataGrid1.DataSource = thisDT
@@ -116,18 +116,18 @@ Partial Public Class frmQueryResultsV2
           End Try
 
         Case EXQLAction.ConnectionType.SystemDSN
+          Dim MyAdapterADO As New ADODB.Recordset
           Try
             Dim ThisCN As New ADODB.Connection
-            Dim MyAdapterADO As New ADODB.Recordset
             Dim thisAdapter As New ADODB.RecordsetAdapter
             If frm.ExqlINI.Debug = True Then GlobalDefResults.AddToErrorLog(frm.ExqlINI.InstalledPath, "SystemDSN query setup", TraceEventType.Information)
             If GetRecords > 0 Then
               If frm.ThisConnection.ConnSyntax = EXQLAction.cSyntaxType.DB2 Then
-                SQLTEXT = SQLTEXT.Replace("SELECT", "SELECT TOP " & GetRecords & " ")
+                SQLTEXT &= " FETCH FIRST " & GetRecords & " ROWS ONLY"
               Else
                 Select Case frm.ThisConnection.ConnSyntax
                   Case EXQLAction.cSyntaxType.Access
-                    SQLTEXT = SQLTEXT.Replace("SELECT", "SELECT TOP " & GetRecords & " ")
+                    SQLTEXT = New System.Text.RegularExpressions.Regex("\bSELECT\b").Replace(SQLTEXT, "SELECT TOP " & GetRecords & " ", 1)
                   Case EXQLAction.cSyntaxType.DB2
                     SQLTEXT &= " FETCH FIRST " & GetRecords & " ROWS ONLY"
                   Case EXQLAction.cSyntaxType.Oracle
@@ -135,8 +135,8 @@ Partial Public Class frmQueryResultsV2
                     ' Syntaxes not listed here get no cap.
                     SQLTEXT = "SELECT * FROM (" & SQLTEXT & ") WHERE ROWNUM <=" & GetRecords
                   Case EXQLAction.cSyntaxType.SQLServer
-                    ' SET ROWCOUNT stays in effect for the rest of the session on this shared
-                    ' connection.
+                    ' SET ROWCOUNT stays in effect on this shared connection until the Finally
+                    ' below resets it to 0.
                     SQLTEXT = "SET ROWCOUNT " & GetRecords & " " & SQLTEXT
                   Case EXQLAction.cSyntaxType.MySQL
                     SQLTEXT &= " LIMIT " & GetRecords
@@ -153,11 +153,12 @@ Partial Public Class frmQueryResultsV2
             stime = Now
             MyAdapterADO.Open(SQLTEXT, frm.ThisConnection.ADODB_CN, 0, 1, 1)
             thisAdapter.Fill(thisDT, MyAdapterADO)
+            thisDT.EndLoadData()
             If frm.ExqlINI.Debug = True And thisDT IsNot Nothing Then GlobalDefResults.AddToErrorLog(frm.ExqlINI.InstalledPath, "DSN Table filled: " & thisDT.Rows.Count, TraceEventType.Information)
             MyAdapterADO.Close()
             etime = Now
-            qtime = (etime.Minute * 60 + etime.Second) + (etime.Millisecond / 1000)
-            qtime -= stime.Minute * 60 + stime.Second + (stime.Millisecond / 1000)
+            qtime = (etime.Hour * 3600 + etime.Minute * 60 + etime.Second) + (etime.Millisecond / 1000)
+            qtime -= stime.Hour * 3600 + stime.Minute * 60 + stime.Second + (stime.Millisecond / 1000)
             qrytime = qtime
             Application.DoEvents()
             DataGrid1.DataSource = thisDT
@@ -166,12 +167,22 @@ Partial Public Class frmQueryResultsV2
             Cursor = Cursors.Default
           Catch ex As OleDb.OleDbException
             GlobalDefResults.AddToErrorLog(frm.ExqlINI.InstalledPath, "Error executing DSN Query OleDb.OleDbException: " & ex.Message & vbCrLf, TraceEventType.Information)
+            MsgBox("Error executing SQL against DSN " & ex.Message)
           Catch ex As Exception
             If ex.Message = "Thread was being aborted." Then
               GlobalDefResults.AddToErrorLog(frm.ExqlINI.InstalledPath, "Thread aborted" & ex.Message, TraceEventType.Information)
             Else
               MsgBox("Error executing SQL against DSN " & ex.Message)
               GlobalDefResults.AddToErrorLog(frm.ExqlINI.InstalledPath, ex.Message & vbCrLf & SQLTEXT, TraceEventType.Information)
+            End If
+          Finally
+            If MyAdapterADO.State <> 0 Then MyAdapterADO.Close()
+            If GetRecords > 0 And frm.ThisConnection.ConnSyntax = EXQLAction.cSyntaxType.SQLServer Then
+              Try
+                frm.ThisConnection.ADODB_CN.Execute("SET ROWCOUNT 0")
+              Catch resetEx As Exception
+                GlobalDefResults.AddToErrorLog(frm.ExqlINI.InstalledPath, resetEx.Message, TraceEventType.Information)
+              End Try
             End If
           End Try
 
@@ -203,8 +214,8 @@ Partial Public Class frmQueryResultsV2
               stime = Now
               MyAdapter.Fill(thisDT)
               etime = Now
-              qtime = (etime.Minute * 60 + etime.Second) + (etime.Millisecond / 1000)
-              qtime -= stime.Minute * 60 + stime.Second + (stime.Millisecond / 1000)
+              qtime = (etime.Hour * 3600 + etime.Minute * 60 + etime.Second) + (etime.Millisecond / 1000)
+              qtime -= stime.Hour * 3600 + stime.Minute * 60 + stime.Second + (stime.Millisecond / 1000)
               qrytime = qtime
               Application.DoEvents()
               DataGrid1.DataSource = thisDT
@@ -244,8 +255,8 @@ Partial Public Class frmQueryResultsV2
             MyAdapter.Fill(ThisDT2)
             ThisDT2.EndLoadData()
             etime = Now
-            qtime = (etime.Minute * 60 + etime.Second) + (etime.Millisecond / 1000)
-            qtime -= stime.Minute * 60 + stime.Second + (stime.Millisecond / 1000)
+            qtime = (etime.Hour * 3600 + etime.Minute * 60 + etime.Second) + (etime.Millisecond / 1000)
+            qtime -= stime.Hour * 3600 + stime.Minute * 60 + stime.Second + (stime.Millisecond / 1000)
             qrytime = qtime
             Application.DoEvents()
             ' thisDT and ThisDT2 now refer to the same table, so whatever happens to ThisDT2 from
@@ -299,8 +310,8 @@ Partial Public Class frmQueryResultsV2
             MyAdapter.Fill(ThisDT2)
             ThisDT2.EndLoadData()
             etime = Now
-            qtime = (etime.Minute * 60 + etime.Second) + (etime.Millisecond / 1000)
-            qtime -= stime.Minute * 60 + stime.Second + (stime.Millisecond / 1000)
+            qtime = (etime.Hour * 3600 + etime.Minute * 60 + etime.Second) + (etime.Millisecond / 1000)
+            qtime -= stime.Hour * 3600 + stime.Minute * 60 + stime.Second + (stime.Millisecond / 1000)
             qrytime = qtime
             Application.DoEvents()
             thisDT = ThisDT2
@@ -359,8 +370,8 @@ Partial Public Class frmQueryResultsV2
               MyAdapter.Fill(thisDT)
               thisDT.EndLoadData()
               etime = Now
-              qtime = (etime.Minute * 60 + etime.Second) + (etime.Millisecond / 1000)
-              qtime -= stime.Minute * 60 + stime.Second + (stime.Millisecond / 1000)
+              qtime = (etime.Hour * 3600 + etime.Minute * 60 + etime.Second) + (etime.Millisecond / 1000)
+              qtime -= stime.Hour * 3600 + stime.Minute * 60 + stime.Second + (stime.Millisecond / 1000)
               qrytime = qtime
               MyAdapter.Dispose()
               MyCommand.Dispose()
@@ -406,8 +417,8 @@ Partial Public Class frmQueryResultsV2
               MyAdapter.Fill(thisDT)
               thisDT.EndLoadData()
               etime = Now
-              qtime = (etime.Minute * 60 + etime.Second) + (etime.Millisecond / 1000)
-              qtime -= stime.Minute * 60 + stime.Second + (stime.Millisecond / 1000)
+              qtime = (etime.Hour * 3600 + etime.Minute * 60 + etime.Second) + (etime.Millisecond / 1000)
+              qtime -= stime.Hour * 3600 + stime.Minute * 60 + stime.Second + (stime.Millisecond / 1000)
               qrytime = qtime
               ThisDT2.Dispose()
               MyAdapter.Dispose()
@@ -454,8 +465,8 @@ Partial Public Class frmQueryResultsV2
             ThisDT2.EndLoadData()
             etime = Now
             MyAdapter.Close()
-            qtime = (etime.Minute * 60 + etime.Second) + (etime.Millisecond / 1000)
-            qtime -= stime.Minute * 60 + stime.Second + (stime.Millisecond / 1000)
+            qtime = (etime.Hour * 3600 + etime.Minute * 60 + etime.Second) + (etime.Millisecond / 1000)
+            qtime -= stime.Hour * 3600 + stime.Minute * 60 + stime.Second + (stime.Millisecond / 1000)
             qrytime = qtime
             Application.DoEvents()
             Dim ColCount As Integer = ThisDT2.Columns.Count
@@ -495,10 +506,10 @@ Partial Public Class frmQueryResultsV2
                     NewDR(cnt) = thisDRow(cnt)
                   End If
                 Else
-                  ' Nulls are written as empty strings. If a column rejects the value, the error
-                  ' is swallowed and the cell stays null.
+                  ' Nulls are written as 0 in Decimal columns and as empty strings otherwise. If a
+                  ' column rejects the value, the error is swallowed and the cell stays null.
                   Try
-                    X = thisDRow(cnt).GetType
+                    X = ThisDT2.Columns(cnt).DataType
                     If X.FullName = "System.Decimal" Then
                       thisDRow(cnt) = 0
                       NewDR(cnt) = 0
@@ -523,6 +534,7 @@ Partial Public Class frmQueryResultsV2
             RowCount = thisDT.Rows.Count
             Cursor = Cursors.Default
           Catch ex As Exception
+            If (MyAdapter.State And ADODB.ObjectStateEnum.adStateOpen) <> 0 Then MyAdapter.Close()
             MyAdapter = Nothing
             If ex.Message = "Thread was being aborted." Or ex.Message = "Results Aborted" Then
             Else
