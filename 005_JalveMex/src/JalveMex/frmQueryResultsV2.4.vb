@@ -123,10 +123,10 @@ Partial Public Class frmQueryResultsV2
             DoubleResult = 0
             Try
                 For j As Integer = 0 To thisDT.Rows.Count - 1
-                    ' A DBNull or non-numeric cell throws here. The catch then skips the whole
+                    ' A non-numeric cell throws here. The catch then skips the whole
                     ' column and leaves its footer unchanged. Column i of thisDT is assumed to be
                     ' column i of the grid.
-                    DoubleResult += thisDT.Rows(j)(i)
+                    If Not IsDBNull(thisDT.Rows(j)(i)) Then DoubleResult += thisDT.Rows(j)(i)
                 Next
 
                 ' For example, 1234.5 shows as "1,234.5" and -1234.5 as "(1,234.5)". Up to two
@@ -345,7 +345,7 @@ Partial Public Class frmQueryResultsV2
                 strAry = Directory.GetFiles(Folder, "*.lay")
                 For Each strFound As String In strAry
                     Dim bPos As Integer = strFound.LastIndexOf(Path.DirectorySeparatorChar)
-                    Dim filename As String = strFound.Substring(bPos + 1).Replace(".lay", "")
+                    Dim filename As String = Path.GetFileNameWithoutExtension(strFound)
                     If filename.StartsWith("Default_") Then
                         LayoutName = filename
                         cmbLayouts.Tag = filename.Replace("Default_", "")
@@ -378,10 +378,13 @@ Partial Public Class frmQueryResultsV2
     End Sub
 
     Private Sub btnRestoreDefault_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRestoreDefault.Click
+        Dim prevTag As Object = cmbLayouts.Tag
+        cmbLayouts.Tag = Nothing
         LoadDefaultLayout()
-        ' When no Default_ file exists, cmbLayouts.Text keeps its previous value. The message
-        ' therefore shows only if it was already empty.
-        If cmbLayouts.Text = "" Then
+        ' When no Default_ file exists, Tag is not set by LoadDefaultLayout, so the previous
+        ' Tag is put back and the message is shown.
+        If cmbLayouts.Tag Is Nothing Then
+            cmbLayouts.Tag = prevTag
             MsgBox("No default layout defined", MsgBoxStyle.Information, "No default available")
         End If
     End Sub
@@ -402,7 +405,7 @@ Partial Public Class frmQueryResultsV2
                 strAry = Directory.GetFiles(Folder, "*.lay")
                 For Each strFound As String In strAry
                     Dim bPos As Integer = strFound.LastIndexOf(Path.DirectorySeparatorChar)
-                    Dim filename As String = strFound.Substring(bPos + 1).Replace(".lay", "")
+                    Dim filename As String = Path.GetFileNameWithoutExtension(strFound)
                     ' Default_ copies are left out so each layout appears once. The default is
                     ' reached only through its plain name.
                     If Not filename.StartsWith("Default_") Then
