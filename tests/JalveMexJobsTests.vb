@@ -271,7 +271,7 @@ Namespace Tests
                     grid.ContextMenuStrip.Items("mnu_CSV").PerformClick()
                     Assert.That(watch.Shown.Select(Function(b) b.Split(":"c)(0)), [Is].EqualTo({"Include headings in CSV File", "Complete"}))
                 End Using
-                Assert.That(File.ReadAllLines(docs & "/out.csv"), [Is].EqualTo({"", "1,Alice,Berlin,", "2,Bob,Paris,"}))
+                Assert.That(File.ReadAllLines(docs & "/out.csv"), [Is].EqualTo({"1,Alice,Berlin,", "2,Bob,Paris,"}))
                 ' Layout "Wide" is saved under LayoutRoot\<query>\ and picked from the list of a new results window.
                 grid.Columns("name").Caption = "Customer"
                 Answers.Enqueue("Wide")

@@ -192,6 +192,9 @@ Partial Public Class frmQueryResultsV2
                 Clipboard.SetDataObject(colindx)
             Catch ex As Exception
                 Me.Cursor = Cursors.Default
+                lbl_RowsCopied.Text = ""
+                MessageBox.Show("An error occured while copying rows" & vbNewLine & ex.Message)
+                Exit Sub
             End Try
             Me.Cursor = Cursors.Default
             MessageBox.Show(total & " rows copied to the Window's Clipboard.")
@@ -267,10 +270,8 @@ Partial Public Class frmQueryResultsV2
                                     j = j + 1
                                 Next
                             End If
+                            sw.WriteLine()
                         End If
-                        ' This line break is written whether or not headings were chosen, so
-                        ' without headings the file starts with an empty line.
-                        sw.WriteLine()
 
                         If DataGrid1.SelectedRows.Count > 0 Then
                             Dim cnt As Integer = 0 + c
@@ -281,11 +282,11 @@ Partial Public Class frmQueryResultsV2
                                 z = z + 1
                                 ' z counts the rows in the current file. Example: rows 1 to 64,000
                                 ' go to Results.csv; row 64,001 closes it, opens Results_1.csv and
-                                ' resets z to 0.
+                                ' resets z to 1, counting that row.
                                 If z > 64000 And multifile Then
                                     ' Start new file
                                     filenum = filenum + 1
-                                    z = 0
+                                    z = 1
                                     sw.Close()
                                     ' The part number goes before the last dot, so
                                     ' "C:\Out\Results.csv" with filenum 1 becomes
