@@ -38,6 +38,7 @@ Partial Public Class frmQueryResultsV2
             Exit Sub
         End If
 
+        DataGrid1.Row = DataGrid1.SelectedRows.Item(0)
         thisexecuteif = buildrowdata()
         Dim parms() As String
         If thisexecuteif <> "" Then
@@ -132,6 +133,7 @@ Partial Public Class frmQueryResultsV2
             Dim il As Integer
             Dim strField As String
 
+            DataGrid1.Row = DataGrid1.SelectedRows.Item(0)
             If Not thisDDRef.ColToParms Is Nothing Then
                 ' Entry il of ColToParms fills parameter il+1. Only the first ten entries reach e1
                 ' to e10, and any later entries are ignored.
@@ -203,6 +205,8 @@ Partial Public Class frmQueryResultsV2
             Me.Cursor = Cursors.Default
 
 
+        Else
+            Me.Cursor = Cursors.Default
         End If
 
 
