@@ -162,7 +162,7 @@ Public Class frmSettings
                 ' default does not throw here.
                 If Me.isConnectionFileColocated() = False Then
                     If MsgBox("Unable to locate QDConnections.xml in path specified above!" & vbNewLine & "Do you want to copy your local connections to the above path?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
-                        File.Copy(frm.ExqlINI.InstalledPath & "Application Data\QDConnections.xml", txt_MastLoc.Text & "\QDConnections.xml")
+                        File.Copy(frm.ExqlINI.InstalledPath & "\Application Data\QDConnections.xml", txt_MastLoc.Text & "\QDConnections.xml")
                     End If
                 End If
             End If
@@ -354,7 +354,7 @@ Public Class frmSettings
         If chk_SharedConnections.Checked = True Then
             If Me.isConnectionFileColocated = False Then
                 If MsgBox("Unable to locate QDConnections.xml in path specified above!" & vbNewLine & "Do you want to copy your local connections to the above path?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
-                    File.Copy(frm.ExqlINI.InstalledPath & "Application Data\QDConnections.xml", txt_MastLoc.Text & "\QDConnections.xml")
+                    File.Copy(frm.ExqlINI.InstalledPath & "\Application Data\QDConnections.xml", txt_MastLoc.Text & "\QDConnections.xml")
                 End If
             End If
         End If
