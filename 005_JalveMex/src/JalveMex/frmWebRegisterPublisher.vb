@@ -75,6 +75,9 @@ Public Class frmWebRegisterPublisher
         ptr_IPI, _
         Marshal.SizeOf(struct_IPI))
         Debug.WriteLine(B_Return.ToString)
+        Marshal.FreeCoTaskMem(ptr_IPI)
+        Marshal.FreeHGlobal(struct_IPI.proxy)
+        Marshal.FreeHGlobal(struct_IPI.proxyBypass)
     End Sub
 End Class
 End Namespace
