@@ -136,7 +136,12 @@ Public Class frmWebSearch
         Dim encode As Encoding = System.Text.Encoding.GetEncoding("utf-8")
 
         Dim sr As New StreamReader(responseStream, encode)
-        str = sr.ReadToEnd()
+        Try
+            str = sr.ReadToEnd()
+        Finally
+            sr.Dispose()
+            wr.Close()
+        End Try
         ' The server sends single quotes as this token. They are restored before parsing so the
         ' query text gets its quotes back.
         str = str.Replace("&SINGLETICK", "'")
@@ -199,8 +204,11 @@ Public Class frmWebSearch
         ' a QDQuery. An existing file is overwritten.
         Dim QuerySerializer As New XmlSerializer(GetType(QDQuery))
         Dim writer As New StreamWriter(filename)
-        QuerySerializer.Serialize(writer, ThisQuery)
-        writer.Close()
+        Try
+            QuerySerializer.Serialize(writer, ThisQuery)
+        Finally
+            writer.Close()
+        End Try
         writer = Nothing
     End Sub
 
@@ -233,6 +241,9 @@ Public Class frmWebSearch
 
         Dim IE As Boolean = InternetSetOption(IntPtr.Zero, 38, ptrIPI, Runtime.InteropServices.Marshal.SizeOf(_IPI))
         Debug.WriteLine(IE.ToString)
+        Runtime.InteropServices.Marshal.FreeCoTaskMem(ptrIPI)
+        Runtime.InteropServices.Marshal.FreeHGlobal(_IPI.proxy)
+        Runtime.InteropServices.Marshal.FreeHGlobal(_IPI.proxyBypass)
     End Sub
 
 End Class
