@@ -33,7 +33,9 @@ Public Class frm_SelectAdHoc
     End Sub
 
     Private Sub ListBox1_dblclick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ListBox1.DoubleClick
-        SelectAdHoc()
+        If ListBox1.SelectedIndex > -1 Then
+            SelectAdHoc()
+        End If
     End Sub
 
     Private Sub btn_Ok_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_Ok.Click
