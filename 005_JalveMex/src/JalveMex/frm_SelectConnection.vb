@@ -53,6 +53,7 @@ Public Class frm_SelectConnection
         Dim ea As EXQLAction
         Dim cs As Object = CreateObject("ED_Connections.frmConnections")
         cs.ShowDialog(Me)
+        cs.Dispose()
         ea = New EXQLAction
         ea.ReloadConnections()
         frm_SelectConnection_Load(Nothing, Nothing)
