@@ -492,10 +492,10 @@ Partial Class ConnectionManagement
     Private Sub reloadSelectedConnection()
         LoadingFields = True
         Dim ThisConnection As cDataConnections.cDataConnection = lb_Connections.SelectedItem 'This.. Connection identified by passed parameter TheseConnection
-        ' ClearFields sets LoadingFields back to False before it returns, so the txt_Name
-        ' assignment below does raise ConnectionChanged. lb_Connections_SelectedIndexChanged
-        ' resets the flag after this call. The "No" branch of rb_AS400_Click does not reset it.
+        ' ClearFields sets LoadingFields back to False before it returns, so it is raised again
+        ' here and the txt_Name assignment below does not raise ConnectionChanged.
         ClearFields()
+        LoadingFields = True
         ' Resets the captions that the direct Oracle layout changes to Host, SID and Port.
         ' Otherwise they would persist into the next selection.
         Label3.Text = rm.GetString("Connection_ServerName") 'MS Access versions and Charts in particular
@@ -1198,6 +1198,9 @@ abOrt:
                     SQLcn.Close()
                     SQLcn.Close()
                 Catch ex As Exception
+                Finally
+                    If Not SQLdr Is Nothing Then SQLdr.Close()
+                    If Not SQLcn Is Nothing Then SQLcn.Close()
                 End Try
             End If
             Me.Cursor = System.Windows.Forms.Cursors.Default
