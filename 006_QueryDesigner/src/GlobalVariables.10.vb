@@ -21,6 +21,7 @@ Partial Module GlobalVariables
     Public Function AltGetTables(Optional ByRef txtstatus As System.Windows.Forms.TextBox = Nothing) As Boolean
 
         '' added tableSW 
+        Dim SrcConn As OdbcConnection = Nothing
 
         Try
 
@@ -31,7 +32,6 @@ Partial Module GlobalVariables
             Dim DT As DataTable
             Dim strSQL As String
             Dim ODBCDApt As OdbcDataAdapter
-            Dim SrcConn As OdbcConnection
             Dim CurrentQueryLibraryName As String
 
 
@@ -130,6 +130,7 @@ Partial Module GlobalVariables
 
             Return True
         Catch ee As Exception
+            If SrcConn IsNot Nothing Then SrcConn.Close()
             ' An error before the writer is created leaves TableSW as Nothing or an earlier
             ' writer; the inner Try keeps a failed Close from hiding the first error.
             Try
@@ -152,6 +153,7 @@ Partial Module GlobalVariables
     Public Function AltGetTablesNET(Optional ByRef txtstatus As System.Windows.Forms.TextBox = Nothing) As Boolean
 
         '' added tableSW 
+        Dim SrcConn As OdbcConnection = Nothing
 
         Try
 
@@ -162,7 +164,6 @@ Partial Module GlobalVariables
             Dim DT As DataTable
             Dim strSQL As String
             Dim ODBCDApt As OdbcDataAdapter
-            Dim SrcConn As OdbcConnection
             Dim CurrentQueryLibraryName As String
             Dim strCn As String
 
@@ -247,6 +248,7 @@ Partial Module GlobalVariables
 
             Return True
         Catch ee As Exception
+            If SrcConn IsNot Nothing Then SrcConn.Close()
             Try
                 TableSW.Close()
             Catch ae As Exception
