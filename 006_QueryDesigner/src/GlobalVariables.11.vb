@@ -20,9 +20,11 @@ Partial Module GlobalVariables
     ''' <summary>
     ''' Loads the columns of table tn from qsys2.SYSCOLUMNS into ThisQuery as available fields,
     ''' optionally taking precision and labels from the data dictionary. Any exception outside the
-    ''' inner query attempts ends in the empty Catch, and the function returns False.
+    ''' inner query attempts ends in the Catch, and the function returns False.
     ''' </summary>
     Public Function AltGetFields(ByVal tn As String) As Boolean
+        Dim SchemaAdo As ADODB.Connection = Nothing
+        Dim ODBCCn As New System.Data.Odbc.OdbcConnection
         Try
             Dim dt As New System.Data.DataTable
             Dim adapt As OdbcDataAdapter
@@ -44,8 +46,9 @@ Partial Module GlobalVariables
             ' Resolves the library and bare table name. With iSeriesPromptDatabaseLibName "PRD"
             ' and gCurrentLibrary "&LIB", LibraryName is "PRD" and "&LIB.F0101" becomes "F0101".
             ' An explicit "OTHER.F0101" instead switches LibraryName to "OTHER".
-            LibraryName = gCurrentLibrary.ToUpper.Replace("&LIB", ExqlINI.iSeriesPromptDatabaseLibName)
-            tn = tn.ToUpper.Replace("&LIB", ExqlINI.iSeriesPromptDatabaseLibName.ToUpper).Replace(LibraryName & ".", "")
+            LibraryName = gCurrentLibrary.ToUpper.Replace("&LIB", ExqlINI.iSeriesPromptDatabaseLibName.ToUpper)
+            tn = tn.ToUpper.Replace("&LIB", ExqlINI.iSeriesPromptDatabaseLibName.ToUpper)
+            If LibraryName <> "" Then tn = tn.Replace(LibraryName & ".", "")
             ' A dot at position 0 is not taken as a library qualifier.
             If tn.IndexOf(".") > 0 Then
                 LibraryName = tn.Substring(0, tn.IndexOf("."))
@@ -56,10 +59,7 @@ Partial Module GlobalVariables
             StatusFrm.ProgressBar1.Value = 2
             Application.DoEvents()
 
-            Dim SchemaAdo As ADODB.Connection
-
             SchemaAdo = New ConnectionClass
-            Dim ODBCCn As New System.Data.Odbc.OdbcConnection
 
             ' The dictionary connection is opened once, before the loop, and passed to every
             ' per-column lookup. iSeriesODBC uses ODBC; other types use ADODB.
@@ -107,7 +107,7 @@ Partial Module GlobalVariables
             End Try
 
             ' If the ordered query fails, the same query runs again without ORDER BY. If that also
-            ' fails, dt stays empty, no fields are added and the function still returns True.
+            ' fails, the last ODBC error is raised and the function returns False.
             If Not success Then
                 Try
                     SCVr = "SELECT  qsys2.SYSCOLUMNS.COLUMN_NAME, qsys2.SYSCOLUMNS.TABLE_NAME, qsys2.SYSCOLUMNS.DATA_TYPE, qsys2.SYSCOLUMNS.TABLE_SCHEMA, qsys2.SYSCOLUMNS.COLUMN_TEXT FROM qsys2.SYSCOLUMNS " & " WHERE  (((qsys2.SYSCOLUMNS.SYSTEM_TABLE_SCHEMA)=?) ) AND (((qsys2.SYSCOLUMNS.TABLE_NAME)=?) ) "
@@ -129,6 +129,10 @@ Partial Module GlobalVariables
                     ODBCEx = ex
                 End Try
 
+            End If
+            If Not success Then
+                ODBCCnD.Close()
+                Throw ODBCEx
             End If
 
 
@@ -209,9 +213,13 @@ Partial Module GlobalVariables
             Next
 
             System.Windows.Forms.Application.DoEvents()
+            ODBCCn.Close()
+            If SchemaAdo IsNot Nothing AndAlso SchemaAdo.State <> ObjectStateEnum.adStateClosed Then SchemaAdo.Close()
             Return True
         Catch ex As Exception
-
+            ODBCCn.Close()
+            If SchemaAdo IsNot Nothing AndAlso SchemaAdo.State <> ObjectStateEnum.adStateClosed Then SchemaAdo.Close()
+            Return False
         End Try
     End Function
 
@@ -221,11 +229,12 @@ Partial Module GlobalVariables
     ''' False.
     ''' </summary>
     Public Function AltGetFieldsNET(ByVal tn As String) As Boolean
+        Dim ODBCCnD As OdbcConnection
+        ODBCCnD = New OdbcConnection
+        Dim SchemaAdo As New OdbcConnection
         Try
             Dim dt As New System.Data.DataTable
             Dim adapt As OdbcDataAdapter
-            Dim ODBCCnD As OdbcConnection
-            ODBCCnD = New OdbcConnection
             Dim ODBCCmD As OdbcCommand
             Dim ODBCEx As OdbcException
             ODBCCmD = New OdbcCommand
@@ -239,8 +248,9 @@ Partial Module GlobalVariables
             Dim i As Integer
 
             Dim LibraryName As String
-            LibraryName = gCurrentLibrary.ToUpper.Replace("&LIB", ExqlINI.iSeriesPromptDatabaseLibName)
-            tn = tn.ToUpper.Replace("&LIB", ExqlINI.iSeriesPromptDatabaseLibName.ToUpper).Replace(LibraryName & ".", "")
+            LibraryName = gCurrentLibrary.ToUpper.Replace("&LIB", ExqlINI.iSeriesPromptDatabaseLibName.ToUpper)
+            tn = tn.ToUpper.Replace("&LIB", ExqlINI.iSeriesPromptDatabaseLibName.ToUpper)
+            If LibraryName <> "" Then tn = tn.Replace(LibraryName & ".", "")
             If tn.IndexOf(".") > 0 Then
                 LibraryName = tn.Substring(0, tn.IndexOf("."))
                 tn = tn.ToUpper.Replace(LibraryName & ".", "")
@@ -250,7 +260,6 @@ Partial Module GlobalVariables
             StatusFrm.ProgressBar1.Value = 2
             Application.DoEvents()
 
-            Dim SchemaAdo As New OdbcConnection
 
 
 
@@ -349,9 +358,13 @@ Partial Module GlobalVariables
             Next
 
             System.Windows.Forms.Application.DoEvents()
+            SchemaAdo.Close()
             Return True
         Catch ex As Exception
-
+            ODBCCnD.Close()
+            SchemaAdo.Close()
+            MsgBox(ex.Message)
+            Return False
         End Try
     End Function
 
