@@ -112,12 +112,13 @@ Partial Module GlobalVariables
 
                             cmd.CommandText = "SELECT C.TABLE_NAME ,C.COLUMN_NAME,C.ORDINAL_POSITION,C.DATA_TYPE"
                             cmd.CommandText += " ,TC.CONSTRAINT_TYPE FROM " & sDatabase & ".INFORMATION_SCHEMA.COLUMNS C"
-                            cmd.CommandText += " LEFT OUTER JOIN " & sDatabase & ".INFORMATION_SCHEMA.KEY_COLUMN_USAGE KCU"
-                            cmd.CommandText += " ON C.TABLE_NAME = KCU.TABLE_NAME"
-                            cmd.CommandText += " AND C.COLUMN_NAME = KCU.COLUMN_NAME"
-                            cmd.CommandText += " LEFT OUTER JOIN " & sDatabase & ".INFORMATION_SCHEMA.TABLE_CONSTRAINTS TC"
+                            cmd.CommandText += " LEFT OUTER JOIN (" & sDatabase & ".INFORMATION_SCHEMA.KEY_COLUMN_USAGE KCU"
+                            cmd.CommandText += " INNER JOIN " & sDatabase & ".INFORMATION_SCHEMA.TABLE_CONSTRAINTS TC"
                             cmd.CommandText += " ON KCU.TABLE_NAME = TC.TABLE_NAME"
                             cmd.CommandText += " AND KCU.CONSTRAINT_NAME = TC.CONSTRAINT_NAME"
+                            cmd.CommandText += " AND TC.CONSTRAINT_TYPE = 'PRIMARY KEY')"
+                            cmd.CommandText += " ON C.TABLE_NAME = KCU.TABLE_NAME"
+                            cmd.CommandText += " AND C.COLUMN_NAME = KCU.COLUMN_NAME"
                             cmd.CommandText += " WHERE C.TABLE_NAME = @TableName"
                             cmd.CommandText += " ORDER BY C.ORDINAL_POSITION"
                             ' Only the table name is parameterised, and the join does not filter
@@ -128,6 +129,7 @@ Partial Module GlobalVariables
                             ' statement that failed.
                             sCMD = cmd.CommandText
                             cmd.Connection = cn
+                            Try
                             cn.Open()
                             System.Windows.Forms.Application.DoEvents()
                             dr = cmd.ExecuteReader
@@ -152,24 +154,23 @@ Partial Module GlobalVariables
 
                                 If ThisConnection.UseDataDictionary Then
                                     sColValue = dr.Item("COLUMN_NAME")
-                                    ' The precision lookup is skipped only when tn is exactly
-                                    ' "F9210". In this branch tn still carries its dotted prefix,
-                                    ' so "db.dbo.F9210" does not match. nPrecision then stays at
-                                    ' -1.
-                                    If tn <> "F9210" Then
+                                    ' The precision lookup is skipped only when the table part
+                                    ' of tn is exactly "F9210", so "db.dbo.F9210" matches.
+                                    ' nPrecision then stays at -1.
+                                    If pos(2) <> "F9210" Then
                                         nPrecision = GetPrecision_SQL(tn, sColValue, cnKeys, Description)
                                     End If
                                 End If
                                 sDataType = dr.Item("DATA_TYPE")
                                 Dim isKeyField As Boolean = False
                                 ' Now add to the rest of the QueryTable based on the data type
-                                If Not (dr.Item("COLUMN_NAME") Is DBNull.Value) Then
-                                    If dr.Item("COLUMN_NAME").ToString.Contains("KEY") Then
+                                If Not (dr.Item("CONSTRAINT_TYPE") Is DBNull.Value) Then
+                                    If dr.Item("CONSTRAINT_TYPE").ToString = "PRIMARY KEY" Then
                                         isKeyField = True
                                     End If
                                 End If
                                 ' Type names are matched case-sensitively in lower case. Any type
-                                ' not listed, for example date or datetime2, falls to Case Else
+                                ' not listed, for example datetime2 or timestamp, falls to Case Else
                                 ' and becomes a text field.
                                 Select Case sDataType
                                     Case "char", "text", "memo", "varchar", "ntext", "nvarchar", "nchar", "xml", "uniqueidentifier"
@@ -181,15 +182,18 @@ Partial Module GlobalVariables
                                     Case "float", "decimal", "integer", "int", "smallint", "tinyint", "bigint", "real", _
                                     "money", "numeric", "bit"
                                         ThisQuery.AddAvailFields(dr.Item("COLUMN_NAME"), Description.Replace(" .", ""), QDQuery.QDTable.FieldType.NumberField, isKeyField, nPrecision, Description)
-                                    Case "datetime", "timestamp"
+                                    Case "datetime", "date", "smalldatetime"
                                         ThisQuery.AddAvailFields(dr.Item("COLUMN_NAME"), Description.Replace(" .", ""), QDQuery.QDTable.FieldType.DateField, isKeyField, nPrecision, Description)
                                     Case Else
                                         ' default it to a text field
                                         ThisQuery.AddAvailFields(dr.Item("COLUMN_NAME"), Description.Replace(" .", ""), QDQuery.QDTable.FieldType.TextField, isKeyField, nPrecision, Description)
                                 End Select
                             End While
-                            dr.Close()
-                            cn.Close()
+                            Finally
+                                If dr IsNot Nothing Then dr.Close()
+                                cn.Close()
+                                cnKeys.Close()
+                            End Try
                         End If
 
                     Catch ex As SqlClient.SqlException
@@ -245,14 +249,15 @@ Partial Module GlobalVariables
                             Dim catalogName As String
 
                             ' If catalog was specific as Schema.TABLE then seperate out the catalog name and run the OpenSchema on just that table name 
-                            catalogName = gCurrentLibrary.ToUpper.Replace("&LIB", ExqlINI.iSeriesPromptDatabaseLibName)
+                            catalogName = gCurrentLibrary.ToUpper.Replace("&LIB", ExqlINI.iSeriesPromptDatabaseLibName.ToUpper)
                             ' Resolves the catalog for iSeries. "&LIB" becomes
                             ' iSeriesPromptDatabaseLibName, and every "CURRENTLIB." occurrence is
                             ' removed. Example: current library PRODLIB and tn "prodlib.F0101"
                             ' give catalog PRODLIB and tn "F0101". If a dot is still left, the
                             ' text before the first dot becomes the catalog instead:
                             ' "OTHERLIB.F0101" gives catalog OTHERLIB.
-                            tn = tn.ToUpper.Replace("&LIB", ExqlINI.iSeriesPromptDatabaseLibName.ToUpper).Replace(catalogName & ".", "")
+                            tn = tn.ToUpper.Replace("&LIB", ExqlINI.iSeriesPromptDatabaseLibName.ToUpper)
+                            If catalogName <> "" Then tn = tn.Replace(catalogName & ".", "")
                             If tn.IndexOf(".") > 0 Then
                                 catalogName = tn.Substring(0, tn.IndexOf("."))
                                 tn = tn.ToUpper.Replace(catalogName & ".", "")
@@ -370,6 +375,8 @@ Partial Module GlobalVariables
                                 rsA.MoveNext()
                             End While
                             rsA.Close()
+                            cnOdbc.Close()
+                            If cn2.State <> 0 Then cn2.Close()
 
                             cnOrigQDT.Close()
                             System.Windows.Forms.Application.DoEvents()
@@ -381,6 +388,7 @@ Partial Module GlobalVariables
 
                 Case cDataConnections.cDatabaseType.Oracle
                     If ThisConnection.OracleDirect Then
+                        If gCN_Corelab_Oracle IsNot Nothing Then gCN_Corelab_Oracle.Close()
                         gCN_Corelab_Oracle = New CoreLab.Oracle.OracleConnection(ThisConnection.ConnectionString(""))
                         gCN_Corelab_Oracle.Open()
                         Dim Command1 As New CoreLab.Oracle.OracleCommand
@@ -434,6 +442,7 @@ Partial Module GlobalVariables
                             If StatusFrm.ProgressBar1.Value = 99 Then StatusFrm.ProgressBar1.Value = 0
                             System.Windows.Forms.Application.DoEvents()
                         End While
+                        rdr1.Close()
                     Else
                         Try
                             Dim cnOrigQDT As New OracleClient.OracleConnection
@@ -485,6 +494,8 @@ Partial Module GlobalVariables
                                 StatusFrm.ProgressBar1.Value += 1
                                 If StatusFrm.ProgressBar1.Value = 99 Then StatusFrm.ProgressBar1.Value = 0
                             End While
+                            rdr1.Close()
+                            cnOrigQDT.Close()
                         Catch ex As OracleClient.OracleException
                             MsgBox("Error retrieving OracleClient field names: " & vbCrLf & ex.Message)
                             StatusFrm.Close()
@@ -566,7 +577,8 @@ Partial Module GlobalVariables
                     Catch ex As Exception
                         MessageBox.Show("Failed to connect to data source")
                     Finally
-
+                        If rsA.State <> 0 Then rsA.Close()
+                        If cnOrigQDT.State <> 0 Then cnOrigQDT.Close()
                     End Try
                 Case cDataConnections.cDatabaseType.ODBC
                     Dim cnOrigQDT As New ADODB.Connection
@@ -596,9 +608,9 @@ Partial Module GlobalVariables
 
                                     Case "11"
                                         ThisQuery.AddAvailFields(rsA.Fields.Item("COLUMN_NAME").Value, "", QDQuery.QDTable.FieldType.BooleanField, False, -1)
-                                    Case "130"
+                                    Case "130", "129"
                                         ThisQuery.AddAvailFields(rsA.Fields.Item("COLUMN_NAME").Value, "", QDQuery.QDTable.FieldType.TextField, False, -1)
-                                    Case "2", "3", "131", "5", "6", "4", "128"
+                                    Case "2", "3", "131", "5", "6", "4"
                                         ThisQuery.AddAvailFields(rsA.Fields.Item("COLUMN_NAME").Value, "", QDQuery.QDTable.FieldType.NumberField, False, -1)
                                     Case "135", "7"
                                         ThisQuery.AddAvailFields(rsA.Fields.Item("COLUMN_NAME").Value, "", QDQuery.QDTable.FieldType.DateField, False, -1)
@@ -614,9 +626,9 @@ Partial Module GlobalVariables
 
                                     Case "11"
                                         ThisQuery.AddAvailFields(rsA.Fields.Item("COLUMN_NAME").Value, strDescription.Replace(" .", ""), QDQuery.QDTable.FieldType.BooleanField, False, -1, strDescription)
-                                    Case "130"
+                                    Case "130", "129"
                                         ThisQuery.AddAvailFields(rsA.Fields.Item("COLUMN_NAME").Value, strDescription.Replace(" .", ""), QDQuery.QDTable.FieldType.TextField, False, -1, strDescription)
-                                    Case "2", "3", "131", "5", "6", "4", "128"
+                                    Case "2", "3", "131", "5", "6", "4"
                                         ThisQuery.AddAvailFields(rsA.Fields.Item("COLUMN_NAME").Value, strDescription.Replace(" .", ""), QDQuery.QDTable.FieldType.NumberField, False, -1, strDescription)
                                     Case "135", "7"
                                         ThisQuery.AddAvailFields(rsA.Fields.Item("COLUMN_NAME").Value, strDescription.Replace(" .", ""), QDQuery.QDTable.FieldType.DateField, False, -1, strDescription)
@@ -633,7 +645,8 @@ Partial Module GlobalVariables
                     Catch ex As Exception
                         MessageBox.Show("Failed to connect to MS Access data source")
                     Finally
-
+                        If rsA.State <> 0 Then rsA.Close()
+                        If cnOrigQDT.State <> 0 Then cnOrigQDT.Close()
                     End Try
 
             End Select
