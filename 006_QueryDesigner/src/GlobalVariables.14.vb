@@ -148,10 +148,11 @@ Partial Module GlobalVariables
                 cntmp.Open(ThisConnection.ConnectionString, "", "", ADODB.ConnectOptionEnum.adConnectUnspecified)
             End If
             Application.DoEvents()
-            tmpLib = gCurrentLibrary.ToUpper.Replace("&LIB", ExqlINI.iSeriesPromptDatabaseLibName)
+            tmpLib = gCurrentLibrary.ToUpper.Replace("&LIB", ExqlINI.iSeriesPromptDatabaseLibName.ToUpper)
             ' "&LIB" is replaced by the configured library name, and a prefix equal to the current
             ' library is removed. With current library "MYLIB", "MYLIB.TABLE1" becomes "TABLE1".
-            tn = tn.ToUpper.Replace("&LIB", ExqlINI.iSeriesPromptDatabaseLibName.ToUpper).Replace(tmpLib & ".", "") ' get rid of default library specified
+            tn = tn.ToUpper.Replace("&LIB", ExqlINI.iSeriesPromptDatabaseLibName.ToUpper)
+            If tmpLib <> "" Then tn = tn.Replace(tmpLib & ".", "") ' get rid of default library specified
             ' Any remaining library prefix is split off; a dot at position 0 is not treated as a
             ' prefix.
             If tn.IndexOf(".") > 0 Then
@@ -228,6 +229,8 @@ Partial Module GlobalVariables
                 MsgBox("Error retrieving Precision from Data Dictionary: " & vbCrLf & ex.Message)
             End If
 
+        Finally
+            If rst IsNot Nothing AndAlso rst.State = ADODB.ObjectStateEnum.adStateOpen Then rst.Close()
         End Try
 
         Return fieldprecision
@@ -260,8 +263,9 @@ Partial Module GlobalVariables
             End If
 
             Application.DoEvents()
-            tmpLib = gCurrentLibrary.ToUpper.Replace("&LIB", ExqlINI.iSeriesPromptDatabaseLibName)
-            tn = tn.ToUpper.Replace("&LIB", ExqlINI.iSeriesPromptDatabaseLibName.ToUpper).Replace(tmpLib & ".", "") ' get rid of default library specified
+            tmpLib = gCurrentLibrary.ToUpper.Replace("&LIB", ExqlINI.iSeriesPromptDatabaseLibName.ToUpper)
+            tn = tn.ToUpper.Replace("&LIB", ExqlINI.iSeriesPromptDatabaseLibName.ToUpper)
+            If tmpLib <> "" Then tn = tn.Replace(tmpLib & ".", "") ' get rid of default library specified
             If tn.IndexOf(".") > 0 Then
                 tmpLib = tn.Substring(0, tn.IndexOf("."))
                 tn = tn.ToUpper.Replace(tmpLib & ".", "") ' get rid of specified library
@@ -352,8 +356,9 @@ Partial Module GlobalVariables
             End If
 
             Application.DoEvents()
-            tmpLib = gCurrentLibrary.ToUpper.Replace("&LIB", ExqlINI.iSeriesPromptDatabaseLibName)
-            tn = tn.ToUpper.Replace("&LIB", ExqlINI.iSeriesPromptDatabaseLibName.ToUpper).Replace(tmpLib & ".", "") ' get rid of default library specified
+            tmpLib = gCurrentLibrary.ToUpper.Replace("&LIB", ExqlINI.iSeriesPromptDatabaseLibName.ToUpper)
+            tn = tn.ToUpper.Replace("&LIB", ExqlINI.iSeriesPromptDatabaseLibName.ToUpper)
+            If tmpLib <> "" Then tn = tn.Replace(tmpLib & ".", "") ' get rid of default library specified
             If tn.IndexOf(".") > 0 Then
                 tmpLib = tn.Substring(0, tn.IndexOf("."))
                 tn = tn.ToUpper.Replace(tmpLib & ".", "") ' get rid of specified library
@@ -423,6 +428,7 @@ Partial Module GlobalVariables
         tmpc.Show()
         tmpc.txt_Status.Text = "Establishing Connection to Database...."
         tmpc.ProgressBar1.Value = 1
+        Try
         Select Case ThisConnection.DatabaseType
             Case cDatabaseType.SQLServer
 
@@ -434,12 +440,14 @@ Partial Module GlobalVariables
                 Dim dt As DataTable
 
                 cny.Open()
+                Try
                 Application.DoEvents()
                 Dim tmpLib As String
                 ' If tn carries no library prefix, tmpLib stays the current library and is used as
                 ' the schema restriction below.
-                tmpLib = gCurrentLibrary.ToUpper.Replace("&LIB", ExqlINI.iSeriesPromptDatabaseLibName)
-                tn = tn.ToUpper.Replace("&LIB", ExqlINI.iSeriesPromptDatabaseLibName.ToUpper).Replace(tmpLib & ".", "") ' get rid of default library specified
+                tmpLib = gCurrentLibrary.ToUpper.Replace("&LIB", ExqlINI.iSeriesPromptDatabaseLibName.ToUpper)
+                tn = tn.ToUpper.Replace("&LIB", ExqlINI.iSeriesPromptDatabaseLibName.ToUpper)
+                If tmpLib <> "" Then tn = tn.Replace(tmpLib & ".", "") ' get rid of default library specified
                 If tn.IndexOf(".") > 0 Then
                     tmpLib = tn.Substring(0, tn.IndexOf("."))
                     tn = tn.ToUpper.Replace(tmpLib & ".", "") ' get rid of specified library
@@ -450,13 +458,19 @@ Partial Module GlobalVariables
                 ' The restriction order for Primary_Keys is catalog, schema, table; the catalog is
                 ' left open.
                 dt = cny.GetOleDbSchemaTable(OleDbSchemaGuid.Primary_Keys, New Object() _
-                        {Nothing, Nothing, tmpLib, tn})
+                        {Nothing, tmpLib, tn})
                 Application.DoEvents()
+                Finally
+                    cny.Close()
+                End Try
 
         End Select
 
+        Finally
         tmpc.ProgressBar1.Value = 0
         tmpc.Hide()
+        tmpc.Close()
+        End Try
 
     End Sub
 
@@ -480,10 +494,13 @@ Partial Module GlobalVariables
             sqlCmd.Connection = sqlCon
 
             sqlCon.Open()
+            Try
 
             Dim da2 As New SqlDataAdapter(sqlCmd)
             da2.Fill(tbl)
-            sqlCon.Close()
+            Finally
+                sqlCon.Close()
+            End Try
             'This is the list of all available catalogs in SQL Server
         End If
         Return tbl
