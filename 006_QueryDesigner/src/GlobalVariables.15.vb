@@ -142,7 +142,7 @@ Partial Module GlobalVariables
 
                     If TempTableText.IndexOf(" ") > 0 Then
                         'Here's our alias
-                        If gImportSQL.Length > 0 Then
+                        If Not gImportSQL Is Nothing AndAlso gImportSQL.Length > 0 Then
                             ' The table is the text before the first space, and the alias is
                             ' everything after it.
                             ThisTableName(0) = TempTableText.Substring(0, TempTableText.IndexOf(" "))
@@ -158,6 +158,8 @@ Partial Module GlobalVariables
                                 str2 = ThisTableName(0) & "."
                             End If
                             TempSelectClause = TempSelectClause.Replace(str1, str2)
+                        Else
+                            ThisTableName(0) = TempTableText.Substring(0, TempTableText.IndexOf(" "))
                         End If
                     Else
                         ThisTableName(0) = TempTableText
@@ -194,6 +196,7 @@ Partial Module GlobalVariables
                         Application.DoEvents()
                         ThisQuery.QDTables(ThisQuery.QDTables.GetUpperBound(0)).AddFieldName(ThisQuery.QDAvailFields(j), QDTable.FieldType.Unknown, False, -1, "")
                         ParsingStatus.ProgressBar1.Value += 1
+                        If ParsingStatus.ProgressBar1.Value > 900 Then ParsingStatus.ProgressBar1.Value = 0
                         ParsingStatus.txt_Status.Text = "Adding Fields: " & ThisQuery.QDAvailFields(j)
                     Next
                 Else
@@ -224,10 +227,12 @@ Partial Module GlobalVariables
                         'TOOK OUT SPACE HERE TO RESOLVE OLD CODE FOR TABLE ALIAS
                         If ThisTableName(j).IndexOf(" ") > 0 Then
                             'Here's our alias
-                            If gImportSQL.Length > 0 Then
+                            If Not gImportSQL Is Nothing AndAlso gImportSQL.Length > 0 Then
                                 aliasstring = ThisTableName(j)
                                 ThisTableName(j) = ThisTableName(j).Substring(0, ThisTableName(j).IndexOf(" "))
                                 ThisTableAlias(j) = aliasstring.Substring(aliasstring.IndexOf(" ") + 1)
+                            Else
+                                ThisTableName(j) = ThisTableName(j).Substring(0, ThisTableName(j).IndexOf(" "))
                             End If
                         End If
                         ' Parentheses from nested joins, as in "(A INNER JOIN B ON ...) INNER JOIN
@@ -268,6 +273,7 @@ Partial Module GlobalVariables
                             ThisQuery.QDTables(ThisQuery.QDTables.GetUpperBound(0)).AddFieldName(ThisQuery.QDAvailFields(k), QDTable.FieldType.Unknown, False, -1, "")
 
                             ParsingStatus.ProgressBar1.Value += 1
+                            If ParsingStatus.ProgressBar1.Value > 900 Then ParsingStatus.ProgressBar1.Value = 0
                             ParsingStatus.txt_Status.Text = "Adding Fields: " & ThisQuery.QDAvailFields(k)
 
                         Next
@@ -408,11 +414,13 @@ Partial Module GlobalVariables
                                 ParsingStatus.txt_Status.Text = "Searching Tables for field: " & ThisQuery.QDTables(a).FieldNames(b).ToUpper()
                                 Application.DoEvents()
 
-                                ' Unqualified names are matched with StartsWith against every
-                                ' field of every table, so "ID" also matches "IDX". A field found
+                                ' Unqualified names are compared in full, without any listed
+                                ' suffix, against every field of every table. A field found
                                 ' in several tables, or several times, is added once per match,
                                 ' each time under the typed name.
-                                If ThisQuery.QDTables(a).FieldNames(b).ToUpper.StartsWith(FieldNames(I).ToUpper) Then
+                                Dim ListedName As String = ThisQuery.QDTables(a).FieldNames(b).ToUpper
+                                If ListedName.IndexOf("  (") > 0 Then ListedName = ListedName.Substring(0, ListedName.IndexOf("  ("))
+                                If ListedName = FieldNames(I).ToUpper Then
                                     If FieldAliases(I).Length = 0 Then
                                         ThisQuery.AddSelectedField(ThisQuery.QDTables(a).TableName, FieldNames(I), "(none)", True, "", FieldFunction, QDTable.FieldType.Unknown, -1, "")
 
@@ -537,10 +545,10 @@ Partial Module GlobalVariables
                                     letter = True
                                 End If
                                 ' A matched criterion adds a hidden Where field under the listed
-                                ' name. Its operator is then read the same way as above and
-                                ' removed from TempWhere.
+                                ' name, upper-cased and without its suffix. Its operator is then
+                                ' read the same way as above and removed from TempWhere.
                                 If Not letter Then
-                                    ThisQuery.AddSelectedField(ThisQuery.QDTables(a).TableName, ThisQuery.QDTables(a).FieldNames(b), "(none)", False, "", FieldFunction, QDTable.FieldType.Unknown, -1, "")
+                                    ThisQuery.AddSelectedField(ThisQuery.QDTables(a).TableName, ThisCriteria, "(none)", False, "", FieldFunction, QDTable.FieldType.Unknown, -1, "")
 
                                     With ThisQuery.QDSelectedFields(ThisQuery.QDSelectedFields.GetUpperBound(0))
                                         Dim NewOp As String
