@@ -82,10 +82,13 @@ Partial Module GlobalVariables
             n = 6
             ' The connection was opened explicitly, so Fill leaves it open and the Close below is
             ' needed.
-            da.Fill(tbl)
-            n = 7
-            cmd = Nothing
-            qOLE.Close()
+            Try
+                da.Fill(tbl)
+                n = 7
+                cmd = Nothing
+            Finally
+                qOLE.Close()
+            End Try
             n = 8
 
            
@@ -204,11 +207,11 @@ EndOnLoadParam:
                     newConnection = TheseConnections.AddConnection()
                     j += 1
                     TheseConnections.Connections(newConnection).Name = CType(line("ConnectionName"), String)
-                    TheseConnections.Connections(newConnection).UserName = CType(line("UserID"), String)
-                    TheseConnections.Connections(newConnection).Password = CType(line("UserPW"), String)
-                    TheseConnections.Connections(newConnection).DatabasePassword = CType(line("DatabasePW"), String)
+                    TheseConnections.Connections(newConnection).UserName = CType(nn(line("UserID")), String)
+                    TheseConnections.Connections(newConnection).Password = CType(nn(line("UserPW")), String)
+                    TheseConnections.Connections(newConnection).DatabasePassword = CType(nn(line("DatabasePW")), String)
                     ' Only an exact uppercase "Y" turns prompting on.
-                    If line("Prompt") = "Y" Then
+                    If nn(line("Prompt")) = "Y" Then
                         TheseConnections.Connections(newConnection).Prompt = True
                     Else
                         TheseConnections.Connections(newConnection).Prompt = False
@@ -255,7 +258,7 @@ EndOnLoadParam:
 
     ''' <summary>
     ''' Writes each connection's string and web-service address to the exqlMAST rows with the same
-    ''' SQLConnectionName. Expects Connections to hold an array. A failure for one connection is
+    ''' SQLConnectionName. Nothing is written when Connections holds no array. A failure for one connection is
     ''' ignored and the loop moves on to the next.
     ''' </summary>
     Public Sub PushConnectionStringsToCatalog()
@@ -267,6 +270,7 @@ EndOnLoadParam:
         cmd.Connection = OleConn
         OleConn.Open()
 
+        If Not TheseConnections.Connections Is Nothing Then
         For x As Integer = 0 To TheseConnections.Connections.GetUpperBound(0)
             Try
                 cmd.CommandText = "UPDATE exqlMAST SET SQLQueryConnectionString = ? WHERE SQLConnectionName = ?"
@@ -288,6 +292,7 @@ EndOnLoadParam:
                 ' trap field not updated
             End Try
         Next
+        End If
         cmd = Nothing
         OleConn.Close()
     End Sub
