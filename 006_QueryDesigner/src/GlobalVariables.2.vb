@@ -56,11 +56,12 @@ Partial Module GlobalVariables
         If ThisQuery.DetailAutoGenerate = False Then
             ' Line endings are normalised for the editor. LF becomes CRLF, then CR CR collapses to
             ' CR, so text that already had CRLF becomes CR CR LF and returns to CRLF.
-            frm.txt_Sql.Text = ThisQuery.StoredDetailSQL.Replace(vbLf, vbCrLf)
-            frm.txt_Sql.Text = frm.txt_Sql.Text.Replace(Chr(13) & Chr(13), Chr(13))
             If ThisQuery.StoredDetailSQL Is Nothing Then
+                frm.txt_Sql.Text = ""
                 gSQLText = ""
             Else
+                frm.txt_Sql.Text = ThisQuery.StoredDetailSQL.Replace(vbLf, vbCrLf)
+                frm.txt_Sql.Text = frm.txt_Sql.Text.Replace(Chr(13) & Chr(13), Chr(13))
                 gSQLText = ThisQuery.StoredDetailSQL.Replace(vbLf, vbCrLf)
                 gSQLText = gSQLText.Replace(Chr(13) & Chr(13), Chr(13))
             End If
@@ -241,9 +242,9 @@ Partial Module GlobalVariables
                     Else
                         SingleCurrentFieldTable = strTable1
                     End If
-                    ' A table is skipped if its quoted name followed by a comma is already in the
-                    ' list. This stops a table added twice from appearing twice.
-                    If strTemp1.IndexOf(SingleCurrentFieldTable & ",") <= -1 Then 'field was not already included,then include it
+                    ' A table is skipped if its quoted name is already a whole entry in the list.
+                    ' This stops a table added twice from appearing twice.
+                    If strTemp1.IndexOf(" " & SingleCurrentFieldTable & ",") <= -1 Then 'field was not already included,then include it
                         strTemp1 = strTemp1 & " " & SingleCurrentFieldTable & ","
                     End If
                 Next
@@ -272,7 +273,7 @@ Partial Module GlobalVariables
                         Else
                             SingleCurrentFieldTable = SelectedItem.TableName
                         End If
-                        If strTemp1.IndexOf(SingleCurrentFieldTable) & "," <= -1 Then
+                        If strTemp1.IndexOf(" " & SingleCurrentFieldTable & ",") <= -1 Then
                             strTemp1 = strTemp1 & " " & SingleCurrentFieldTable & ","
                         End If
                     End If
@@ -418,7 +419,7 @@ Partial Module GlobalVariables
                                     strTemp2 = strTemp2 & AddAnyOtherRelationships(CurRelationship.Table1, CurRelationship.Table2, NumberOfRelationships)
                                     strTemp2 = strTemp2 & ""
                                 Case QDQuery.Join_Type.Left
-                                    strTemp2 = strTemp2 & " LEFT JOIN " & CurRelationship.Table2 & " ON ("
+                                    strTemp2 = strTemp2 & " LEFT JOIN " & strTable2 & " ON ("
                                     If CurRelationship.JoinFunction <> QDQuery.Join_Function.None Then
                                         strTemp2 = strTemp2 & "TRIM(" & strTable1 & BIAccess & strField1 & ")  = "
                                         strTemp2 = strTemp2 & "TRIM(" & strTable2 & BIAccess & strField2 & ") )"
@@ -429,7 +430,7 @@ Partial Module GlobalVariables
                                     strTemp2 = strTemp2 & AddAnyOtherRelationships(CurRelationship.Table1, CurRelationship.Table2, NumberOfRelationships)
                                     strTemp2 = strTemp2 & ""
                                 Case QDQuery.Join_Type.Right
-                                    strTemp2 = strTemp2 & " RIGHT JOIN " & CurRelationship.Table2 & " ON ("
+                                    strTemp2 = strTemp2 & " RIGHT JOIN " & strTable2 & " ON ("
                                     If CurRelationship.JoinFunction <> QDQuery.Join_Function.None Then
                                         strTemp2 = strTemp2 & "TRIM(" & strTable1 & BIAccess & strField1 & ")  = "
                                         strTemp2 = strTemp2 & "TRIM(" & strTable2 & BIAccess & strField2 & ") )"
@@ -716,10 +717,10 @@ Partial Module GlobalVariables
 
                                         SharedStack(IndexOfCriteria) = SharedStack(IndexOfCriteria) & criteria.ExpString & ") AND "
                                     End If
-                                    ' This index advances only when ExpString is not Nothing. An
-                                    ' empty but non-Nothing criterion still takes a row position.
-                                    IndexOfCriteria += 1
                                 End If
+                                ' This index advances for every criterion, including a Nothing or
+                                ' empty one, as in the WHERE rows.
+                                IndexOfCriteria += 1
                             Next
 
                         End If
@@ -796,13 +797,13 @@ Partial Module GlobalVariables
                         End If
                         ' When totals are on, an aggregated field is sorted by its aggregate
                         ' expression. A bare column name could not be sorted in a grouped query.
-                        If Not (CurrentFieldInUse.GroupBy.ToUpper = "GROUP BY") And Not (CurrentFieldInUse.GroupBy.ToUpper = "EXPRESSION") And ThisQuery.ShowTotals = True Then 'special test for the group by in order to add them in order to avoid errors with unwanted aggregates
+                        If Not (CurrentFieldInUse.GroupBy.ToUpper = "GROUP BY") And Not (CurrentFieldInUse.GroupBy.ToUpper = "EXPRESSION") And Not (CurrentFieldInUse.GroupBy.ToUpper = "WHERE") And ThisQuery.ShowTotals = True Then 'special test for the group by in order to add them in order to avoid errors with unwanted aggregates
                             strTemp1 = strTemp1 & CurrentFieldInUse.GroupBy & "(" & AliasName & ")"
                         Else
                             strTemp1 = strTemp1 & AliasName
                         End If
                     Else
-                        If Not (CurrentFieldInUse.GroupBy.ToUpper = "GROUP BY") And Not (CurrentFieldInUse.GroupBy.ToUpper = "EXPRESSION") And ThisQuery.ShowTotals = True Then 'special test for the group by in order to add them in order to avoid errors with unwanted aggregates
+                        If Not (CurrentFieldInUse.GroupBy.ToUpper = "GROUP BY") And Not (CurrentFieldInUse.GroupBy.ToUpper = "EXPRESSION") And Not (CurrentFieldInUse.GroupBy.ToUpper = "WHERE") And ThisQuery.ShowTotals = True Then 'special test for the group by in order to add them in order to avoid errors with unwanted aggregates
                             strTemp1 = strTemp1 & CurrentFieldInUse.GroupBy & "(" & SingleCurrentFieldTable & BIAccess & strTemp & ")"
                         Else
                             ' AS400 and iSeries sort by the field's alias when it has one, instead
