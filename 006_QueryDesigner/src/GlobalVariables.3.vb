@@ -64,7 +64,7 @@ Partial Module GlobalVariables
         If Not ThisQuery.SummaryAutoGenerate Then
             ' Bare LF becomes CRLF, then the CR CR pair is collapsed so that existing CRLF is not
             ' doubled: "a\r\nb" turns into "a\r\r\nb" and then back into "a\r\nb".
-            frm.txt_SqlSummary.Text = ThisQuery.StoredEXQSql.Replace(vbLf, vbCrLf)
+            frm.txt_SqlSummary.Text = If(ThisQuery.StoredEXQSql, "").Replace(vbLf, vbCrLf)
             frm.txt_SqlSummary.Text = frm.txt_SqlSummary.Text.Replace(vbCr & vbCr, vbCr)
 
             If ThisQuery.StoredEXQSql Is Nothing Then
@@ -268,9 +268,9 @@ Partial Module GlobalVariables
                     Else
                         field2 = TabToUse
                     End If
-                    ' A table is skipped when its quoted name already appears anywhere in the list
-                    ' text. The selected-field pass below also requires a following comma.
-                    If FromString.IndexOf(field2) <= -1 Then FromString = FromString + " " + field2 + ","
+                    ' A table is skipped when its quoted name already appears as a whole entry in
+                    ' the list text. The selected-field pass below does the same.
+                    If FromString.IndexOf(" " + field2 + ",") <= -1 Then FromString = FromString + " " + field2 + ","
                 Next
 
                 ' Tables referenced only by selected fields are added as well. Expression fields
@@ -299,7 +299,7 @@ Partial Module GlobalVariables
                         Else
                             field2 = UseField.TableName
                         End If
-                        If FromString.IndexOf(field2 + ",") <= -1 Then FromString = FromString + " " + field2 + ","
+                        If FromString.IndexOf(" " + field2 + ",") <= -1 Then FromString = FromString + " " + field2 + ","
                     End If
                 Next
 
@@ -676,6 +676,8 @@ Partial Module GlobalVariables
                 ' but use only the first formated string for OperSQLMeasure statement
                 gEXQSQLText = ORIGNew.Replace(vbCrLf, " ")
             End If
+        Else
+            gEXQSQLText = ""
         End If ' Check where dim'ed = to nothing 
 
         ' Saving the complete SummaryStatement
