@@ -470,7 +470,9 @@ Partial Module GlobalVariables
             ' This starts at -1 so that the first relationship gets index 0.
             LineCounter = -1
 
-            frm1.pnlLayout.CreateGraphics.Clear(Color.FromKnownColor(KnownColor.Control))
+            Using g As Graphics = frm1.pnlLayout.CreateGraphics
+                g.Clear(Color.FromKnownColor(KnownColor.Control))
+            End Using
 
             If ThisQuery.QDRelationships Is Nothing = False Then
 
@@ -523,12 +525,17 @@ Partial Module GlobalVariables
                     For i2 = 0 To LineCounter
                         myPen = New Pen(Color.Black, 1)
                         ' Draw the lines on the panel
-                        frm1.pnlLayout.CreateGraphics.DrawPath(myPen, MyLines(i2).gp)
+                        Using g As Graphics = frm1.pnlLayout.CreateGraphics
+                            g.DrawPath(myPen, MyLines(i2).gp)
+                        End Using
+                        myPen.Dispose()
                     Next
 
                     ' Draw the bold lines on top of the thin black ones
                     myPen = New Pen(Color.Black, 3)
-                    frm1.pnlLayout.CreateGraphics.DrawPath(myPen, frm1.gpBold)
+                    Using g As Graphics = frm1.pnlLayout.CreateGraphics
+                        g.DrawPath(myPen, frm1.gpBold)
+                    End Using
                     ' The bold path is disposed here and then released below.
                     frm1.gpBold.Dispose()
 
