@@ -276,8 +276,11 @@ Partial Module GlobalVariables
         ' StreamWriter replaces any existing file. Errors here are not caught and go to the
         ' caller.
         writer = New StreamWriter(filename)
-        serializer.Serialize(writer, ThisQuery)
-        writer.Close()
+        Try
+            serializer.Serialize(writer, ThisQuery)
+        Finally
+            writer.Close()
+        End Try
         writer = Nothing
     End Sub
     Public Sub TmpQueryToXML(ByVal filename As String, ByVal tmpqry As QDQuery)
@@ -285,8 +288,11 @@ Partial Module GlobalVariables
         Dim writer As StreamWriter
 
         writer = New StreamWriter(filename)
-        serializer.Serialize(writer, tmpqry)
-        writer.Close()
+        Try
+            serializer.Serialize(writer, tmpqry)
+        Finally
+            writer.Close()
+        End Try
         writer = Nothing
     End Sub
 
@@ -313,6 +319,7 @@ Partial Module GlobalVariables
                 ThisQuery = CType(serializer.Deserialize(rdr), QDQuery)
                 rdr.Close()
             Catch ex2 As Exception
+                If rdr IsNot Nothing Then rdr.Close()
                 MsgBox("Error in XML " & vbCrLf & ex2.Message)
             End Try
 
@@ -345,6 +352,7 @@ Partial Module GlobalVariables
                 rdr.Close()
                 Return tmpqry
             Catch ex2 As Exception
+                If rdr IsNot Nothing Then rdr.Close()
                 MsgBox("Error in XML " & vbCrLf & ex2.Message)
             End Try
 
@@ -370,8 +378,11 @@ Partial Module GlobalVariables
             Dim serializer As New XmlSerializer(GetType(cDataConnections))
             Dim writer As StreamWriter
             writer = New StreamWriter(filename)
-            serializer.Serialize(writer, TheseConnections)
-            writer.Close()
+            Try
+                serializer.Serialize(writer, TheseConnections)
+            Finally
+                writer.Close()
+            End Try
             writer = Nothing
         Catch ex As Exception
             ' Failures only show this message; the caller is not told that the save failed.
