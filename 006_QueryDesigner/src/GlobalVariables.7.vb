@@ -16,6 +16,7 @@ Partial Friend Module GlobalVariables
             ' this step is skipped and the logon dialog is shown.
             If Not ThisConnection.SAPConnection Is Nothing Then
 
+                If ThisConnection.SAPConnection.IsConnected = ISC_CONNECTION_ESTABLISHED Then ThisConnection.SAPConnection.Logoff()
                 ThisConnection.SAP_SapFunctions = CreateObject("SAP.Functions")
                 ThisConnection.SAPConnection = ThisConnection.SAP_SapFunctions.connection
                 ThisConnection.SAPConnection.client = SavedSAPClient
@@ -31,7 +32,7 @@ Partial Friend Module GlobalVariables
                 ' True asks for a logon without the dialog, using only the saved details.
                 If ThisConnection.SAPConnection.Logon(0, True) Then
                     If ThisConnection.SAPConnection.IsConnected = ISC_CONNECTION_ESTABLISHED Then
-                        If Not (ThisConnection.SAP_SapFunctions Is Nothing) And Not (ThisConnection.SAP_objZLanriDex Is Nothing) Then
+                        If Not (ThisConnection.SAP_SapFunctions Is Nothing) Then
                             ThisConnection.SAP_objZLanriDex = ThisConnection.SAP_SapFunctions.add("/ZLANRIDEX/SSRV_SQL_SELECT_OPEN")
 
                             Exit Sub
@@ -57,6 +58,8 @@ Partial Friend Module GlobalVariables
                 Throw New Exception("Error connecting to SAP via SAP Login dialog")
             End If
             ThisConnection.SAP_objZLanriDex = ThisConnection.SAP_SapFunctions.add("/ZLANRIDEX/SSRV_SQL_SELECT_OPEN")
+        Else
+            Throw New Exception("Error connecting to SAP via SAP Login dialog")
         End If
         ' Whatever was entered in the dialog is kept, so the next call can try the logon
         ' without it.
