@@ -264,7 +264,7 @@ Partial Module GlobalVariables
                 End If
 
             Case cDataConnections.cDatabaseType.SQL
-
+                Dim MyCN As New System.Data.SqlClient.SqlConnection
                 Try
                     ' Web-service SQL connections load nothing here. The branch falls through to
                     ' the common exit and returns False with an empty table list.
@@ -319,7 +319,6 @@ Partial Module GlobalVariables
                             End Try
                             Exit Select
                         End If
-                        Dim MyCN As New System.Data.SqlClient.SqlConnection
                         MyCN.ConnectionString = ThisConnection.ConnectionString
                         Dim GetAllObjectsCommand As New System.Data.SqlClient.SqlCommand
                         ' The database name is bracket-quoted with each "]" doubled, so "Sales]DB"
@@ -363,6 +362,7 @@ Partial Module GlobalVariables
                     ' TableSW is a shared field. Closing it here releases the file handle when the
                     ' failure came after the writer was opened.
                     If Not TableSW Is Nothing Then TableSW.Close()
+                    MyCN.Close()
                 End Try
 
             Case cDataConnections.cDatabaseType.OLEDB
@@ -400,9 +400,9 @@ Partial Module GlobalVariables
                     End If
 
                     Dim ADConnection As ADODB.Connection = New ADODB.Connection
+                    Dim ObjectReader As ADODB.Recordset = New ADODB.Recordset
                     Try
 
-                        Dim ObjectReader As ADODB.Recordset = New ADODB.Recordset
                         Dim tableColumns As ADODB.Recordset = New ADODB.Recordset
                         Dim GetAllObjectsCommand As ADODB.Command = New ADODB.Command()
 
@@ -467,6 +467,9 @@ Partial Module GlobalVariables
                         Exit Function
                     Catch ex As Exception
                         bFailed = True
+                        If Not TableSW Is Nothing Then TableSW.Close()
+                        If Not ObjectReader Is Nothing AndAlso ObjectReader.State <> ADODB.ObjectStateEnum.adStateClosed Then ObjectReader.Close()
+                        If ADConnection.State <> ADODB.ObjectStateEnum.adStateClosed Then ADConnection.Close()
                         MsgBox("Error getting Tables from Server: " & vbNewLine & ex.Message)
                         If Not txtstatus Is Nothing Then
                             txtstatus.Text = txtstatus.Text & vbNewLine & "Error getting Tables from AS/400: " & ex.Message & vbNewLine
@@ -551,9 +554,9 @@ Partial Module GlobalVariables
                     If Not txtstatus Is Nothing Then
                         txtstatus.Text = txtstatus.Text & vbNewLine & "Connection Created... " & vbNewLine
                     End If
+                    Dim ObjectReader As ADODB.Recordset = New ADODB.Recordset
                     Try
 
-                        Dim ObjectReader As ADODB.Recordset = New ADODB.Recordset
                         Dim tableColumns As ADODB.Recordset = New ADODB.Recordset
                         Dim GetAllObjectsCommand As ADODB.Command = New ADODB.Command()
                         If Not txtstatus Is Nothing Then
@@ -616,6 +619,9 @@ Partial Module GlobalVariables
                         Exit Function
                     Catch ex As Exception
                         bFailed = True
+                        If Not TableSW Is Nothing Then TableSW.Close()
+                        If Not ObjectReader Is Nothing AndAlso ObjectReader.State <> ADODB.ObjectStateEnum.adStateClosed Then ObjectReader.Close()
+                        If ADConnection.State <> ADODB.ObjectStateEnum.adStateClosed Then ADConnection.Close()
                         MsgBox("Error getting Tables from Server : " & vbNewLine & ex.Message)
                         If Not txtstatus Is Nothing Then
                             txtstatus.Text = txtstatus.Text & vbNewLine & "Error getting Tables from AS/400: " & ex.Message & vbNewLine
