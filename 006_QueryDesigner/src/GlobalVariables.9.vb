@@ -18,12 +18,12 @@ Partial Module GlobalVariables
     ''' the cache writer, shows a message box and returns False.
     ''' </summary>
     Public Function AltGetTablesOLEDB(Optional ByRef txtstatus As TextBox = Nothing) As Boolean
+        Dim rs As ADODB.Recordset = New ADODB.Recordset
+        Dim cnn As ADODB.Connection = Nothing
         Try
             Dim tbl As DataTable = New DataTable
-            Dim rs As ADODB.Recordset = New ADODB.Recordset
             Dim ProcessORender As ADODB.Recordset = New ADODB.Recordset
             Dim cmd As ADODB.Command = New ADODB.Command
-            Dim cnn As ADODB.Connection
             Dim schema As String
             If Not txtstatus Is Nothing Then
                 txtstatus.Text += vbCrLf & "Using Alt for Tables list" & vbCrLf
@@ -156,12 +156,14 @@ Partial Module GlobalVariables
                 TableSW.Close()
             Catch exp2 As Exception
             End Try
+            CloseAdo(rs, cnn)
             MsgBox("Error in Alt get tables via OLEDB,: " & exp.Message)
         Catch ex As Exception
             Try
                 TableSW.Close()
             Catch ex2 As Exception
             End Try
+            CloseAdo(rs, cnn)
             MsgBox("Error in Alt  get tables via OLEDB: " & ex.Message)
             Return False
         End Try
@@ -171,24 +173,25 @@ Partial Module GlobalVariables
     ''' and the function returns False.
     ''' </summary>
     Public Function AltGetFieldsOLEDB(ByVal tn As String) As Boolean
+        Dim cnn2 As ADODB.Connection = Nothing
+        Dim rs As ADODB.Recordset = New ADODB.Recordset
+        Dim cnn As ADODB.Connection = New ADODB.Connection
         Try
             Dim tbl As DataTable = New DataTable
-            Dim rs As ADODB.Recordset = New ADODB.Recordset
 
             Dim ProcessORender As ADODB.Recordset = New ADODB.Recordset
             Dim cmd As ADODB.Command = New ADODB.Command
-            Dim cnn As ADODB.Connection = New ADODB.Connection
-            Dim ilibary As String = gCurrentLibrary.ToUpper.Replace("&LIB", ExqlINI.iSeriesPromptDatabaseLibName)
+            Dim ilibary As String = gCurrentLibrary.ToUpper.Replace("&LIB", ExqlINI.iSeriesPromptDatabaseLibName.ToUpper)
             ' Strips the current library prefix. For example, with current library SALES,
             ' "sales.orders" becomes "ORDERS".
-            tn = tn.ToUpper.Replace("&LIB", ExqlINI.iSeriesPromptDatabaseLibName.ToUpper).Replace(ilibary & ".", "")
+            tn = tn.ToUpper.Replace("&LIB", ExqlINI.iSeriesPromptDatabaseLibName.ToUpper)
+            If ilibary <> "" Then tn = tn.Replace(ilibary & ".", "")
             ' A qualifier that still remains becomes the library: "hr.emp" gives library "HR" and
             ' table "EMP". The test uses > 0, so a leading dot is not treated as a qualifier.
             If tn.IndexOf(".") > 0 Then
                 ilibary = tn.Substring(0, tn.IndexOf("."))
                 tn = tn.ToUpper.Replace(ilibary & ".", "")
             End If
-            Dim cnn2 As ADODB.Connection
 
             StatusFrm.txt_Status.Text = "Retrieving Schema from Database for: " & tn
             StatusFrm.ProgressBar1.Value = 2
@@ -225,7 +228,7 @@ Partial Module GlobalVariables
                 Dim fieldtext As String = ""
                 If ThisConnection.UseDataDictionary Then
                     Dim filetoimport As String = ""
-                    filetoimport = row("COLUMN_NAME").Value
+                    filetoimport = CStr(row("COLUMN_NAME"))
 
                     If tn <> "F9210" Then
                         flength = GetPrecision(tn, filetoimport, cnn2, fieldtext)
@@ -273,12 +276,26 @@ Partial Module GlobalVariables
             Next
 
             Application.DoEvents()
+            CloseAdo(Nothing, cnn2)
 
             Return True
 
         Catch ex As Exception
+            CloseAdo(rs, cnn)
+            CloseAdo(Nothing, cnn2)
         End Try
     End Function
+
+    Private Sub CloseAdo(ByVal rs As ADODB.Recordset, ByVal cnn As ADODB.Connection)
+        Try
+            If Not rs Is Nothing AndAlso rs.State <> ADODB.ObjectStateEnum.adStateClosed Then rs.Close()
+        Catch
+        End Try
+        Try
+            If Not cnn Is Nothing AndAlso cnn.State <> ADODB.ObjectStateEnum.adStateClosed Then cnn.Close()
+        Catch
+        End Try
+    End Sub
 
 
 End Module
