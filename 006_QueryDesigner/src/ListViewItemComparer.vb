@@ -40,8 +40,8 @@ Public Class ListViewItemComparer
         ' numbers, then dates, then text, so text that passes both tests compares as a number.
         If order = SortOrder.Ascending Then
             If IsNumeric(itemX) And IsNumeric(itemY) Then
-                Dim numberValue As Integer = CInt(itemX)
-                returnVal = numberValue.CompareTo(CInt(itemY))
+                Dim numberValue As Double = CDbl(itemX)
+                returnVal = numberValue.CompareTo(CDbl(itemY))
             ElseIf IsDate(itemX) And IsDate(itemY) Then
                 returnVal = Date.Compare(CDate(itemX), CDate(itemY))
             Else
@@ -49,8 +49,8 @@ Public Class ListViewItemComparer
             End If
         Else
             If IsNumeric(itemX) And IsNumeric(itemY) Then
-                Dim numberValue As Integer = CInt(itemY)
-                returnVal = numberValue.CompareTo(CInt(itemX))
+                Dim numberValue As Double = CDbl(itemY)
+                returnVal = numberValue.CompareTo(CDbl(itemX))
             ElseIf IsDate(itemX) And IsDate(itemY) Then
                 returnVal = Date.Compare(CDate(itemY), CDate(itemX))
             Else
