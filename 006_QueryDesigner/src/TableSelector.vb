@@ -404,6 +404,11 @@ Public Class TableSelector
         ListBox1.Sorted = True
         ListBox1.EndUpdate()
         Me.Cursor = Cursors.Default
+        If Not ThisQuery.QDAvailTables Is Nothing Then
+            lbl_NumTables.Text = CStr(ThisQuery.QDAvailTables.GetUpperBound(0) + 1) + " Tables"
+        Else
+            lbl_NumTables.Text = "0 Tables"
+        End If
 
     End Sub
 
