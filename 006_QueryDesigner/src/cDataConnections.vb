@@ -39,13 +39,14 @@ Public Class cDataConnections
         End Try
     End Function
     Public Sub RemoveConnection(ByVal ID As String)
-        Dim n As Integer = 0
+        Dim n As Integer = -1
         Dim i As Integer = 0
         For i = 0 To Connections.GetUpperBound(0)
             If Connections(i).ID = ID Then
                 n = i
             End If
         Next
+        If n = -1 Then Exit Sub
         Dim nNew As Integer = 0
         Dim x As Integer = Connections.GetUpperBound(0)
         ' A single remaining entry leaves Connections as Nothing rather than an empty array,
@@ -319,18 +320,17 @@ Public Class cDataConnections
                     Case cDatabaseType.Oracle
                         If OracleDirect = True Then
                             ' Direct mode reads server, port, SID and credentials from
-                            ' GlobalVariables.ThisConnection rather than this instance, so the
-                            ' result depends on which connection is current. LibaryName holds
+                            ' this instance. LibaryName holds
                             ' the port here; a non-numeric value makes CType throw.
                             Dim builder = New CoreLab.Oracle.OracleConnectionStringBuilder()
                             builder.Direct = True
-                            builder.Server = GlobalVariables.ThisConnection.ServerName
-                            builder.Port = CType(GlobalVariables.ThisConnection.LibaryName, Integer)
-                            builder.Sid = GlobalVariables.ThisConnection.DatabaseName
-                            builder.UserId = GlobalVariables.ThisConnection.UserName
-                            builder.Password = GlobalVariables.ThisConnection.Password
-                            builder.UserId = GlobalVariables.ThisConnection.UserName
-                            builder.Password = GlobalVariables.ThisConnection.Password
+                            builder.Server = ServerName
+                            builder.Port = CType(LibaryName, Integer)
+                            builder.Sid = DatabaseName
+                            builder.UserId = UserName
+                            builder.Password = Password
+                            builder.UserId = UserName
+                            builder.Password = Password
                             builder.MaxPoolSize = 150
                             builder.ConnectionTimeout = 30
                             Return builder.ConnectionString
