@@ -185,7 +185,7 @@ Public Class cExqlINIFile
             ProxyUsername = objIniFile.GetString("MiscSettings", "ProxyUsername", "")
             ProxyPassword = objIniFile.GetString("MiscSettings", "ProxyPassword", "")
             OnlineTimeout = objIniFile.GetString("MiscSettings", "OnlineTimeout", "")
-            If OnlineTimeout Is Nothing Then OnlineTimeout = "5"
+            If String.IsNullOrEmpty(OnlineTimeout) Then OnlineTimeout = "5"
 
         Catch Ex As Exception
             MsgBox("Error loading from INI File " & Ex.Message, , "Error loading INI File")
