@@ -63,8 +63,9 @@ Public Class AS400Login
 			Me.cbo_DatabaseLibName.Items.Add(RTrim$(LTrim$(arrLibs(inta))))
 		Next
 
-		' Split always yields at least one item, so index 0 exists.
-		Me.cbo_DatabaseLibName.SelectedIndex = 0
+		' Split always yields at least one item, so index 0 exists. The saved library is reselected
+		' when it is in the list; otherwise the first library is shown.
+		Me.cbo_DatabaseLibName.SelectedIndex = Math.Max(0, Me.cbo_DatabaseLibName.Items.IndexOf(Trim(frm.ThisConnection.LibaryName)))
 
 	End Sub
 	Private Sub btn_stdLogin_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_stdLogin.Click
