@@ -109,7 +109,7 @@ Partial Public Class EXQLAction
                 GlobalDefResults.AddToErrorLog(ExqlINI.InstalledPath, " BUILD Detail List -SQL Connection Stringfrom Catalog  " & If(String.IsNullOrEmpty(BuildConnection), "(empty)", "(set)"), TraceEventType.Information)
             End If
 
-            If BuildConnection.Length = 0 Then
+            If String.IsNullOrEmpty(BuildConnection) Then
                 MsgBox("The connection String in the Catalog is missing!")
                 Msg = "The connection String in the Catalog is missing!"
                 Return Msg
@@ -144,6 +144,7 @@ Partial Public Class EXQLAction
                 If ConnectionStringCol(I).ConnectionName = BuildConnectionName Then
                     NewConnection = False
                     ThisConnection = ConnectionStringCol(I)
+                    ValidLogin = True
                     If ExqlINI.Debug Then GlobalDefResults.AddToErrorLog(ExqlINI.InstalledPath, " BUILD Detail List -Found Connection Already Cached", TraceEventType.Information)
                 End If
             Next
@@ -201,6 +202,7 @@ Partial Public Class EXQLAction
 
                             Catch ex As Exception
                                 My.Application.Log.WriteException(ex, TraceEventType.Error, vbCrLf & ex.StackTrace)
+                                Throw
                             End Try
 
                         Case ExqlAction.ConnectionType.iSeriesNET
@@ -232,7 +234,12 @@ Partial Public Class EXQLAction
 
                             ThisConnection.OLEDB_CN = New System.Data.OleDb.OleDbConnection()
                             ThisConnection.OLEDB_CN.ConnectionString = ThisConnection.connectionstring
-                            ThisConnection.OLEDB_CN.Open()
+                            Try
+                                ThisConnection.OLEDB_CN.Open()
+                            Catch
+                                ThisConnection.ADODB_CN.Close()
+                                Throw
+                            End Try
                         Case ExqlAction.ConnectionType.SQLServer
                             ThisConnection.SQL_CN = New System.Data.SqlClient.SqlConnection()
                             ThisConnection.SQL_CN.ConnectionString = ThisConnection.connectionstring
@@ -401,7 +408,7 @@ Partial Public Class EXQLAction
                         If ExqlINI.Debug Then GlobalDefResults.AddToErrorLog(ExqlINI.InstalledPath, "Error in App Security in use NewSQL=  " & BuildDetailSQL, TraceEventType.Information)
                     Catch ex As Exception
                         If ExqlINI.Debug Then GlobalDefResults.AddToErrorLog(ExqlINI.InstalledPath, "Error in App Security in use NewSQL=  " & BuildDetailSQL, TraceEventType.Information)
-                        Exit Function
+                        Throw
                     End Try
 
                 End If
@@ -456,7 +463,7 @@ Partial Public Class EXQLAction
                     Dim tmpRS As New ADODB.Recordset
 
                     If passRecLimit > 0 Then
-                        passSQL = passSQL.Replace("SELECT", "SELECT TOP " & passRecLimit & " ")
+                        passSQL = New System.Text.RegularExpressions.Regex("\bSELECT\b", System.Text.RegularExpressions.RegexOptions.IgnoreCase).Replace(passSQL, "SELECT TOP " & passRecLimit & " ", 1)
                     End If
                     Dim DA As New ADODB.RecordsetAdapter
                     tmpRS.Open(passSQL, ThisConnection.ADODB_CN, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockReadOnly, ADODB.CommandTypeEnum.adCmdText)
@@ -474,11 +481,11 @@ Partial Public Class EXQLAction
                     Dim tmpRS As New ADODB.Recordset
                     If passRecLimit > 0 Then
                         If ThisConnection.ConnSyntax = cSyntaxType.DB2 Then
-                            passSQL = passSQL.Replace("SELECT", "SELECT TOP " & passRecLimit & " ")
+                            passSQL = passSQL & " FETCH FIRST " & passRecLimit & " ROWS ONLY"
                         Else
                             Select Case ThisConnection.ConnSyntax
                                 Case cSyntaxType.SQLServer
-                                    passSQL = passSQL.Replace("SELECT", "SELECT TOP " & passRecLimit & " ")
+                                    passSQL = New System.Text.RegularExpressions.Regex("\bSELECT\b", System.Text.RegularExpressions.RegexOptions.IgnoreCase).Replace(passSQL, "SELECT TOP " & passRecLimit & " ", 1)
                                 Case cSyntaxType.DB2
                                     passSQL = passSQL & " FETCH FIRST " & passRecLimit & " ROWS ONLY"
                                 Case cSyntaxType.Oracle
@@ -610,7 +617,6 @@ Partial Public Class EXQLAction
                                     End If
                                 End If
                             Else
-                                oRow(tmpCol) = Global.System.String.Empty
                                 NewRow(tmpCol) = Global.System.String.Empty
                             End If
 
@@ -620,6 +626,8 @@ Partial Public Class EXQLAction
                     newTable = Nothing
                 Catch ex As Exception
                     MsgBox("There is an error in the SQL Statement, " & vbCrLf & ex.Message, , "Error in SQL")
+                    LogMessage &= "Error executing SQL against iSeries ODBC " & ex.Message & vbCrLf
+                    Return LogMessage
                 End Try
             Case ExqlAction.ConnectionType.iSeriesNET
 
@@ -685,7 +693,6 @@ Partial Public Class EXQLAction
                                     End If
                                 End If
                             Else
-                                oRow(tmpCol) = Global.System.String.Empty
                                 NewRow(tmpCol) = Global.System.String.Empty
                             End If
 
@@ -695,6 +702,8 @@ Partial Public Class EXQLAction
                     newTable = Nothing
                 Catch ex As Exception
                     MsgBox("There is an error in the SQL Statement, " & vbCrLf & ex.Message, , "Error in SQL")
+                    LogMessage &= "Error executing SQL against iSeries " & ex.Message & vbCrLf
+                    Return LogMessage
                 End Try
             Case ExqlAction.ConnectionType.Oracle
                 If ThisConnection.OracleDirect Then
@@ -714,6 +723,8 @@ Partial Public Class EXQLAction
                         newTable = Nothing
                     Catch ex As Exception
                         MsgBox("There is an error in the SQL Statement, " & vbCrLf & ex.Message, , "Error in SQL")
+                        LogMessage &= "Error executing SQL against Oracle " & ex.Message & vbCrLf
+                        Return LogMessage
                     End Try
                 Else
                     Try
@@ -732,6 +743,8 @@ Partial Public Class EXQLAction
                         newTable = Nothing
                     Catch ex As Exception
                         MsgBox("There is an error in the SQL Statement, " & vbCrLf & ex.Message, , "Error in SQL")
+                        LogMessage &= "Error executing SQL against Oracle " & ex.Message & vbCrLf
+                        Return LogMessage
                     End Try
                 End If
             Case ExqlAction.ConnectionType.AS400
@@ -754,6 +767,7 @@ Partial Public Class EXQLAction
 
                     passRS.Open(passSQL, ThisConnection.ADODB_CN, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockReadOnly, ADODB.CommandTypeEnum.adCmdText)
                     iDA.Fill(newTable, passRS)
+                    passRS.Close()
                     Dim colLen As Integer = newTable.Columns.Count
                     Dim tmpColDef As Integer = 0
                     Dim uniquecount As Integer = 0
@@ -777,7 +791,11 @@ Partial Public Class EXQLAction
                             If Not oRow(tmpCol) Is DBNull.Value Then
                                 conType = oRow(tmpCol).GetType
                                 If conType.HasElementType Then
-                                    NewRow(tmpCol) = CStr(oRow(tmpCol))
+                                    Try
+                                        NewRow(tmpCol) = CStr(oRow(tmpCol))
+                                    Catch ex As Exception
+                                        NewRow(tmpCol) = "Error Byte Data"
+                                    End Try
                                 Else
                                     If conType.FullName = "System.Decimal" Then
                                         tmpNew = oRow(tmpCol)
@@ -788,7 +806,6 @@ Partial Public Class EXQLAction
                                     End If
                                 End If
                             Else
-                                oRow(tmpCol) = Global.System.String.Empty
                                 NewRow(tmpCol) = Global.System.String.Empty
                             End If
                         Next
@@ -797,9 +814,9 @@ Partial Public Class EXQLAction
                     newTable = Nothing
                     iDA = Nothing
                 Catch ex As Exception
-                    If Not passACN.State = ADODB.ObjectStateEnum.adStateClosed Then
+                    If Not passRS.State = ADODB.ObjectStateEnum.adStateClosed Then
+                        passRS.Close()
                         passRS = Nothing
-                        passACN.Close()
                     End If
 
                     LogMessage &= "Error executing SQL against iSeries/AS400 " & ex.Message & vbCrLf
@@ -818,7 +835,7 @@ Partial Public Class EXQLAction
             If File.Exists(exdfile) = True Then
                 File.Delete(exdfile)
             End If
-            Dim newfile As StreamWriter = New StreamWriter(exdfile)
+            Using newfile As StreamWriter = New StreamWriter(exdfile)
             For X = 0 To tmpdt.Columns.Count - 1
                 newfile.Write(tmpdt.Columns(X).ColumnName)
                 newfile.Write("|")
@@ -836,6 +853,7 @@ Partial Public Class EXQLAction
                 newfile.WriteLine()
             Next
             newfile.Close()
+            End Using
             LogMessage = exdfile
         Catch ex As Exception
             LogMessage &= "Error  writing results to text file." & ex.Message & vbCrLf
