@@ -227,9 +227,9 @@ Partial Public Class EXQLAction
                         Dim tmpConnection As Integer = TheseConnections.AddConnection()
                         rowsadded += 1
                         TheseConnections.Connections(tmpConnection).Name = dr("ConnectionName")
-                        TheseConnections.Connections(tmpConnection).UserName = dr("UserID")
-                        TheseConnections.Connections(tmpConnection).Password = dr("UserPW")
-                        TheseConnections.Connections(tmpConnection).DatabasePassword = dr("DatabasePW")
+                        TheseConnections.Connections(tmpConnection).UserName = dr("UserID").ToString()
+                        TheseConnections.Connections(tmpConnection).Password = dr("UserPW").ToString()
+                        TheseConnections.Connections(tmpConnection).DatabasePassword = dr("DatabasePW").ToString()
                         ' Only the exact value "Y" turns Prompt on. Any other value leaves it off.
                         If dr("Prompt") = "Y" Then
                             TheseConnections.Connections(tmpConnection).Prompt = True
@@ -283,10 +283,9 @@ Partial Public Class EXQLAction
             Dim mySerializer As New XmlSerializer(GetType(EDAdHoc))
 
             ' StreamWriter replaces the whole file with the serialized list.
-            Dim myFileStream As New StreamWriter(filename)
-            mySerializer.Serialize(myFileStream, TheseAdhocs)
-            myFileStream.Close()
-            myFileStream = Nothing
+            Using myFileStream As New StreamWriter(filename)
+                mySerializer.Serialize(myFileStream, TheseAdhocs)
+            End Using
         Catch ex As Exception
             MsgBox("Error saving adhocs to XML File" & ex.Message, MsgBoxStyle.OkOnly, "XML Error")
         End Try
@@ -300,8 +299,11 @@ Partial Public Class EXQLAction
             ' TheseAdhocs as it was.
             If File.Exists(filename) Then
                 Dim myFileStream As New FileStream(filename, FileMode.Open, FileAccess.Read)
-                TheseAdhocs = MySerializer.Deserialize(myFileStream)
-                myFileStream.Close()
+                Try
+                    TheseAdhocs = MySerializer.Deserialize(myFileStream)
+                Finally
+                    myFileStream.Close()
+                End Try
             Else
                 TheseAdhocs = New EDAdHoc
             End If
@@ -372,10 +374,9 @@ Partial Public Class EXQLAction
             Dim mySerializer As New XmlSerializer(GetType(cDataConnections))
 
             ' The whole file is overwritten with the current TheseConnections.
-            Dim myFileStream As New StreamWriter(filename)
-            mySerializer.Serialize(myFileStream, TheseConnections)
-            myFileStream.Close()
-            myFileStream = Nothing
+            Using myFileStream As New StreamWriter(filename)
+                mySerializer.Serialize(myFileStream, TheseConnections)
+            End Using
         Catch ex As Exception
             MsgBox("Error saving connections to XML File" & ex.Message, MsgBoxStyle.OkOnly, "XML Error")
         End Try
@@ -391,8 +392,11 @@ Partial Public Class EXQLAction
             Dim MySerializer As New XmlSerializer(GetType(cDataConnections))
             If File.Exists(filename) Then
                 Dim myFileStream As New FileStream(filename, FileMode.Open, FileAccess.Read)
-                TheseConnections = MySerializer.Deserialize(myFileStream)
-                myFileStream.Close()
+                Try
+                    TheseConnections = MySerializer.Deserialize(myFileStream)
+                Finally
+                    myFileStream.Close()
+                End Try
             Else
                 ' With no file, an empty collection is used. A deserialize error is only logged
                 ' and leaves TheseConnections as it was.
@@ -434,8 +438,12 @@ Partial Public Class EXQLAction
             If ExqlINI.debug Then
                 AddtoEventLog("GetQueryFromXML: Deserializing file: " & filename)
             End If
-            Dim tmpQuery As QDQuery = MySerilizer.Deserialize(myfilestream)
-            myfilestream.Close()
+            Dim tmpQuery As QDQuery = Nothing
+            Try
+                tmpQuery = MySerilizer.Deserialize(myfilestream)
+            Finally
+                myfilestream.Close()
+            End Try
             If ExqlINI.debug Then
                 AddtoEventLog("GetQueryFromXML: Stream Closed")
             End If
