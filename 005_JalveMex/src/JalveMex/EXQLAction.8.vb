@@ -103,7 +103,7 @@ Partial Public Class EXQLAction
             myProcess.Start()
             If ExqlINI.Debug Then AddToErrorLog(ExqlINI.InstalledPath, "ShellExternalProgram> ShellExternalProgram Done ****", TraceEventType.Information)
         Catch ex As Exception
-            GlobalDefResults.AddToErrorLog("frm_SelectAdHoc:ShellExternalProgram> " & ex.Message & ", " & ex.StackTrace, CStr(2), TraceEventType.Information)
+            GlobalDefResults.AddToErrorLog("", "frm_SelectAdHoc:ShellExternalProgram> " & ex.Message & ", " & ex.StackTrace, TraceEventType.Information)
         End Try
     End Sub
     Public Sub QueryDatabase(ByVal QuerySource As ConnectionType, ByVal ConnectionString As String, ByVal SQLText As String, ByVal NumberOfRecords As Integer, ByVal tConnectionName As String, Optional ByVal WebAddress As String = "", Optional ByVal QName As String = "", Optional ByVal AsDialog As Boolean = False, Optional ByVal SAP_objZLanriDex As Object = Nothing, Optional ByVal SAP_SAPFunctions As Object = Nothing)
@@ -194,7 +194,12 @@ Partial Public Class EXQLAction
                                 ' from the same connection string.
                                 ThisConnection.OLEDB_CN = New OleDbConnection
                                 ThisConnection.OLEDB_CN.ConnectionString = ThisConnection.connectionstring
-                                ThisConnection.OLEDB_CN.Open()
+                                Try
+                                    ThisConnection.OLEDB_CN.Open()
+                                Catch
+                                    ThisConnection.ADODB_CN.Close()
+                                    Throw
+                                End Try
 
                             Case ConnectionType.iSeriesNET
                                 ThisConnection.iSeriesNET_CN = New OdbcConnection
@@ -209,12 +214,22 @@ Partial Public Class EXQLAction
                                     ThisConnection.Corelab_Oracle_cn = New CoreLab.Oracle.OracleConnection
                                     ThisConnection.Corelab_Oracle_cn.ConnectionString = ThisConnection.connectionstring
                                     ThisConnection.Corelab_Oracle_cn.Open()
-                                    RunPostConnectionSQL()
+                                    Try
+                                        RunPostConnectionSQL()
+                                    Catch
+                                        ThisConnection.Corelab_Oracle_cn.Close()
+                                        Throw
+                                    End Try
                                 Else
                                     ThisConnection.OracleNet = New OracleClient.OracleConnection
                                     ThisConnection.OracleNet.ConnectionString = ThisConnection.connectionstring
                                     ThisConnection.OracleNet.Open()
-                                    RunPostConnectionSQL()
+                                    Try
+                                        RunPostConnectionSQL()
+                                    Catch
+                                        ThisConnection.OracleNet.Close()
+                                        Throw
+                                    End Try
                                 End If
                             Case ConnectionType.SQLServer
                                 ThisConnection.SQL_CN = New SqlConnection
@@ -428,8 +443,8 @@ Partial Public Class EXQLAction
 
             Case ConnectionType.AS400
                 Dim connection As New ADODB.Connection
+                Dim rs As New ADODB.Recordset
                 Try
-                    Dim rs As New ADODB.Recordset
                     Dim rs1 As New ADODB.Recordset, InLib1 As String, command As New ADODB.Command
                     If connection.State = ADODB.ObjectStateEnum.adStateClosed Then
                         connection.CursorLocation = CursorLocationEnum.adUseServer
@@ -446,7 +461,7 @@ Partial Public Class EXQLAction
                             ' Only TABLE and VIEW rows are listed. Aliases, synonyms and system
                             ' tables are skipped.
                             If UCase(rs.Fields("TABLE_TYPE").Value) = "TABLE" Or UCase(rs.Fields("TABLE_TYPE").Value) = "VIEW" Then
-                                AddAvailTable(AvailTables, CStr(rs.Fields("TABLE_NAME").Value), CStr(rs.Fields("DESCRIPTION").Value))
+                                AddAvailTable(AvailTables, CStr(rs.Fields("TABLE_NAME").Value), If(IsDBNull(rs.Fields("DESCRIPTION").Value), "", CStr(rs.Fields("DESCRIPTION").Value)))
                                 rSys = rSys + 1
                             End If
 
@@ -456,7 +471,8 @@ Partial Public Class EXQLAction
                         connection.Close()
                     End If
                 Catch ex As Exception
-
+                    If rs IsNot Nothing AndAlso rs.State = ADODB.ObjectStateEnum.adStateOpen Then rs.Close()
+                    If connection.State = ADODB.ObjectStateEnum.adStateOpen Then connection.Close()
                 End Try
 
             Case ConnectionType.SystemDSN
@@ -484,6 +500,8 @@ Partial Public Class EXQLAction
                     recordset.Close()
                     SQLConnection.Close()
                 Catch ex As Exception
+                    If recordset IsNot Nothing AndAlso recordset.State = ADODB.ObjectStateEnum.adStateOpen Then recordset.Close()
+                    If SQLConnection.State = ADODB.ObjectStateEnum.adStateOpen Then SQLConnection.Close()
                 End Try
         End Select
 
