@@ -364,6 +364,7 @@ Partial Public Class EXQLAction
 
         Dim frmSettingsNew As New frmSettings(Me)
         frmSettingsNew.ShowDialog()
+        frmSettingsNew.Dispose()
 
 
         tempSSPersonalSettings = GlobalDefResults.SSPersonalIni
@@ -384,6 +385,7 @@ Partial Public Class EXQLAction
     Sub ED_ShowSettings()
         Dim frmSettingsNew As New frmSettings(Me)
         frmSettingsNew.ShowDialog()
+        frmSettingsNew.Dispose()
 
 
         tempSSPersonalSettings = GlobalDefResults.SSPersonalIni
@@ -580,10 +582,11 @@ Partial Public Class EXQLAction
     End Function
 
     Function EvaluateSegment(ByVal SegmentValue As String) As String
-        ' Returns Nothing when the segment has no "*", so callers must handle a Nothing result.
+        ' Returns the segment unchanged when it has no "*".
         If Not SegmentValue.IndexOf("*") < 0 Then
             Return SegmentValue.Replace("*", "%")
         End If
+        Return SegmentValue
     End Function
 
     Function GetThisQuery(ByVal QueryFileName As String, Optional ByVal FromDesigner As Boolean = False) As QDQuery
@@ -607,8 +610,12 @@ Partial Public Class EXQLAction
             ' caught here and reaches the caller.
             readstream = New System.IO.FileStream(EDQSource, IO.FileMode.Open, IO.FileAccess.Read)
 
-            Dim tempEDQ As QDQuery = CType(myXmlSerializer.Deserialize(readstream), QDQuery)
-            readstream.Close()
+            Dim tempEDQ As QDQuery
+            Try
+                tempEDQ = CType(myXmlSerializer.Deserialize(readstream), QDQuery)
+            Finally
+                readstream.Close()
+            End Try
 
             Dim IndexPlacetogo As Integer = GetIndexOfQuery(QueryFileName)
 
