@@ -372,8 +372,7 @@ Public Class frmSelectdataItem
                                     End If
                                 End If
                             Else
-                                tamprow(colIndex) = ""
-                                mydta(colIndex) = ""
+                                mydta(colIndex) = DBNull.Value
                             End If
                         Next
                         ThisDT.Rows.Add(mydta)
@@ -431,8 +430,7 @@ Public Class frmSelectdataItem
                                     End If
                                 End If
                             Else
-                                tamprow(colIndex) = ""
-                                mydta(colIndex) = ""
+                                mydta(colIndex) = DBNull.Value
                             End If
                         Next
                         ThisDT.Rows.Add(mydta)
@@ -443,7 +441,7 @@ Public Class frmSelectdataItem
                     Me.Cursor = System.Windows.Forms.Cursors.Default
                     Exit Sub
                 ' This branch and the two iSeries branches have no inner Try. Any error other than
-                ' a thread abort leaves RunQuery uncaught and reaches the Load handler.
+                ' a thread abort is caught by the general Catch at the end of RunQuery.
                 Case ConnectionType.Oracle
                     ' Oracle results are filled straight into ThisDT with no per-value conversion,
                     ' so decimals and byte arrays keep their provider types here.
@@ -518,8 +516,7 @@ Public Class frmSelectdataItem
                                         End If
                                     End If
                                 Else
-                                    tamprow(colIndex) = ""
-                                    mydta(colIndex) = ""
+                                    mydta(colIndex) = DBNull.Value
                                 End If
                             Next
                             ThisDT.Rows.Add(mydta)
@@ -530,9 +527,9 @@ Public Class frmSelectdataItem
                         Me.Cursor = System.Windows.Forms.Cursors.Default
                         Exit Sub
                     Catch ex As Exception
-                        If tmpAdodb_CN.State <> ADODB.ObjectStateEnum.adStateClosed Then
+                        If tmpAdodb_RS.State <> ADODB.ObjectStateEnum.adStateClosed Then
+                            tmpAdodb_RS.Close()
                             tmpAdodb_RS = Nothing
-                            tmpAdodb_CN.Close()
                         End If
                         If ex.Message = "Thread was being aborted." Then
                             'DO NOTHING
@@ -547,6 +544,9 @@ Public Class frmSelectdataItem
         Catch ex As Threading.ThreadAbortException
             System.Threading.Thread.ResetAbort()
             Me.Close()
+        Catch ex As Exception
+            Me.Cursor = System.Windows.Forms.Cursors.Default
+            MsgBox("There is an error in the SQL Statement, " & ex.Message, MsgBoxStyle.OkOnly, "Error in SQL")
         End Try
 
     End Sub
@@ -612,11 +612,10 @@ Public Class frmSelectdataItem
         End Try
         RunQuery()
         isText = False
-        If ThisDT.Rows IsNot Nothing Then
+        If ThisDT.Rows IsNot Nothing AndAlso ThisDT.Columns.Count > 0 Then
 
             ' Only String and Byte() column types mark the values as text; the repeated String
-            ' labels add nothing. ThisDT must have at least one column here, because a failed
-            ' query leaves it with none and Columns(0) throws.
+            ' labels add nothing. A failed query leaves ThisDT with no columns, so it is skipped.
             Select Case ThisDT.Columns(0).DataType.FullName
                 Case "System.String"
                     isText = True
@@ -633,7 +632,7 @@ Public Class frmSelectdataItem
             End Select
         End If
         ' Any array type in column 0, not only Byte(), is treated as text.
-        If ThisDT.Columns(0).DataType.HasElementType = True Then
+        If ThisDT.Columns.Count > 0 AndAlso ThisDT.Columns(0).DataType.HasElementType = True Then
             isText = True
         End If
         LoadCombo()
@@ -716,7 +715,7 @@ Public Class frmSelectdataItem
 
 
     ''' <summary>
-    ''' CutPasteFixEnd is reached only on the success path. An exception leaves without calling it.
+    ''' CutPasteFixEnd is called on the success path and in the Catch.
     ''' </summary>
     Private Sub btn_SquareBracket_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_SquareBracket.Click
         CutPasteFixStart(tmpinifile.CutAndPasteEnglishLocale)
@@ -744,6 +743,7 @@ Public Class frmSelectdataItem
             Me.Close()
         Catch ex As Exception
             frm.gSelectedVal = ""
+            CutPasteFixEnd(tmpinifile.CutAndPasteEnglishLocale)
             Me.Close()
             'make them start over
         End Try
@@ -757,9 +757,9 @@ Public Class frmSelectdataItem
             Dim anyone As Object
             If Not (ListView1.SelectedItems Is Nothing) Then
                 If isText Then
-                    ' Answering No leaves the dialog open with gSelectedVal unchanged and
-                    ' CutPasteFixEnd not called.
+                    ' Answering No leaves the dialog open with gSelectedVal unchanged.
                     If MsgBox("Value(s) appear to be text, continue with IN(a,b,c) format?", MsgBoxStyle.YesNo, "Check format of IN list") = MsgBoxResult.No Then
+                        CutPasteFixEnd(tmpinifile.CutAndPasteEnglishLocale)
                         Exit Sub
                     End If
                 End If
@@ -782,6 +782,7 @@ Public Class frmSelectdataItem
             Me.Close()
         Catch ex As Exception
             frm.gSelectedVal = ""
+            CutPasteFixEnd(tmpinifile.CutAndPasteEnglishLocale)
             Me.Close()
             'make them start over
         End Try
@@ -799,9 +800,9 @@ Public Class frmSelectdataItem
             If Not (ListView1.SelectedItems Is Nothing) Then
 
                 If Not isText Then
-                    ' Answering No leaves the dialog open with gSelectedVal unchanged and
-                    ' CutPasteFixEnd not called.
+                    ' Answering No leaves the dialog open with gSelectedVal unchanged.
                     If MsgBox("Value(s) appear to be numeric continue with IN('1','2','3') format?", MsgBoxStyle.YesNo, "Check format of IN list") = MsgBoxResult.No Then
+                        CutPasteFixEnd(tmpinifile.CutAndPasteEnglishLocale)
                         Exit Sub
                     End If
                 End If
@@ -823,6 +824,7 @@ Public Class frmSelectdataItem
             Me.Close()
         Catch ex As Exception
             frm.gSelectedVal = ""
+            CutPasteFixEnd(tmpinifile.CutAndPasteEnglishLocale)
             Me.Close()
             'make them start over
         End Try
