@@ -71,6 +71,9 @@ Public Class frmWebPage
         ptr_IPI, _
         Marshal.SizeOf(struct_IPI))
         Debug.WriteLine(B_Return.ToString)
+        Marshal.FreeCoTaskMem(ptr_IPI)
+        Marshal.FreeHGlobal(struct_IPI.proxy)
+        Marshal.FreeHGlobal(struct_IPI.proxyBypass)
     End Sub
 
 
