@@ -12,8 +12,11 @@ Partial Module GlobalVariables
             If System.IO.File.Exists(filename) Then
 
                 objFileStream = New System.IO.FileStream(filename, System.IO.FileMode.Open)
-                TheseConnections = CType(objXmlSerialize.Deserialize(objFileStream), cDataConnections)
-                objFileStream.Close()
+                Try
+                    TheseConnections = CType(objXmlSerialize.Deserialize(objFileStream), cDataConnections)
+                Finally
+                    objFileStream.Close()
+                End Try
 
             Else
 
