@@ -75,6 +75,8 @@ Public Class SplashScreen2009
                 Exit For
             End If
         Next
+        objItems.Dispose()
+        objWMISearch.Dispose()
         Catch ex As Exception
         End Try
 
