@@ -232,14 +232,7 @@ Partial Public Class EXQLAction
                             ThisConnection.ADODB_CN.ConnectionString = ThisConnection.connectionstring
                             ThisConnection.ADODB_CN.Open()
 
-                            ThisConnection.OLEDB_CN = New System.Data.OleDb.OleDbConnection()
-                            ThisConnection.OLEDB_CN.ConnectionString = ThisConnection.connectionstring
-                            Try
-                                ThisConnection.OLEDB_CN.Open()
-                            Catch
-                                ThisConnection.ADODB_CN.Close()
-                                Throw
-                            End Try
+                            ThisConnection.OpenOleDbBesideAdodb()
                         Case ExqlAction.ConnectionType.SQLServer
                             ThisConnection.SQL_CN = New System.Data.SqlClient.SqlConnection()
                             ThisConnection.SQL_CN.ConnectionString = ThisConnection.connectionstring

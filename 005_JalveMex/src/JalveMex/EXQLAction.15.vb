@@ -75,14 +75,7 @@ Partial Public Class EXQLAction
                             ThisConnection.ADODB_CN.Open()
                             ' The AS400 type opens both an ADODB and an OleDb connection with the
                             ' same string.
-                            ThisConnection.OLEDB_CN = New System.Data.OleDb.OleDbConnection
-                            ThisConnection.OLEDB_CN.ConnectionString = ThisConnection.connectionstring
-                            Try
-                                ThisConnection.OLEDB_CN.Open()
-                            Catch
-                                ThisConnection.ADODB_CN.Close()
-                                Throw
-                            End Try
+                            ThisConnection.OpenOleDbBesideAdodb()
                         Case ConnectionType.SQLServer
                             ThisConnection.SQL_CN = New System.Data.SqlClient.SqlConnection
                             ThisConnection.SQL_CN.ConnectionString = ThisConnection.connectionstring

@@ -192,14 +192,7 @@ Partial Public Class EXQLAction
 
                                 ' SystemDSN keeps two open connections, ADODB and OLE DB, built
                                 ' from the same connection string.
-                                ThisConnection.OLEDB_CN = New OleDbConnection
-                                ThisConnection.OLEDB_CN.ConnectionString = ThisConnection.connectionstring
-                                Try
-                                    ThisConnection.OLEDB_CN.Open()
-                                Catch
-                                    ThisConnection.ADODB_CN.Close()
-                                    Throw
-                                End Try
+                                ThisConnection.OpenOleDbBesideAdodb()
 
                             Case ConnectionType.iSeriesNET
                                 ThisConnection.iSeriesNET_CN = New OdbcConnection

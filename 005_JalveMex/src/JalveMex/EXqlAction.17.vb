@@ -58,6 +58,17 @@ Partial Public Class EXQLAction
         Public Prompt As Boolean
         Public PreExecSQL As String
         Public OracleDirect As Boolean
+        ' AS400 opens an OleDb connection beside its open ADODB one; if that fails, the ADODB one is closed too.
+        Public Sub OpenOleDbBesideAdodb()
+            OLEDB_CN = New OleDbConnection
+            OLEDB_CN.ConnectionString = connectionstring
+            Try
+                OLEDB_CN.Open()
+            Catch
+                ADODB_CN.Close()
+                Throw
+            End Try
+        End Sub
     End Class
 
     Public Class cls_QueryCollection
