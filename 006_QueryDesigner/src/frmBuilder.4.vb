@@ -364,7 +364,7 @@ Partial Public Class frmBuilder
                             tablename = TN
                             ExpText = ExpText & " TO_DATE( " & tablename & "." & FN & " ,'YYYYDDD') " & vbCrLf
                         Else
-                            ExpText = ExpText & " TO_DATE( fieldname + 1900000,'YYYYDDD') " & vbCrLf
+                            ExpText = ExpText & " TO_DATE( fieldname ,'YYYYDDD') " & vbCrLf
                         End If
                     End If
                 Else
@@ -377,7 +377,7 @@ Partial Public Class frmBuilder
                         tablename = TN
                         ExpText = ExpText & " TO_DATE( " & tablename & "." & FN & " ,'YYYYDDD') " & vbCrLf
                     Else
-                        ExpText = ExpText & " TO_DATE( fieldname + 1900000,'YYYYDDD') " & vbCrLf
+                        ExpText = ExpText & " TO_DATE( fieldname ,'YYYYDDD') " & vbCrLf
                     End If
                 End If
             Case "sb_DateJulian7SQL"
@@ -462,14 +462,14 @@ Partial Public Class frmBuilder
                         ' Same two-digit-year pivot as sb_DateJulian; zero or negative values give
                         ' the base value 19000101.
                         ExpText = ExpText & "CASE WHEN  " & currentParamID & " > 0 THEN " & vbCrLf
-                        ExpText = ExpText & "  CONVERT(DATETIME, TRIM( CONVERT(CHAR, " & vbCrLf
-                        ExpText = ExpText & "  CASE WHEN CONVERT(INT,(SUBSTRING(CHAR( " & currentParamID & " ),1,2))) >30 THEN  1900 + INT(SUBSTR(CHAR( " & currentParamID & " ),1,2)) " & vbCrLf
-                        ExpText = ExpText & "   ELSE 2000 + CONVERT(INT,(SUBSTRING(CHAR( " & currentParamID & " ),1,2))) " & vbCrLf
-                        ExpText = ExpText & "  END ) )  CONCAT " & vbCrLf
-                        ExpText = ExpText & "  SUBSTRING(CONVERT(CHAR,( " & currentParamID & " ),3,3)) " & vbCrLf
-                        ExpText = ExpText & "   ) " & vbCrLf
+                        ExpText = ExpText & "  DATEADD(d, CONVERT(INT,SUBSTRING(CONVERT(CHAR, " & currentParamID & " ),3,3)) -1, CONVERT(DATETIME, RTRIM( CONVERT(CHAR, " & vbCrLf
+                        ExpText = ExpText & "  CASE WHEN CONVERT(INT,(SUBSTRING(CONVERT(CHAR, " & currentParamID & " ),1,2))) >30 THEN  1900 + CONVERT(INT,(SUBSTRING(CONVERT(CHAR, " & currentParamID & " ),1,2))) " & vbCrLf
+                        ExpText = ExpText & "   ELSE 2000 + CONVERT(INT,(SUBSTRING(CONVERT(CHAR, " & currentParamID & " ),1,2))) " & vbCrLf
+                        ExpText = ExpText & "  END ) )  + " & vbCrLf
+                        ExpText = ExpText & "  '0101' " & vbCrLf
+                        ExpText = ExpText & "   ) ) " & vbCrLf
                         ExpText = ExpText & "ELSE " & vbCrLf
-                        ExpText = ExpText & "  CONVERT(DATETIME,'19000101')) " & vbCrLf
+                        ExpText = ExpText & "  CONVERT(DATETIME,'19000101') " & vbCrLf
                         ExpText = ExpText & "End "
                     Else
                         'then alias
@@ -480,25 +480,25 @@ Partial Public Class frmBuilder
                             End If
                             tablename = TN
                             ExpText = ExpText & "CASE WHEN  " & tablename & "." & FN & " > 0 THEN " & vbCrLf
-                            ExpText = ExpText & "  CONVERT(DATETIME, TRIM( CONVERT(CHAR, " & vbCrLf
-                            ExpText = ExpText & "  CASE WHEN CONVERT(INT,(SUBSTRING(CHAR( " & tablename & "." & FN & " ),1,2))) >30 THEN  1900 + INT(SUBSTR(CHAR( " & tablename & "." & FN & " ),1,2)) " & vbCrLf
-                            ExpText = ExpText & "   ELSE 2000 + CONVERT(INT,(SUBSTRING(CHAR( " & tablename & "." & FN & " ),1,2))) " & vbCrLf
-                            ExpText = ExpText & "  END ) )  CONCAT " & vbCrLf
-                            ExpText = ExpText & "  SUBSTRING(CONVERT(CHAR,( " & tablename & "." & FN & " ),3,3)) " & vbCrLf
-                            ExpText = ExpText & "   ) " & vbCrLf
+                            ExpText = ExpText & "  DATEADD(d, CONVERT(INT,SUBSTRING(CONVERT(CHAR, " & tablename & "." & FN & " ),3,3)) -1, CONVERT(DATETIME, RTRIM( CONVERT(CHAR, " & vbCrLf
+                            ExpText = ExpText & "  CASE WHEN CONVERT(INT,(SUBSTRING(CONVERT(CHAR, " & tablename & "." & FN & " ),1,2))) >30 THEN  1900 + CONVERT(INT,(SUBSTRING(CONVERT(CHAR, " & tablename & "." & FN & " ),1,2))) " & vbCrLf
+                            ExpText = ExpText & "   ELSE 2000 + CONVERT(INT,(SUBSTRING(CONVERT(CHAR, " & tablename & "." & FN & " ),1,2))) " & vbCrLf
+                            ExpText = ExpText & "  END ) )  + " & vbCrLf
+                            ExpText = ExpText & "  '0101' " & vbCrLf
+                            ExpText = ExpText & "   ) ) " & vbCrLf
                             ExpText = ExpText & "ELSE " & vbCrLf
-                            ExpText = ExpText & "  CONVERT(DATETIME,'19000101')) " & vbCrLf
+                            ExpText = ExpText & "  CONVERT(DATETIME,'19000101') " & vbCrLf
                             ExpText = ExpText & "End "
                         Else
                             ExpText = ExpText & "CASE WHEN   fieldname  > 0 THEN " & vbCrLf
-                            ExpText = ExpText & "  CONVERT(DATETIME, TRIM( CONVERT(CHAR, " & vbCrLf
-                            ExpText = ExpText & "  CASE WHEN CONVERT(INT,(SUBSTRING(CHAR(  fieldname  ),1,2))) >30 THEN  1900 + INT(SUBSTR(CHAR(  fieldname  ),1,2)) " & vbCrLf
-                            ExpText = ExpText & "   ELSE 2000 + CONVERT(INT,(SUBSTRING(CHAR(  fieldname  ),1,2))) " & vbCrLf
-                            ExpText = ExpText & "  END ) )  CONCAT " & vbCrLf
-                            ExpText = ExpText & "  SUBSTRING(CONVERT(CHAR,(  fieldname  ),3,3)) " & vbCrLf
-                            ExpText = ExpText & "   ) " & vbCrLf
+                            ExpText = ExpText & "  DATEADD(d, CONVERT(INT,SUBSTRING(CONVERT(CHAR,  fieldname  ),3,3)) -1, CONVERT(DATETIME, RTRIM( CONVERT(CHAR, " & vbCrLf
+                            ExpText = ExpText & "  CASE WHEN CONVERT(INT,(SUBSTRING(CONVERT(CHAR,  fieldname  ),1,2))) >30 THEN  1900 + CONVERT(INT,(SUBSTRING(CONVERT(CHAR,  fieldname  ),1,2))) " & vbCrLf
+                            ExpText = ExpText & "   ELSE 2000 + CONVERT(INT,(SUBSTRING(CONVERT(CHAR,  fieldname  ),1,2))) " & vbCrLf
+                            ExpText = ExpText & "  END ) )  + " & vbCrLf
+                            ExpText = ExpText & "  '0101' " & vbCrLf
+                            ExpText = ExpText & "   ) ) " & vbCrLf
                             ExpText = ExpText & "ELSE " & vbCrLf
-                            ExpText = ExpText & "  CONVERT(DATETIME,'19000101')) " & vbCrLf
+                            ExpText = ExpText & "  CONVERT(DATETIME,'19000101') " & vbCrLf
                             ExpText = ExpText & "End "
                         End If
                     End If
@@ -511,25 +511,25 @@ Partial Public Class frmBuilder
                         End If
                         tablename = TN
                         ExpText = ExpText & "CASE WHEN  " & tablename & "." & FN & " > 0 THEN " & vbCrLf
-                        ExpText = ExpText & "  CONVERT(DATETIME, TRIM( CONVERT(CHAR, " & vbCrLf
-                        ExpText = ExpText & "  CASE WHEN CONVERT(INT,(SUBSTRING(CHAR( " & tablename & "." & FN & " ),1,2))) >30 THEN  1900 + INT(SUBSTR(CHAR( " & tablename & "." & FN & " ),1,2)) " & vbCrLf
-                        ExpText = ExpText & "   ELSE 2000 + CONVERT(INT,(SUBSTRING(CHAR( " & tablename & "." & FN & " ),1,2))) " & vbCrLf
-                        ExpText = ExpText & "  END ) )  CONCAT " & vbCrLf
-                        ExpText = ExpText & "  SUBSTRING(CONVERT(CHAR,( " & tablename & "." & FN & " ),3,3)) " & vbCrLf
-                        ExpText = ExpText & "   ) " & vbCrLf
+                        ExpText = ExpText & "  DATEADD(d, CONVERT(INT,SUBSTRING(CONVERT(CHAR, " & tablename & "." & FN & " ),3,3)) -1, CONVERT(DATETIME, RTRIM( CONVERT(CHAR, " & vbCrLf
+                        ExpText = ExpText & "  CASE WHEN CONVERT(INT,(SUBSTRING(CONVERT(CHAR, " & tablename & "." & FN & " ),1,2))) >30 THEN  1900 + CONVERT(INT,(SUBSTRING(CONVERT(CHAR, " & tablename & "." & FN & " ),1,2))) " & vbCrLf
+                        ExpText = ExpText & "   ELSE 2000 + CONVERT(INT,(SUBSTRING(CONVERT(CHAR, " & tablename & "." & FN & " ),1,2))) " & vbCrLf
+                        ExpText = ExpText & "  END ) )  + " & vbCrLf
+                        ExpText = ExpText & "  '0101' " & vbCrLf
+                        ExpText = ExpText & "   ) ) " & vbCrLf
                         ExpText = ExpText & "ELSE " & vbCrLf
-                        ExpText = ExpText & "  CONVERT(DATETIME,'19000101')) " & vbCrLf
+                        ExpText = ExpText & "  CONVERT(DATETIME,'19000101') " & vbCrLf
                         ExpText = ExpText & "End "
                     Else
                         ExpText = ExpText & "CASE WHEN   fieldname  > 0 THEN " & vbCrLf
-                        ExpText = ExpText & "  CONVERT(DATETIME, TRIM( CONVERT(CHAR, " & vbCrLf
-                        ExpText = ExpText & "  CASE WHEN CONVERT(INT,(SUBSTRING(CHAR(  fieldname  ),1,2))) >30 THEN  1900 + INT(SUBSTR(CHAR(  fieldname  ),1,2)) " & vbCrLf
-                        ExpText = ExpText & "   ELSE 2000 + CONVERT(INT,(SUBSTRING(CHAR(  fieldname  ),1,2))) " & vbCrLf
-                        ExpText = ExpText & "  END ) )  CONCAT " & vbCrLf
-                        ExpText = ExpText & "  SUBSTRING(CONVERT(CHAR,(  fieldname  ),3,3)) " & vbCrLf
-                        ExpText = ExpText & "   ) " & vbCrLf
+                        ExpText = ExpText & "  DATEADD(d, CONVERT(INT,SUBSTRING(CONVERT(CHAR,  fieldname  ),3,3)) -1, CONVERT(DATETIME, RTRIM( CONVERT(CHAR, " & vbCrLf
+                        ExpText = ExpText & "  CASE WHEN CONVERT(INT,(SUBSTRING(CONVERT(CHAR,  fieldname  ),1,2))) >30 THEN  1900 + CONVERT(INT,(SUBSTRING(CONVERT(CHAR,  fieldname  ),1,2))) " & vbCrLf
+                        ExpText = ExpText & "   ELSE 2000 + CONVERT(INT,(SUBSTRING(CONVERT(CHAR,  fieldname  ),1,2))) " & vbCrLf
+                        ExpText = ExpText & "  END ) )  + " & vbCrLf
+                        ExpText = ExpText & "  '0101' " & vbCrLf
+                        ExpText = ExpText & "   ) ) " & vbCrLf
                         ExpText = ExpText & "ELSE " & vbCrLf
-                        ExpText = ExpText & "  CONVERT(DATETIME,'19000101')) " & vbCrLf
+                        ExpText = ExpText & "  CONVERT(DATETIME,'19000101') " & vbCrLf
                         ExpText = ExpText & "End "
                     End If
                 End If
