@@ -44,7 +44,7 @@ Partial Public Class frmBuilder
         ' under that syntax.
         If GlobalVariables.ThisConnection.Syntaxtype <> cDataConnections.cSyntaxType.ProgressSQL92PUB Then
 
-            a = txt_Expression.Text.IndexOf(Chr(34)) > 0
+            a = txt_Expression.Text.IndexOf(Chr(34)) >= 0
             If a Then
                 If MsgBox("Double quotation marks should not be used in the criteria; replace with single quotes." & vbCrLf & _
                     "Continue anyway?", MsgBoxStyle.YesNo) = MsgBoxResult.No Then
