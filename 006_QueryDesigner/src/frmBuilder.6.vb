@@ -62,7 +62,7 @@ Partial Public Class frmBuilder
 
             Case cDatabaseType.ms_sql
                 Try
-                    Dim SqlConnection1 As New SqlClient.SqlConnection
+                    Using SqlConnection1 As New SqlClient.SqlConnection
                     SqlConnection1.ConnectionString = GlobalVariables.ThisConnection.ConnectionString("")
                     SqlConnection1.Open()
                     Dim SqlCommand1 As New SqlClient.SqlCommand
@@ -75,6 +75,7 @@ Partial Public Class frmBuilder
                     End While
                     SqlDataReader1.Close()
                     SqlConnection1.Close()
+                    End Using
 
                 Catch ex As Exception
                     MsgBox(GlobalVariables.rm.GetString("Conneciton_FailedSQL") & ex.Message)
@@ -83,9 +84,9 @@ Partial Public Class frmBuilder
 
             Case cDatabaseType.ms_access
                 'prepare access connection throug ADO recordset
+                Dim oCon As New ADODB.Connection
                 Try
 
-                    Dim oCon As New ADODB.Connection
                     If oCon.State = ADODB.ObjectStateEnum.adStateClosed Then
                         'open connection
                         oCon.CursorLocation = ADODB.CursorLocationEnum.adUseServer
@@ -160,7 +161,7 @@ Partial Public Class frmBuilder
                             Else
                                 ' Nulls become empty strings, so a null shows as a blank list
                                 ' entry. Added as a string, it yields ''.
-                                Row.Item(j) = ""
+                                If Row.Table.Columns(j).DataType Is GetType(String) Then Row.Item(j) = ""
                                 resultRow.Item(j) = ""
                             End If
 
@@ -179,6 +180,10 @@ Partial Public Class frmBuilder
                     End If
                     oCon.Close()
                 Catch ex As Exception
+                    MsgBox(ex.Message)
+                Finally
+                    If rs.State <> ADODB.ObjectStateEnum.adStateClosed Then rs.Close()
+                    If oCon.State <> ADODB.ObjectStateEnum.adStateClosed Then oCon.Close()
                 End Try
             Case cDatabaseType.odbc_oracle, cDatabaseType.SystemDSN, cDatabaseType.MySQL, cDatabaseType.iSeries
 
@@ -186,7 +191,7 @@ Partial Public Class frmBuilder
 
                     ' The list is cleared only here, before the ODBC query runs.
                     lb_DistinctData.Items.Clear()
-                    Dim Odbccon1 As New Odbc.OdbcConnection
+                    Using Odbccon1 As New Odbc.OdbcConnection
                     If Odbccon1.State = ConnectionState.Closed Then
                         Odbccon1.ConnectionString = GlobalVariables.ThisConnection.ConnectionString("")
                         Odbccon1.Open()
@@ -209,13 +214,15 @@ Partial Public Class frmBuilder
                     Next
 
                     Odbccon1.Close()
+                    End Using
                 Catch ex As Exception
+                    MsgBox(ex.Message)
                 End Try
             Case cDatabaseType.odbc_access
 
 
                 Try
-                    Dim Odbccon1 As New Odbc.OdbcConnection
+                    Using Odbccon1 As New Odbc.OdbcConnection
                     ' A newly created connection is Closed, so this condition always holds and the
                     ' connection is always opened.
                     If Odbccon1.State <> ConnectionState.Open Then
@@ -240,14 +247,16 @@ Partial Public Class frmBuilder
                     Next
 
                     Odbccon1.Close()
+                    End Using
                 Catch ex As Exception
+                    MsgBox(ex.Message)
                 End Try
             Case cDatabaseType.msaccess97
 
 
+                Dim oCon As New ADODB.Connection
+                Dim rsTemp As New ADODB.Recordset
                 Try
-                    Dim oCon As New ADODB.Connection
-                    Dim rsTemp As New ADODB.Recordset
                     Dim dt As New DataTable
                     'open connection
                     oCon.ConnectionString = GlobalVariables.ThisConnection.ConnectionString("")
@@ -267,13 +276,17 @@ Partial Public Class frmBuilder
                     oda = Nothing
                     oCon.Close()
                 Catch ex As Exception
+                    MsgBox(ex.Message)
+                Finally
+                    If rsTemp.State <> ADODB.ObjectStateEnum.adStateClosed Then rsTemp.Close()
+                    If oCon.State <> ADODB.ObjectStateEnum.adStateClosed Then oCon.Close()
                 End Try
             Case cDatabaseType.msaccess2000
 
 
+                Dim oCon As New ADODB.Connection
+                Dim rsTemp As New ADODB.Recordset
                 Try
-                    Dim oCon As New ADODB.Connection
-                    Dim rsTemp As New ADODB.Recordset
                     Dim dt As New DataTable
                     'open connection
                     oCon.ConnectionString = GlobalVariables.ThisConnection.ConnectionString("")
@@ -293,6 +306,10 @@ Partial Public Class frmBuilder
                     oda = Nothing
                     oCon.Close()
                 Catch ex As Exception
+                    MsgBox(ex.Message)
+                Finally
+                    If rsTemp.State <> ADODB.ObjectStateEnum.adStateClosed Then rsTemp.Close()
+                    If oCon.State <> ADODB.ObjectStateEnum.adStateClosed Then oCon.Close()
                 End Try
         End Select
 
@@ -388,6 +405,7 @@ Partial Public Class frmBuilder
         Dim frm As New frm_CaseBuilder(ExpText)
         frm.ShowDialog()
         ExpText = GlobalVariables.ExpressionText
+        frm.Dispose()
 
         SetTextboxFocus()
     End Sub
