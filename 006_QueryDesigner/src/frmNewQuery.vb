@@ -69,7 +69,7 @@ Public Class frmNewQuery
 
         tempconnect = lb_Connections.SelectedItem
         ' Keep the ID, not the index, because the list is filtered and sorted.
-        tempID = tempconnect.ID
+        If Not tempconnect Is Nothing Then tempID = tempconnect.ID
 
     End Sub
 
