@@ -343,7 +343,8 @@ Namespace Tests
 
         ''' <summary>
         ''' The query saved by Menu > Save Query, then frm_DashAdHocs from the main window's Ad Hocs
-        ''' button: a drilldown to it added and saved to the ad hoc file, the designer's query kept.
+        ''' button: a drilldown to it added with a condition and saved to the ad hoc file, then viewed and a
+        ''' second one added with New, which starts with no condition; the designer's query kept.
         ''' </summary>
         <Test, Order(9)> Public Sub AdHocDrilldownIsAddedAndSaved()
             Directory.CreateDirectory(ExqlINI.DefaultFolderForEDQs)
@@ -356,6 +357,12 @@ Namespace Tests
                                                            .sb_New.PerformClick()
                                                            .txt_AdHocName.Text = "By city"
                                                            .cbe_AdHocQueryToRun.SelectedIndex = .cbe_AdHocQueryToRun.Properties.Items.IndexOf("Customers.EDQ")
+                                                           .txt_EIfColName.Text = "3" : .txt_EIfValues.Text = "Rome"
+                                                           .sb_save.PerformClick()
+                                                           .lst_AdhocListbox.SelectedIndex = 0
+                                                           .sb_New.PerformClick()
+                                                           .txt_AdHocName.Text = "All"
+                                                           .cbe_AdHocQueryToRun.SelectedIndex = .cbe_AdHocQueryToRun.Properties.Items.IndexOf("Customers.EDQ")
                                                            .sb_save.PerformClick()
                                                            .sb_Done.PerformClick()
                                                        End With
@@ -364,9 +371,9 @@ Namespace Tests
                 Assert.That(a.Asked.Count, [Is].EqualTo(1))
             End Using
             ' The save's own message box, closed by the watch.
-            Assert.That(Boxes.Shown, [Is].EqualTo({"Save Complete: OK"}))
+            Assert.That(Boxes.Shown, [Is].EqualTo({"Save Complete: OK", "Save Complete: OK"}))
             Boxes.Shown.Clear()
-            Assert.That(EXQL.TheseAdhocs.DrillDowns.Single.DrilltoQueryName, [Is].EqualTo("Customers.EDQ"))
+            Assert.That(EXQL.TheseAdhocs.DrillDowns.Select(Function(d) d.DrilltoQueryName & " " & d.ExecuteIf), [Is].EqualTo({"Customers.EDQ 3|Rome", "Customers.EDQ "}))
             Assert.That(ThisQuery, [Is].SameAs(Open), "the designer's query")
             StringAssert.Contains("By city", File.ReadAllText(Directory.GetFiles(ExqlINI.ExqlMast, "EDashAdHocs*.xml").Single))
         End Sub

@@ -142,6 +142,8 @@ Partial Public Class frm_DashAdHocs
         'and fill all the fields
         txt_AdHocName.Text = ThisAdhoc.DrillDownName
         cbe_AdHocQueryToRun.Text = ThisAdhoc.DrilltoQueryName
+        txt_EIfColName.Text = ""
+        txt_EIfValues.Text = ""
         If Not ThisAdhoc.ExecuteIf Is Nothing Then
             If ThisAdhoc.ExecuteIf.Length > 0 Then
                 ' The stored form is "Column|Values", e.g. "3|Open". Only the text between the
@@ -255,6 +257,7 @@ Partial Public Class frm_DashAdHocs
             Me.Cursor = Cursors.Default
             Return ConnName
         Catch ex As Exception
+            If Not myacn Is Nothing Then myacn.Dispose()
             Me.Cursor = Cursors.Default
             MsgBox("Error opening Catalog.  " & ex.Message)
         End Try
@@ -278,18 +281,17 @@ Partial Public Class frm_DashAdHocs
         Next
         di.GetDirectories()
         Dim dira() As IO.DirectoryInfo = di.GetDirectories()
-        ' An exception in one subfolder's recursion ends the loop at this level, so that
-        ' folder's later siblings are not listed. GetFiles on the top folder itself is outside
-        ' this Try.
-        Try
-            If Not dira Is Nothing Then
-                For i As Integer = 0 To dira.GetUpperBound(0)
+        ' An exception in one subfolder's recursion skips only that folder; its later
+        ' siblings are still listed. GetFiles on the top folder itself is outside this Try.
+        If Not dira Is Nothing Then
+            For i As Integer = 0 To dira.GetUpperBound(0)
+                Try
                     FillKnownQueries_FS(dira(i).FullName)
-                Next
-            End If
-        Catch ex As Exception
-            'just skip the folder
-        End Try
+                Catch ex As Exception
+                    'just skip the folder
+                End Try
+            Next
+        End If
 
     End Sub
 
@@ -323,6 +325,7 @@ Partial Public Class frm_DashAdHocs
             Next
             Me.Cursor = Cursors.Default
         Catch ex As Exception
+            If Not myacn Is Nothing Then myacn.Dispose()
             Me.Cursor = Cursors.Default
             MsgBox("Error opening Catalog.  " & ex.Message)
         End Try
@@ -525,13 +528,14 @@ Partial Public Class frm_DashAdHocs
         '<QueryName>|2,<QueryName2>|Recipient,<QueryName3>|5
         If Not ThisAdhoc.ColToParms Is Nothing Then
             For X As Integer = 0 To ThisAdhoc.ColToParms.GetUpperBound(0)
-                If ThisAdhoc.ColToParms(X).IndexOf(DrillFromName & "|") > -1 Then
+                Dim Entry As String = "," & ThisAdhoc.ColToParms(X)
+                If Entry.IndexOf("," & DrillFromName & "|") > -1 Then
                     ' ColToParms(X) holds, for parameter X + 1, a comma list of
                     ' "Parent|Column" pairs. For entry "Q1|2,Q2|Recipient" and DrillFromName
                     ' "Q2", the substring is "Q2|Recipient", the appended comma makes the cut
                     ' always find one, giving "Q2|Recipient", and removing the prefix leaves
                     ' "Recipient".
-                    Dim YYY As String = ThisAdhoc.ColToParms(X).Substring(ThisAdhoc.ColToParms(X).IndexOf(DrillFromName & "|"))
+                    Dim YYY As String = Entry.Substring(Entry.IndexOf("," & DrillFromName & "|") + 1)
                     YYY &= ","
                     YYY = YYY.Substring(0, YYY.IndexOf(","))
                     YYY = YYY.Replace(DrillFromName & "|", "")
