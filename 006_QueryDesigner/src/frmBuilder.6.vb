@@ -161,7 +161,6 @@ Partial Public Class frmBuilder
                             Else
                                 ' Nulls become empty strings, so a null shows as a blank list
                                 ' entry. Added as a string, it yields ''.
-                                If Row.Table.Columns(j).DataType Is GetType(String) Then Row.Item(j) = ""
                                 resultRow.Item(j) = ""
                             End If
 
