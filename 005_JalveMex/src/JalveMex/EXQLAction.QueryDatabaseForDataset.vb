@@ -1,7 +1,4 @@
 Imports ADODB
-Imports SysStrDev = System.String
-Imports SysBoo = System.Boolean
-Imports SysIntDev = System.Int32
 
 Namespace JalveMex
 Partial Public Class EXQLAction
@@ -11,9 +8,9 @@ Partial Public Class EXQLAction
     ''' ConnectionStringCol with that name, or else opens and caches a new one. Exceptions from
     ''' opening are not caught here and reach the caller. Returns Nothing when the login is invalid.
     ''' </summary>
-    Public Function QueryDatabaseForDataset(ByVal QuerySource As ConnectionType, ByVal ConnectionString As SysStrDev, ByVal SQLText As SysStrDev, ByVal NumberOfRecords As SysIntDev, ByVal tConnectionName As SysStrDev, Optional ByVal WebAddress As SysStrDev = "") As DataSet
+    Public Function QueryDatabaseForDataset(ByVal QuerySource As ConnectionType, ByVal ConnectionString As String, ByVal SQLText As String, ByVal NumberOfRecords As Integer, ByVal tConnectionName As String, Optional ByVal WebAddress As String = "") As DataSet
         Dim ResultDataSet As New DataSet
-        Dim NewConnection As SysBoo = True
+        Dim NewConnection As Boolean = True
         If WebAddress.Length = 0 Then
             ' The loop has no early exit, so with duplicate names the last match is used.
             For I = 0 To ConnectionStringCol.Count - 1
@@ -152,28 +149,28 @@ Partial Public Class EXQLAction
     ''' Returns a data set holding one table. Each branch shows its errors in a message box instead
     ''' of throwing.
     ''' </summary>
-    Private Function GetQueryResultsDS(ByVal QuerySource As ConnectionType, ByVal ConnectionString As SysStrDev, ByVal SQLTEXT As SysStrDev, ByVal GetRecords As SysIntDev, Optional ByVal WebServiceAddress As String = "") As DataSet
+    Private Function GetQueryResultsDS(ByVal QuerySource As ConnectionType, ByVal ConnectionString As String, ByVal SQLTEXT As String, ByVal GetRecords As Integer, Optional ByVal WebServiceAddress As String = "") As DataSet
         Dim ADOR As ADODB.Recordset
         Dim ADOAP As ADODB.RecordsetAdapter
         Dim TempDataTable = New DataTable
         Dim TDS = New DataSet
-        Dim ColCount As SysIntDev = 0
+        Dim ColCount As Integer = 0
         Dim ORCN As System.Data.OracleClient.OracleConnection
         Dim ORCMD As System.Data.OracleClient.OracleCommand
         Dim ORDA As System.Data.OracleClient.OracleDataAdapter
         Dim ADODB_Command As ADODB.Command
         Dim ADODB_RowSet As ADODB.Recordset
-        Dim NewRow As DataRow
+        Dim SourceRow As DataRow
         Dim TempDataTable2 As DataTable
         Dim CompositeRow As DataRow
-        Dim StringBuilder As SysStrDev = ""
+        Dim DecimalText As String = ""
         Dim eType As System.Type
 
         Try
             Dim SQLCN = New System.Data.SqlClient.SqlConnection
             Dim ADOCN = New ADODB.Connection
             ADOR = New ADODB.Recordset
-            Dim DataRows As SysIntDev = 0
+            Dim DataRows As Integer = 0
             Select Case QuerySource
                 Case ConnectionType.SAP
                     ' Line breaks become spaces first, so a keyword at the end of a line, such as
@@ -299,7 +296,7 @@ Partial Public Class EXQLAction
                         If GetRecords > 0 Then
                             SQLTEXT = SQLTEXT & " FETCH FIRST " & GetRecords & " ROWS ONLY"
                         End If
-                        Dim bad_x As SysIntDev = 0
+                        Dim RowCounter As Integer = 0
                         SQLTEXT = SQLTEXT.Replace("&lib", ThisConnection.LibaryName)
                         SQLTEXT = SQLTEXT.Replace("&LIB", ThisConnection.LibaryName)
                         SQLTEXT = SQLTEXT.Replace("&Lib", ThisConnection.LibaryName)
@@ -327,7 +324,7 @@ Partial Public Class EXQLAction
                         If GetRecords > 0 Then
                             SQLTEXT = SQLTEXT & " FETCH FIRST " & GetRecords & " ROWS ONLY"
                         End If
-                        Dim bad_x As SysIntDev = 0
+                        Dim RowCounter As Integer = 0
                         SQLTEXT = SQLTEXT.Replace("&lib", ThisConnection.LibaryName)
                         SQLTEXT = SQLTEXT.Replace("&LIB", ThisConnection.LibaryName)
                         SQLTEXT = SQLTEXT.Replace("&Lib", ThisConnection.LibaryName)
@@ -356,7 +353,7 @@ Partial Public Class EXQLAction
                             ' which rows are kept.
                             SQLTEXT = "SELECT * FROM (" & SQLTEXT & ") WHERE ROWNUM <= " & GetRecords
                         End If
-                        Dim bad_x As SysIntDev = 0
+                        Dim RowCounter As Integer = 0
 
                         ORCMD.CommandText = SQLTEXT
                         ORCMD.Connection = ThisConnection.OracleNet
@@ -382,7 +379,7 @@ Partial Public Class EXQLAction
                             SQLTEXT = SQLTEXT & " FETCH FIRST " & GetRecords & " ROWS ONLY"
                         End If
 
-                        Dim bad_x As SysIntDev = 0
+                        Dim RowCounter As Integer = 0
 
                         ADOR.Open(SQLTEXT, ThisConnection.ADODB_CN, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockReadOnly, ADODB.CommandTypeEnum.adCmdText)
 
@@ -393,39 +390,39 @@ Partial Public Class EXQLAction
                         ' The copy's columns are built from names only, so every column is
                         ' String-typed and numbers and dates reach the caller as text.
                         ColCount = TempDataTable2.Columns.Count
-                        Dim I2 As SysIntDev = 0
-                        Dim Y As SysIntDev = 0
+                        Dim I2 As Integer = 0
+                        Dim Y As Integer = 0
                         For I2 = 0 To ColCount - 1
                             Dim Xcol = New DataColumn(TempDataTable2.Columns(I2).ColumnName)
                             Xcol.AllowDBNull = True
 
                             TempDataTable.Columns.Add(Xcol)
                         Next
-                        Dim TestCount As SysBoo = False
-                        For Each NewRow In TempDataTable2.Rows
+                        Dim TestCount As Boolean = False
+                        For Each SourceRow In TempDataTable2.Rows
 
                             CompositeRow = TempDataTable.NewRow
-                            bad_x += 1
+                            RowCounter += 1
 
                             For I2 = 0 To ColCount - 1
 
                                 ' Nulls become empty strings in the result, so callers cannot tell
                                 ' a null field from an empty one.
-                                If NewRow(I2) IsNot System.DBNull.Value Then
-                                    eType = NewRow(I2).GetType
+                                If SourceRow(I2) IsNot System.DBNull.Value Then
+                                    eType = SourceRow(I2).GetType
                                     If eType.HasElementType Then
-                                        CompositeRow(I2) = CStr(NewRow(I2))
+                                        CompositeRow(I2) = CStr(SourceRow(I2))
                                     Else
                                         ' Decimals are turned to text, any "D" is removed, and the
                                         ' text is parsed as Double. For example, 12.50 becomes
                                         ' "12.50" and then 12.5. Both conversions use the current
                                         ' culture.
                                         If eType.FullName = "System.Decimal" Then
-                                            StringBuilder = NewRow(I2)
-                                            StringBuilder = StringBuilder.Replace("D", "")
-                                            CompositeRow(I2) = CDbl(StringBuilder)
+                                            DecimalText = SourceRow(I2)
+                                            DecimalText = DecimalText.Replace("D", "")
+                                            CompositeRow(I2) = CDbl(DecimalText)
                                         Else
-                                            CompositeRow(I2) = NewRow(I2)
+                                            CompositeRow(I2) = SourceRow(I2)
                                         End If
                                     End If
 
