@@ -83,7 +83,7 @@ Partial Public Class frmConnections
     End Sub
 
     Private Sub btnLog_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLog.Click
-        If objSettings.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+        If logWindow.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
         End If
     End Sub
 

@@ -236,8 +236,7 @@ Partial Public Class frmConnections
 
                 ' Removal goes by the ID in lbl_ID, not by list index, so it removes whichever
                 ' connection was last loaded into the panel.
-                Dim _s As String = lbl_ID.Text
-                objQDConnections.RemoveConnection(_s)
+                objQDConnections.RemoveConnection(lbl_ID.Text)
 
                 'Save Collection of Connections (or save to xml file)
                 Call ConnectionsToXML(FilePath)

@@ -24,7 +24,7 @@ Partial Public Class frmConnections
     Dim CommonDocs As String
     Dim FileName As String
     Dim ConnectionChanged As Boolean
-    Private objSettings As New frmLog
+    Private logWindow As New frmLog
     Dim FilePath As String
     Dim EXQLFileName As String
     Public EXQLini As New cExqlINIFile
@@ -208,7 +208,7 @@ Partial Public Class frmConnections
         ' stays on screen next to a new attempt.
         picTestResult.Image = Nothing
         btnLog.Visible = False
-        objSettings.txtLog.Text = ""
+        logWindow.txtLog.Text = ""
 
         'If it's not clicked then validate and report error else test connection
         If chkAccess.Checked = False And chkDSN.Checked = False And chkIseries.Checked = False And chkOracle.Checked = False And chkSQLServer.Checked = False And chkSAP.Checked = False Then
@@ -223,8 +223,7 @@ Partial Public Class frmConnections
         Dim flagValid As Boolean = True
         ' ValidateInputs returns an Object, so the result goes through CBool. A False result ends
         ' the test before any connection string is built.
-        Dim ret As Object = ValidateInputs(flagValid, testconnection.DatabaseType)
-        flagValid = CBool(ret)
+        flagValid = CBool(ValidateInputs(flagValid, testconnection.DatabaseType))
         If flagValid = False Then
             Cursor = Cursors.Default
             Exit Sub
@@ -262,15 +261,15 @@ Partial Public Class frmConnections
                     testconnection.SAPConnection.password = txtSAPPwd.Text
                     newconnection = False
                 End If
-                Dim objConn As Object
-                objConn = testconnection.SAPConnection.Logon(0, newconnection)
+                Dim logonResult As Object
+                logonResult = testconnection.SAPConnection.Logon(0, newconnection)
                 ' The Logon result is used as a Boolean. Only when it is true is IsConnected
                 ' checked, with 1 meaning connected as at the top of this case.
-                If objConn Then
+                If logonResult Then
                     If testconnection.SAPConnection.IsConnected <> 1 Then
                         picTestResult.Image = ImageList.Images(1)
                         btnLog.Visible = True
-                        objSettings.txtLog.Text = "Connection string: " & vbNewLine & strConnString & vbNewLine & vbNewLine & "Error connecting to SAP via SAP Login dialog"
+                        logWindow.txtLog.Text = "Connection string: " & vbNewLine & strConnString & vbNewLine & vbNewLine & "Error connecting to SAP via SAP Login dialog"
                         Cursor = Cursors.Default
                         Exit Sub
                     Else
@@ -315,7 +314,7 @@ Partial Public Class frmConnections
                 Catch ex As Exception
                     picTestResult.Image = ImageList.Images(1)
                     btnLog.Visible = True
-                    objSettings.txtLog.Text = "Connection string: " & vbNewLine & strConnString & vbNewLine & vbNewLine & ex.Message
+                    logWindow.txtLog.Text = "Connection string: " & vbNewLine & strConnString & vbNewLine & vbNewLine & ex.Message
                 End Try
 
             Case cDataConnections.cDatabaseType.AS400
@@ -351,7 +350,7 @@ Partial Public Class frmConnections
                     btnLog.Visible = True
                     ' The object's ConnectionString is logged because the user name and password
                     ' go to Open separately.
-                    objSettings.txtLog.Text = "Connection string: " & vbNewLine & conn.ConnectionString & vbNewLine & vbNewLine & ex.Message
+                    logWindow.txtLog.Text = "Connection string: " & vbNewLine & conn.ConnectionString & vbNewLine & vbNewLine & ex.Message
                 End Try
 
             Case cDataConnections.cDatabaseType.iSeriesODBC
@@ -381,7 +380,7 @@ Partial Public Class frmConnections
                     btnLog.Visible = True
                     ' If the login dialog throws before ConnectionString is assigned, the logged
                     ' string is empty.
-                    objSettings.txtLog.Text = "Connection string: " & vbNewLine & conn.ConnectionString & vbNewLine & vbNewLine & ex.Message
+                    logWindow.txtLog.Text = "Connection string: " & vbNewLine & conn.ConnectionString & vbNewLine & vbNewLine & ex.Message
                 End Try
 
             Case cDataConnections.cDatabaseType.GENERICODBC
@@ -410,7 +409,7 @@ Partial Public Class frmConnections
                 Catch ex As Exception
                     picTestResult.Image = ImageList.Images(1)
                     btnLog.Visible = True
-                    objSettings.txtLog.Text = "Connection string: " & vbNewLine & conn.ConnectionString & vbNewLine & vbNewLine & ex.Message
+                    logWindow.txtLog.Text = "Connection string: " & vbNewLine & conn.ConnectionString & vbNewLine & vbNewLine & ex.Message
                 End Try
 
             Case cDataConnections.cDatabaseType.Oracle
@@ -432,7 +431,7 @@ Partial Public Class frmConnections
                 Catch ex As Exception
                     picTestResult.Image = ImageList.Images(1)
                     btnLog.Visible = True
-                    objSettings.txtLog.Text = "Connection string: " & vbNewLine & strConnString & vbNewLine & vbNewLine & ex.Message
+                    logWindow.txtLog.Text = "Connection string: " & vbNewLine & strConnString & vbNewLine & vbNewLine & ex.Message
                 End Try
 
             Case cDataConnections.cDatabaseType.SystemDSN
@@ -451,7 +450,7 @@ Partial Public Class frmConnections
                 Catch ex As Exception
                     picTestResult.Image = ImageList.Images(1)
                     btnLog.Visible = True
-                    objSettings.txtLog.Text = "Connection string: " & vbNewLine & strConnString & vbNewLine & vbNewLine & ex.Message
+                    logWindow.txtLog.Text = "Connection string: " & vbNewLine & strConnString & vbNewLine & vbNewLine & ex.Message
                 End Try
 
             Case cDataConnections.cDatabaseType.Access
@@ -467,7 +466,7 @@ Partial Public Class frmConnections
                 Catch ex As Exception
                     picTestResult.Image = ImageList.Images(1)
                     btnLog.Visible = True
-                    objSettings.txtLog.Text = "Connection string: " & vbNewLine & strConnString & vbNewLine & vbNewLine & ex.Message
+                    logWindow.txtLog.Text = "Connection string: " & vbNewLine & strConnString & vbNewLine & vbNewLine & ex.Message
                 End Try
 
         End Select

@@ -252,11 +252,11 @@ Public Class EDRibbon
     Private Sub ED_Calc4_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles ED_Calc4.Click
 
         Dim ED As Excel.Application = CType(GetObject(, "Excel.Application"), Excel.Application)
-        Dim objWorksheet As Excel.Range
+        Dim objRange As Excel.Range
         ' Selection is cast to Range, so this throws when a shape or chart is selected instead of
         ' cells.
-        objWorksheet = ED.Selection()
-        objWorksheet.Calculate()
+        objRange = ED.Selection()
+        objRange.Calculate()
         ED = Nothing
 
     End Sub

@@ -421,8 +421,8 @@ Imports ExqlINIFile = JalveMex.cExqlINIFile
             Next
         End If
         Dim xla As String
-        Dim drive As Integer
-        Dim xInst As String
+        Dim osMajorVersion As Integer
+        Dim windowsIniPath As String
         Dim ver As String
         Dim tStr As String
         Dim eversion As Version
@@ -450,11 +450,11 @@ Imports ExqlINIFile = JalveMex.cExqlINIFile
 
             EXQLIni = New ExqlINIFile
 
-            xInst = Environment.SystemDirectory
+            windowsIniPath = Environment.SystemDirectory
 
             ' This is the parent of the system directory: C:\Windows\System32 gives
             ' C:\Windows\EXQL.INI, the file checked for migration below.
-            xInst = xInst.Substring(0, Math.Max(0, xInst.LastIndexOf("\"))) & "\EXQL.INI"
+            windowsIniPath = windowsIniPath.Substring(0, Math.Max(0, windowsIniPath.LastIndexOf("\"))) & "\EXQL.INI"
 
             If GlobalRefs.PublicDocumentsPath.EndsWith("\") Then
                 xla = GlobalRefs.PublicDocumentsPath + rm.GetString("Company_Name") & "\" _
@@ -466,13 +466,13 @@ Imports ExqlINIFile = JalveMex.cExqlINIFile
 
             ' The number before the first dot of OSVersion is read, so "6.1.7601" gives 6. A value of 6
             ' or more is treated as Vista or later.
-            drive = CInt(My.Computer.Info.OSVersion.Split("."c)(0))
+            osMajorVersion = CInt(My.Computer.Info.OSVersion.Split("."c)(0))
 
             ' xpNew is set here only when neither the public INI nor the Windows-folder INI
             ' exists. On Vista or later it stays False.
             If (Not File.Exists(xla)) Then
-                If (Not File.Exists(xInst)) Then
-                    If drive >= 6 Then
+                If (Not File.Exists(windowsIniPath)) Then
+                    If osMajorVersion >= 6 Then
                         sw.WriteLine("Appears to be NEW Vista install")
                         xpNew = False
                     Else
@@ -489,7 +489,7 @@ Imports ExqlINIFile = JalveMex.cExqlINIFile
             ' already exists.
             CreateDirStructure(sw)
 
-            If drive >= 6 Then
+            If osMajorVersion >= 6 Then
                 sw.WriteLine("Appears to be Vista not moving any old ini file anywhere")
             Else
                 sw.WriteLine("Appears to be non-Vista not moving any old ini file anywhere")
@@ -497,19 +497,19 @@ Imports ExqlINIFile = JalveMex.cExqlINIFile
 
                 If (Not File.Exists(xla)) Then
                     sw.WriteLine("Old INI File does not exist at Location : " & xla)
-                    sw.WriteLine("Looking for Old INI File at : " & xInst)
+                    sw.WriteLine("Looking for Old INI File at : " & windowsIniPath)
 
-                    If File.Exists(xInst) Then
-                        sw.WriteLine("INI File found at : " & xInst)
+                    If File.Exists(windowsIniPath) Then
+                        sw.WriteLine("INI File found at : " & windowsIniPath)
                         Try
                             ' ini file found at old location so copy it to new location for the non-vista folder multiuser - right XP
                             sw.WriteLine("Non Vista Machine")
-                            sw.WriteLine("   INI File found at Location : " & xInst)
+                            sw.WriteLine("   INI File found at Location : " & windowsIniPath)
                             sw.WriteLine("   Copy old ini File to new public Location : " & GlobalRefs.PublicDocumentsPath)
                             If Directory.Exists(GlobalRefs.PublicDocumentsPath & "\" & rm.GetString("Company_Name") & "\" _
                               & rm.GetString("ProductName")) Then
                                 sw.WriteLine("   Found Public folder for destination " & Now())
-                                tStr = xInst
+                                tStr = windowsIniPath
                                 xla = GlobalRefs.PublicDocumentsPath & "\" & rm.GetString("Company_Name") & "\" _
                                         & rm.GetString("ProductName") & "\exql.ini"
                                 ' Overwrite is allowed so the older settings replace any copy
@@ -523,11 +523,11 @@ Imports ExqlINIFile = JalveMex.cExqlINIFile
                                 ' path starts with C. On other drives it stays in place.
                                 If tStr.ToUpper.StartsWith("C") Then
                                     destfile = Environment.SystemDirectory
-                                    ' The index comes from xInst, not destfile. Both begin with
-                                    ' the same Windows folder, so the cut falls at the system
-                                    ' directory's last backslash. C:\Windows\System32 gives
+                                    ' The index comes from windowsIniPath, not destfile. Both
+                                    ' begin with the same Windows folder, so the cut falls at the
+                                    ' system directory's last backslash. C:\Windows\System32 gives
                                     ' C:\Windows\EXQL_Backup.INI.
-                                    destfile = destfile.Substring(0, xInst.LastIndexOf("\")) & "\EXQL_Backup.INI"
+                                    destfile = destfile.Substring(0, windowsIniPath.LastIndexOf("\")) & "\EXQL_Backup.INI"
 
                                     sw.WriteLine("    Backup and Delete INI from old location " & tStr)
                                     ' Copy comes before Delete so the old settings survive as
@@ -765,8 +765,8 @@ Imports ExqlINIFile = JalveMex.cExqlINIFile
 
                 If tmp2 Is Nothing Then
                     temp = Registry.CurrentUser.OpenSubKey("Software\Microsoft\Office\" & xlApp.version & "\Excel\Options", True)
-                    ' The value is the path wrapped in double quotes (character 34).
-                    temp.SetValue(key, Convert.ToChar(34) & xla & Convert.ToChar(34), RegistryValueKind.String)
+                    ' The value is the path wrapped in double quotes.
+                    temp.SetValue(key, ControlChars.Quote & xla & ControlChars.Quote, RegistryValueKind.String)
 
                     sw.WriteLine("   Create jalvemex subkey: " & temp.ToString)
                     sw.WriteLine("     Key: " & key)
