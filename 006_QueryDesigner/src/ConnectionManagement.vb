@@ -427,9 +427,9 @@ Partial Class ConnectionManagement
                 ' For direct Oracle this field holds the port.
                 If InStr(txt_Library.Text, ",") <> 0 Then
                     thisConnection.AllLibaries = txt_Library.Text
-                    Dim val As Array = txt_Library.Text.Split(",")
-                    If Not val Is Nothing Then
-                        thisConnection.LibaryName = RTrim(LTrim(val(0)))
+                    Dim libraryList As Array = txt_Library.Text.Split(",")
+                    If Not libraryList Is Nothing Then
+                        thisConnection.LibaryName = RTrim(LTrim(libraryList(0)))
                     End If
                 Else : thisConnection.LibaryName = txt_Library.Text
                     thisConnection.AllLibaries = txt_Library.Text
@@ -936,7 +936,7 @@ Partial Class ConnectionManagement
                     Select Case ThisConnection.DatabaseType
                         Case cDataConnections.cDatabaseType.SAP
                             Try
-                                Dim cnAdvise As Short = 1
+                                Dim connectedValue As Short = 1
                                 Dim objRFC As Object
                                 Dim MySAPcn As Object
                                 objRFC = CreateObject("SAP.Functions")
@@ -946,7 +946,7 @@ Partial Class ConnectionManagement
                                 ' CreateObject fails into the same Catch when the ProgID is not
                                 ' registered.
                                 If MySAPcn.Logon(0, False) Then
-                                    If MySAPcn.IsConnected <> cnAdvise Then
+                                    If MySAPcn.IsConnected <> connectedValue Then
                                         Throw New Exception("Error connecting to SAP via SAP Login dialog")
                                     End If
                                     txt_Status.Text &= "Success!"

@@ -19,32 +19,32 @@ Public Class ExplorerView
     Private Sub AfterNodeSelect(ByVal pathName As String, ByVal CSI As ExpTreeLib.CShItem) Handles ExpTree1.ExpTreeNodeSelected
         Dim FolderList As New ArrayList
 
-        Dim FoldersAndFiles As New ArrayList
+        Dim FileList As New ArrayList
 
-        ' My Computer gets only directories, so FoldersAndFiles stays empty there.
+        ' My Computer gets only directories, so FileList stays empty there.
         If CSI.DisplayName.Equals(ExpTreeLib.CShItem.strMyComputer) Then
             FolderList = CSI.GetDirectories(True)
         Else
             FolderList = CSI.GetDirectories(True)
-            FoldersAndFiles = CSI.GetFiles()
+            FileList = CSI.GetFiles()
         End If
 
-        Dim Count As Integer = FolderList.Count + FoldersAndFiles.Count
+        Dim Count As Integer = FolderList.Count + FileList.Count
 
         If Count > 0 Then
 
 
             FolderList.Sort()
-            FoldersAndFiles.Sort()
+            FileList.Sort()
 
             Me.Text = pathName
 
-            Me.sbr1.Text = pathName & "                 " & FolderList.Count & " Directories " & FoldersAndFiles.Count & " Files"
+            Me.sbr1.Text = pathName & "                 " & FolderList.Count & " Directories " & FileList.Count & " Files"
 
             Dim SmallList As ArrayList = New ArrayList(Count)
             ' Folders go before files, and each group is sorted on its own.
             SmallList.AddRange(FolderList)
-            SmallList.AddRange(FoldersAndFiles)
+            SmallList.AddRange(FileList)
 
             ' Pairs with EndUpdate so the list repaints once, after all items are added.
             lv12.BeginUpdate()

@@ -148,7 +148,7 @@ Friend Class FileListView : Inherits ListView
             ' Keeps the text before the last backslash, e.g. "C:\Q\a.edq" gives "C:\Q".
             GlobalVariables.QuerySelection_Path = GlobalVariables.QuerySelection.Substring(0, GlobalVariables.QuerySelection.LastIndexOf("\"))
             GlobalVariables.QuerySelection_Name = item.Text
-            GlobalVariables.QuerySelection_Multi(countMulti) = GlobalVariables.QuerySelection.ToString
+            GlobalVariables.QuerySelection_Multi(countMulti) = GlobalVariables.QuerySelection
             countMulti += 1
         Next
     End Sub

@@ -33,7 +33,7 @@ Partial Module GlobalVariables
             Dim ODBCCmD As OdbcCommand
             Dim ODBCEx As OdbcException
             ODBCCmD = New OdbcCommand
-            Dim SCVr As String
+            Dim ColumnsSQL As String
             Dim dr As DataRow
 
 
@@ -69,13 +69,13 @@ Partial Module GlobalVariables
                     ODBCCn.ConnectionString = ThisConnection.ConnectionString
                     ODBCCn.Open()
                 Else
-                    SchemaAdo.Open(ThisConnection.ConnectionString, "", "", -1)
+                    SchemaAdo.Open(ThisConnection.ConnectionString, "", "", ADODB.ConnectOptionEnum.adConnectUnspecified)
                 End If
 
             End If
 
-            SCVr = "SELECT  qsys2.SYSCOLUMNS.COLUMN_NAME, qsys2.SYSCOLUMNS.TABLE_NAME, qsys2.SYSCOLUMNS.DATA_TYPE, qsys2.SYSCOLUMNS.TABLE_SCHEMA, qsys2.SYSCOLUMNS.COLUMN_TEXT FROM qsys2.SYSCOLUMNS " & " WHERE  (((qsys2.SYSCOLUMNS.SYSTEM_TABLE_SCHEMA)=?) ) AND (((qsys2.SYSCOLUMNS.TABLE_NAME)=?) ) ORDER BY qsys2.SYSCOLUMNS.ORDINAL_POSITION"
-            ODBCCmD.CommandText = SCVr
+            ColumnsSQL = "SELECT  qsys2.SYSCOLUMNS.COLUMN_NAME, qsys2.SYSCOLUMNS.TABLE_NAME, qsys2.SYSCOLUMNS.DATA_TYPE, qsys2.SYSCOLUMNS.TABLE_SCHEMA, qsys2.SYSCOLUMNS.COLUMN_TEXT FROM qsys2.SYSCOLUMNS " & " WHERE  (((qsys2.SYSCOLUMNS.SYSTEM_TABLE_SCHEMA)=?) ) AND (((qsys2.SYSCOLUMNS.TABLE_NAME)=?) ) ORDER BY qsys2.SYSCOLUMNS.ORDINAL_POSITION"
+            ODBCCmD.CommandText = ColumnsSQL
             ' The catalog query uses positional ? markers, so the names given here are ignored and
             ' the order of these two AddWithValue calls must match SYSTEM_TABLE_SCHEMA then
             ' TABLE_NAME.
@@ -110,8 +110,8 @@ Partial Module GlobalVariables
             ' fails, the last ODBC error is raised and the function returns False.
             If Not success Then
                 Try
-                    SCVr = "SELECT  qsys2.SYSCOLUMNS.COLUMN_NAME, qsys2.SYSCOLUMNS.TABLE_NAME, qsys2.SYSCOLUMNS.DATA_TYPE, qsys2.SYSCOLUMNS.TABLE_SCHEMA, qsys2.SYSCOLUMNS.COLUMN_TEXT FROM qsys2.SYSCOLUMNS " & " WHERE  (((qsys2.SYSCOLUMNS.SYSTEM_TABLE_SCHEMA)=?) ) AND (((qsys2.SYSCOLUMNS.TABLE_NAME)=?) ) "
-                    ODBCCmD.CommandText = SCVr
+                    ColumnsSQL = "SELECT  qsys2.SYSCOLUMNS.COLUMN_NAME, qsys2.SYSCOLUMNS.TABLE_NAME, qsys2.SYSCOLUMNS.DATA_TYPE, qsys2.SYSCOLUMNS.TABLE_SCHEMA, qsys2.SYSCOLUMNS.COLUMN_TEXT FROM qsys2.SYSCOLUMNS " & " WHERE  (((qsys2.SYSCOLUMNS.SYSTEM_TABLE_SCHEMA)=?) ) AND (((qsys2.SYSCOLUMNS.TABLE_NAME)=?) ) "
+                    ODBCCmD.CommandText = ColumnsSQL
                     If ExqlINI.Debug Then
                     End If
                     If ODBCCnD.State <> ConnectionState.Open Then
@@ -238,7 +238,7 @@ Partial Module GlobalVariables
             Dim ODBCCmD As OdbcCommand
             Dim ODBCEx As OdbcException
             ODBCCmD = New OdbcCommand
-            Dim SCVr As String
+            Dim ColumnsSQL As String
             Dim dr As DataRow
 
 
@@ -268,8 +268,8 @@ Partial Module GlobalVariables
                 SchemaAdo.Open()
             End If
 
-            SCVr = "SELECT  qsys2.SYSCOLUMNS.COLUMN_NAME, qsys2.SYSCOLUMNS.TABLE_NAME, qsys2.SYSCOLUMNS.DATA_TYPE, qsys2.SYSCOLUMNS.TABLE_SCHEMA, qsys2.SYSCOLUMNS.COLUMN_TEXT, qsys2.SYSCOLUMNS.CCSID, qsys2.SYSCOLUMNS.Character_Maximum_Length FROM qsys2.SYSCOLUMNS " & " WHERE  (((qsys2.SYSCOLUMNS.SYSTEM_TABLE_SCHEMA)=?) ) AND (((qsys2.SYSCOLUMNS.TABLE_NAME)=?) ) ORDER BY qsys2.SYSCOLUMNS.ORDINAL_POSITION"
-            ODBCCmD.CommandText = SCVr
+            ColumnsSQL = "SELECT  qsys2.SYSCOLUMNS.COLUMN_NAME, qsys2.SYSCOLUMNS.TABLE_NAME, qsys2.SYSCOLUMNS.DATA_TYPE, qsys2.SYSCOLUMNS.TABLE_SCHEMA, qsys2.SYSCOLUMNS.COLUMN_TEXT, qsys2.SYSCOLUMNS.CCSID, qsys2.SYSCOLUMNS.Character_Maximum_Length FROM qsys2.SYSCOLUMNS " & " WHERE  (((qsys2.SYSCOLUMNS.SYSTEM_TABLE_SCHEMA)=?) ) AND (((qsys2.SYSCOLUMNS.TABLE_NAME)=?) ) ORDER BY qsys2.SYSCOLUMNS.ORDINAL_POSITION"
+            ODBCCmD.CommandText = ColumnsSQL
             ODBCCmD.Parameters.AddWithValue("@LibraryName", LibraryName)
             ODBCCmD.Parameters.AddWithValue("@TableName", tn)
 

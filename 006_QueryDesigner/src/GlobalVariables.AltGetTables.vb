@@ -165,7 +165,6 @@ Partial Module GlobalVariables
             Dim strSQL As String
             Dim ODBCDApt As OdbcDataAdapter
             Dim CurrentQueryLibraryName As String
-            Dim strCn As String
 
 
             DT = New DataTable
@@ -195,8 +194,7 @@ Partial Module GlobalVariables
                 txtstatus.Text += vbCrLf & "CN = " & ThisConnection.ConnectionString("") & vbCrLf
             End If
             If SrcConn.State <> ConnectionState.Open Then
-                strCn = ThisConnection.ConnectionString("") ' cn
-                SrcConn.ConnectionString = strCn
+                SrcConn.ConnectionString = ThisConnection.ConnectionString("") ' cn
                 SrcConn.Open()
             End If
 

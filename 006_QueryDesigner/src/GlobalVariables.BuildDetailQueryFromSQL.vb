@@ -118,20 +118,20 @@ Partial Module GlobalVariables
             ' Any GROUP BY turns on totals for the whole query.
             If ThisGroupByClause.Length > 0 Then ThisQuery.ShowTotals = True
 
-            Dim TempFields() As String
+            Dim FromEntries() As String
             ' Each comma-separated piece is either one table with an optional alias or a JOIN
             ' chain.
-            TempFields = TempFromClause.Split(",")
+            FromEntries = TempFromClause.Split(",")
 
-            For I = 0 To TempFields.GetUpperBound(0)
+            For I = 0 To FromEntries.GetUpperBound(0)
                 Dim TempTableText As String
                 Dim j As Integer
 
-                Dim str1 As String
-                Dim str2 As String
+                Dim AliasPrefix As String
+                Dim TablePrefix As String
 
-                TempFields(I) = LTrim(RTrim(TempFields(I)))
-                TempTableText = TempFields(I)
+                FromEntries(I) = LTrim(RTrim(FromEntries(I)))
+                TempTableText = FromEntries(I)
 
                 'added the notion of the TABLE ALIAS
                 If (TempTableText.IndexOf(" JOIN ") <= 0) Then
@@ -151,13 +151,13 @@ Partial Module GlobalVariables
                             ' Alias prefixes in the select list are rewritten to the bare table
                             ' name, matching case exactly. With FROM "DBO.ORDERS O", "O.ID"
                             ' becomes "ORDERS.ID".
-                            str1 = ThisTableAlias(0) & "."
+                            AliasPrefix = ThisTableAlias(0) & "."
                             If ThisTableName(0).IndexOf(".") > 0 Then
-                                str2 = ThisTableName(0).Substring(ThisTableName(0).IndexOf(".") + 1) & "."
+                                TablePrefix = ThisTableName(0).Substring(ThisTableName(0).IndexOf(".") + 1) & "."
                             Else
-                                str2 = ThisTableName(0) & "."
+                                TablePrefix = ThisTableName(0) & "."
                             End If
-                            TempSelectClause = TempSelectClause.Replace(str1, str2)
+                            TempSelectClause = TempSelectClause.Replace(AliasPrefix, TablePrefix)
                         Else
                             ThisTableName(0) = TempTableText.Substring(0, TempTableText.IndexOf(" "))
                         End If
@@ -207,7 +207,7 @@ Partial Module GlobalVariables
                     ' A.X=B.X" gives "A INNER" and "B ON A.X=B.X", which are cleaned to "A" and
                     ' "B" below. The ON conditions are dropped and no relationship is built from
                     ' them.
-                    ThisTableName = Split(TempFields(I), " JOIN ")
+                    ThisTableName = Split(FromEntries(I), " JOIN ")
                     ReDim ThisTable(ThisTableName.GetUpperBound(0))
                     ReDim ThisTableAlias(ThisTableName.GetUpperBound(0))
                     For j = 0 To ThisTableName.GetUpperBound(0)

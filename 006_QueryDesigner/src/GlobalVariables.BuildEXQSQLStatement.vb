@@ -27,7 +27,7 @@ Partial Module GlobalVariables
         ' FROM clause are added to it below.
         RelCol = New Collection
         Dim FromString, TabToUse As String
-        Dim TableCount As Integer
+        Dim CriteriaLength As Integer
 
         ' This separator goes between every table and field name built below, so SAP statements
         ' read TABLE~FIELD and all others TABLE.FIELD.
@@ -393,11 +393,11 @@ Partial Module GlobalVariables
                         ' B.x)) LEFT JOIN C ON (B.y = C.y)) ).
                         If RelCnt = 1 Then
 
-                            ' Only JoinType 0, 3 and 4 write join text. Any other value adds
-                            ' nothing here, but the relationship is still counted and recorded as
-                            ' present.
+                            ' Only the Standard, Left and Right join types write join text. Any other
+                            ' value adds nothing here, but the relationship is still counted and recorded
+                            ' as present.
                             Select Case NewRel.JoinType
-                                Case 0
+                                Case QDQuery.Join_Type.Standard
                                     EndingAndString = "(" + tab1 + " INNER JOIN " + tab2 + " ON ("
 
                                     If Not NewRel.JoinFunction = QDQuery.Join_Function.None Then
@@ -419,7 +419,7 @@ Partial Module GlobalVariables
                                     EndingAndString &= AddAnyOtherRelationships(NewRel.Table1, NewRel.Table2, RelCnt)
                                     EndingAndString &= ")"
 
-                                Case 3
+                                Case QDQuery.Join_Type.Left
                                     EndingAndString = "(" + tab1 + " LEFT JOIN " + tab2 + " ON ("
 
                                     If Not NewRel.JoinFunction = QDQuery.Join_Function.None Then
@@ -434,7 +434,7 @@ Partial Module GlobalVariables
                                     ' to add them
                                     EndingAndString &= AddAnyOtherRelationships(NewRel.Table1, NewRel.Table2, RelCnt)
                                     EndingAndString &= ")"
-                                Case 4
+                                Case QDQuery.Join_Type.Right
                                     EndingAndString = "(" + tab1 + " RIGHT JOIN " + tab2 + " ON ("
 
                                     If Not NewRel.JoinFunction = QDQuery.Join_Function.None Then
@@ -456,7 +456,7 @@ Partial Module GlobalVariables
                             ' join keeps every join nested two at a time.
                             EndingAndString = "(" + EndingAndString
                             Select Case NewRel.JoinType
-                                Case 0
+                                Case QDQuery.Join_Type.Standard
                                     EndingAndString = EndingAndString + " INNER JOIN " + tab2 + " ON ("
 
                                     If Not NewRel.JoinFunction = QDQuery.Join_Function.None Then
@@ -471,7 +471,7 @@ Partial Module GlobalVariables
                                     ' to add them
                                     EndingAndString &= AddAnyOtherRelationships(NewRel.Table1, NewRel.Table2, RelCnt)
                                     EndingAndString &= ""
-                                Case 3
+                                Case QDQuery.Join_Type.Left
                                     EndingAndString = EndingAndString + " LEFT JOIN " + tab2 + " ON ("
 
                                     If Not NewRel.JoinFunction = QDQuery.Join_Function.None Then
@@ -486,7 +486,7 @@ Partial Module GlobalVariables
                                     ' to add them
                                     EndingAndString &= AddAnyOtherRelationships(NewRel.Table1, NewRel.Table2, RelCnt)
                                     EndingAndString &= ""
-                                Case 4
+                                Case QDQuery.Join_Type.Right
                                     EndingAndString = EndingAndString + " RIGHT JOIN " + tab2 + " ON ("
 
                                     If Not NewRel.JoinFunction = QDQuery.Join_Function.None Then
@@ -542,15 +542,14 @@ Partial Module GlobalVariables
                     ' spacing aside.
                     CritCnt = 0
                     For Each SelCrit In UseField.QDFieldCriteria
-                        ' A criterion with empty or Nothing text adds no condition. TableCount
-                        ' holds only the text's length here.
+                        ' A criterion with empty or Nothing text adds no condition.
                         If SelCrit.ExpString Is Nothing Then
-                            TableCount = 0
+                            CriteriaLength = 0
                         Else
-                            TableCount = SelCrit.ExpString.Length
+                            CriteriaLength = SelCrit.ExpString.Length
                         End If
 
-                        If TableCount > 0 Then
+                        If CriteriaLength > 0 Then
 
                             xSQ = False
                             xSQ = NeedBrackets(UseField.FieldName)

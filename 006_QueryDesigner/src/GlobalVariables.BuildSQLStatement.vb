@@ -11,7 +11,7 @@ Partial Module GlobalVariables
         Dim strTemp, strTemp1, strTemp2, strTemp3, strOutput, strOneTable As String
         Dim SelectFields As String
         Dim SelectedItem As QDQuery.QDSelectedField
-        Dim ctr, i, SortOrderCount, z As Integer
+        Dim ctr, i, HavingStackIndex, z As Integer
         Dim SortArr() As String
         Dim NumberOfRelationships As Integer
         Dim CountField As String
@@ -22,19 +22,19 @@ Partial Module GlobalVariables
         Dim BracketsExist As Boolean
         Dim UseBrackets As Boolean
         Dim SharedStack() As String
-        Dim SharedStackIndex, NumberOfCriteria As Integer
+        Dim SharedStackIndex, CriteriaLength As Integer
         Dim CurrExp As String
         Dim SingleCurrentFieldTable As String
         Dim AliasName As String
         Dim CurrentFieldInUse As QDQuery.QDSelectedField
         Dim Comment As String
-        Dim BIAccess As String
+        Dim TableFieldSeparator As String
         ' SAP separates table and field with "~" instead of ".". Every table-qualified reference
-        ' below uses BIAccess, including join conditions and criteria.
+        ' below uses TableFieldSeparator, including join conditions and criteria.
         If ThisConnection.DatabaseType = cDataConnections.cDatabaseType.SAP Then
-            BIAccess = "~"
+            TableFieldSeparator = "~"
         Else
-            BIAccess = "."
+            TableFieldSeparator = "."
         End If
 
 
@@ -163,7 +163,7 @@ Partial Module GlobalVariables
                 ' order still apply below.
                 If SelectedItem.Visible = True Then
                     If SelectedItem.TableName <> "(none)" Then
-                        strOneTable = " " & CountField & SingleCurrentFieldTable & BIAccess & strTemp
+                        strOneTable = " " & CountField & SingleCurrentFieldTable & TableFieldSeparator & strTemp
                     Else
                         strOneTable = " " & CountField & strTemp
                     End If
@@ -368,33 +368,33 @@ Partial Module GlobalVariables
                                     ' With a join function set, both sides are wrapped in TRIM and
                                     ' the relationship's prefixes and suffixes are not used.
                                     If CurRelationship.JoinFunction <> QDQuery.Join_Function.None Then
-                                        strTemp2 = strTemp2 & "TRIM(" & strTable1 & BIAccess & strField1 & ")  = "
-                                        strTemp2 = strTemp2 & "TRIM(" & strTable2 & BIAccess & strField2 & ") )"
+                                        strTemp2 = strTemp2 & "TRIM(" & strTable1 & TableFieldSeparator & strField1 & ")  = "
+                                        strTemp2 = strTemp2 & "TRIM(" & strTable2 & TableFieldSeparator & strField2 & ") )"
                                     Else
-                                        strTemp2 = strTemp2 & CurRelationship.Prefix1 & strTable1 & BIAccess & strField1 & CurRelationship.Suffix1 & " = "
-                                        strTemp2 = strTemp2 & CurRelationship.prefix2 & strTable2 & BIAccess & strField2 & CurRelationship.suffix2 & ")"
+                                        strTemp2 = strTemp2 & CurRelationship.Prefix1 & strTable1 & TableFieldSeparator & strField1 & CurRelationship.Suffix1 & " = "
+                                        strTemp2 = strTemp2 & CurRelationship.prefix2 & strTable2 & TableFieldSeparator & strField2 & CurRelationship.suffix2 & ")"
                                     End If
                                     strTemp2 = strTemp2 & AddAnyOtherRelationships(CurRelationship.Table1, CurRelationship.Table2, NumberOfRelationships)
                                     strTemp2 = strTemp2 & ")"
                                 Case QDQuery.Join_Type.Left
                                     strTemp2 = "(" & strTable1 & " LEFT JOIN " & strTable2 & " ON ("
                                     If CurRelationship.JoinFunction <> QDQuery.Join_Function.None Then
-                                        strTemp2 = strTemp2 & "TRIM(" & strTable1 & BIAccess & strField1 & ")  = "
-                                        strTemp2 = strTemp2 & "TRIM(" & strTable2 & BIAccess & strField2 & ") )"
+                                        strTemp2 = strTemp2 & "TRIM(" & strTable1 & TableFieldSeparator & strField1 & ")  = "
+                                        strTemp2 = strTemp2 & "TRIM(" & strTable2 & TableFieldSeparator & strField2 & ") )"
                                     Else
-                                        strTemp2 = strTemp2 & CurRelationship.Prefix1 & strTable1 & BIAccess & strField1 & CurRelationship.Suffix1 & " = "
-                                        strTemp2 = strTemp2 & CurRelationship.prefix2 & strTable2 & BIAccess & strField2 & CurRelationship.suffix2 & ")"
+                                        strTemp2 = strTemp2 & CurRelationship.Prefix1 & strTable1 & TableFieldSeparator & strField1 & CurRelationship.Suffix1 & " = "
+                                        strTemp2 = strTemp2 & CurRelationship.prefix2 & strTable2 & TableFieldSeparator & strField2 & CurRelationship.suffix2 & ")"
                                     End If
                                     strTemp2 = strTemp2 & AddAnyOtherRelationships(CurRelationship.Table1, CurRelationship.Table2, NumberOfRelationships)
                                     strTemp2 = strTemp2 & ")"
                                 Case QDQuery.Join_Type.Right
                                     strTemp2 = "(" & strTable1 & " RIGHT JOIN " & strTable2 & " ON ("
                                     If CurRelationship.JoinFunction <> QDQuery.Join_Function.None Then
-                                        strTemp2 = strTemp2 & "TRIM(" & strTable1 & BIAccess & strField1 & ")  = "
-                                        strTemp2 = strTemp2 & "TRIM(" & strTable2 & BIAccess & strField2 & ") )"
+                                        strTemp2 = strTemp2 & "TRIM(" & strTable1 & TableFieldSeparator & strField1 & ")  = "
+                                        strTemp2 = strTemp2 & "TRIM(" & strTable2 & TableFieldSeparator & strField2 & ") )"
                                     Else
-                                        strTemp2 = strTemp2 & CurRelationship.Prefix1 & strTable1 & BIAccess & strField1 & CurRelationship.Suffix1 & " = "
-                                        strTemp2 = strTemp2 & CurRelationship.prefix2 & strTable2 & BIAccess & strField2 & CurRelationship.suffix2 & ")"
+                                        strTemp2 = strTemp2 & CurRelationship.Prefix1 & strTable1 & TableFieldSeparator & strField1 & CurRelationship.Suffix1 & " = "
+                                        strTemp2 = strTemp2 & CurRelationship.prefix2 & strTable2 & TableFieldSeparator & strField2 & CurRelationship.suffix2 & ")"
                                     End If
                                     strTemp2 = strTemp2 & AddAnyOtherRelationships(CurRelationship.Table1, CurRelationship.Table2, NumberOfRelationships)
                                     strTemp2 = strTemp2 & ")"
@@ -410,33 +410,33 @@ Partial Module GlobalVariables
                                 Case QDQuery.Join_Type.Standard, QDQuery.Join_Type.Inner
                                     strTemp2 = strTemp2 & " INNER JOIN " & strTable2 & " ON ("
                                     If CurRelationship.JoinFunction <> QDQuery.Join_Function.None Then
-                                        strTemp2 = strTemp2 & "TRIM(" & strTable1 & BIAccess & strField1 & ")  = "
-                                        strTemp2 = strTemp2 & "TRIM(" & strTable2 & BIAccess & strField2 & ") )"
+                                        strTemp2 = strTemp2 & "TRIM(" & strTable1 & TableFieldSeparator & strField1 & ")  = "
+                                        strTemp2 = strTemp2 & "TRIM(" & strTable2 & TableFieldSeparator & strField2 & ") )"
                                     Else
-                                        strTemp2 = strTemp2 & CurRelationship.Prefix1 & strTable1 & BIAccess & strField1 & CurRelationship.Suffix1 & " = "
-                                        strTemp2 = strTemp2 & CurRelationship.prefix2 & strTable2 & BIAccess & strField2 & CurRelationship.suffix2 & ")"
+                                        strTemp2 = strTemp2 & CurRelationship.Prefix1 & strTable1 & TableFieldSeparator & strField1 & CurRelationship.Suffix1 & " = "
+                                        strTemp2 = strTemp2 & CurRelationship.prefix2 & strTable2 & TableFieldSeparator & strField2 & CurRelationship.suffix2 & ")"
                                     End If
                                     strTemp2 = strTemp2 & AddAnyOtherRelationships(CurRelationship.Table1, CurRelationship.Table2, NumberOfRelationships)
                                     strTemp2 = strTemp2 & ""
                                 Case QDQuery.Join_Type.Left
                                     strTemp2 = strTemp2 & " LEFT JOIN " & strTable2 & " ON ("
                                     If CurRelationship.JoinFunction <> QDQuery.Join_Function.None Then
-                                        strTemp2 = strTemp2 & "TRIM(" & strTable1 & BIAccess & strField1 & ")  = "
-                                        strTemp2 = strTemp2 & "TRIM(" & strTable2 & BIAccess & strField2 & ") )"
+                                        strTemp2 = strTemp2 & "TRIM(" & strTable1 & TableFieldSeparator & strField1 & ")  = "
+                                        strTemp2 = strTemp2 & "TRIM(" & strTable2 & TableFieldSeparator & strField2 & ") )"
                                     Else
-                                        strTemp2 = strTemp2 & CurRelationship.Prefix1 & strTable1 & BIAccess & strField1 & CurRelationship.Suffix1 & " = "
-                                        strTemp2 = strTemp2 & CurRelationship.prefix2 & strTable2 & BIAccess & strField2 & CurRelationship.suffix2 & ")"
+                                        strTemp2 = strTemp2 & CurRelationship.Prefix1 & strTable1 & TableFieldSeparator & strField1 & CurRelationship.Suffix1 & " = "
+                                        strTemp2 = strTemp2 & CurRelationship.prefix2 & strTable2 & TableFieldSeparator & strField2 & CurRelationship.suffix2 & ")"
                                     End If
                                     strTemp2 = strTemp2 & AddAnyOtherRelationships(CurRelationship.Table1, CurRelationship.Table2, NumberOfRelationships)
                                     strTemp2 = strTemp2 & ""
                                 Case QDQuery.Join_Type.Right
                                     strTemp2 = strTemp2 & " RIGHT JOIN " & strTable2 & " ON ("
                                     If CurRelationship.JoinFunction <> QDQuery.Join_Function.None Then
-                                        strTemp2 = strTemp2 & "TRIM(" & strTable1 & BIAccess & strField1 & ")  = "
-                                        strTemp2 = strTemp2 & "TRIM(" & strTable2 & BIAccess & strField2 & ") )"
+                                        strTemp2 = strTemp2 & "TRIM(" & strTable1 & TableFieldSeparator & strField1 & ")  = "
+                                        strTemp2 = strTemp2 & "TRIM(" & strTable2 & TableFieldSeparator & strField2 & ") )"
                                     Else
-                                        strTemp2 = strTemp2 & CurRelationship.Prefix1 & strTable1 & BIAccess & strField1 & CurRelationship.Suffix1 & " = "
-                                        strTemp2 = strTemp2 & CurRelationship.prefix2 & strTable2 & BIAccess & strField2 & CurRelationship.suffix2 & ")"
+                                        strTemp2 = strTemp2 & CurRelationship.Prefix1 & strTable1 & TableFieldSeparator & strField1 & CurRelationship.Suffix1 & " = "
+                                        strTemp2 = strTemp2 & CurRelationship.prefix2 & strTable2 & TableFieldSeparator & strField2 & CurRelationship.suffix2 & ")"
                                     End If
                                     strTemp2 = strTemp2 & AddAnyOtherRelationships(CurRelationship.Table1, CurRelationship.Table2, NumberOfRelationships)
                                     strTemp2 = strTemp2 & ""
@@ -466,11 +466,11 @@ Partial Module GlobalVariables
                         Dim indexCriteria As Integer = 0
                         For Each criteria As QDQuery.QDCriteria In SelectedItem.QDFieldCriteria
                             If criteria.ExpString Is Nothing Then
-                                NumberOfCriteria = 0
+                                CriteriaLength = 0
                             Else
-                                NumberOfCriteria = criteria.ExpString.Length
+                                CriteriaLength = criteria.ExpString.Length
                             End If
-                            If NumberOfCriteria > 0 Then
+                            If CriteriaLength > 0 Then
                                 If Brackets = True And SelectedItem.TableName <> "(none)" Then
                                     If ThisConnection.DatabaseType = cDataConnections.cDatabaseType.Oracle Or ThisConnection.Syntaxtype = cDataConnections.cSyntaxType.ProgressSQL92PUB Then
                                         strTemp = """" & SelectedItem.FieldName & """"
@@ -527,7 +527,7 @@ Partial Module GlobalVariables
                                     ' than 101 criteria raises IndexOutOfRangeException.
                                     SharedStack(indexCriteria) = SharedStack(indexCriteria) & "( " & CurrExp & " "
                                 Else
-                                    SharedStack(indexCriteria) = SharedStack(indexCriteria) & "( " & SingleCurrentFieldTable & BIAccess & strTemp & " "
+                                    SharedStack(indexCriteria) = SharedStack(indexCriteria) & "( " & SingleCurrentFieldTable & TableFieldSeparator & strTemp & " "
                                 End If
                                 SharedStack(indexCriteria) = SharedStack(indexCriteria) & criteria.ExpString & ") AND "
                             End If
@@ -620,7 +620,7 @@ Partial Module GlobalVariables
                         End If
                         strOutput = "" 'begin by initializing
                         If SelectedItem.TableName <> "(none)" Then
-                            strOutput = " " & SingleCurrentFieldTable & BIAccess & strTemp
+                            strOutput = " " & SingleCurrentFieldTable & TableFieldSeparator & strTemp
                         Else
                             strOutput = " " & strTemp
                         End If
@@ -711,7 +711,7 @@ Partial Module GlobalVariables
                                             End If
                                             SharedStack(IndexOfCriteria) = SharedStack(IndexOfCriteria) & "(" & CurrExp & ")"
                                         Else
-                                            SharedStack(IndexOfCriteria) = SharedStack(IndexOfCriteria) & "(" & SingleCurrentFieldTable & BIAccess & strTemp & ")"
+                                            SharedStack(IndexOfCriteria) = SharedStack(IndexOfCriteria) & "(" & SingleCurrentFieldTable & TableFieldSeparator & strTemp & ")"
                                         End If
 
 
@@ -733,11 +733,11 @@ Partial Module GlobalVariables
                     i += 1
                 Loop While i <= 100
                 strTemp2 = ""
-                SortOrderCount = 0
+                HavingStackIndex = 0
                 Do
-                    If SharedStack(SortOrderCount).Length > 0 Then strTemp2 = strTemp2 & "(" & SharedStack(SortOrderCount) & ") OR "
-                    SortOrderCount += 1
-                Loop While SortOrderCount <= 100
+                    If SharedStack(HavingStackIndex).Length > 0 Then strTemp2 = strTemp2 & "(" & SharedStack(HavingStackIndex) & ") OR "
+                    HavingStackIndex += 1
+                Loop While HavingStackIndex <= 100
                 If strTemp2.EndsWith("OR ") = True Then strTemp2 = strTemp2.Remove(strTemp2.Length - 3, 3) 'remove last OR
                 If strTemp2.Length > 0 Then
                     SelectFields = SelectFields & "HAVING "
@@ -804,7 +804,7 @@ Partial Module GlobalVariables
                         End If
                     Else
                         If Not (CurrentFieldInUse.GroupBy.ToUpper = "GROUP BY") And Not (CurrentFieldInUse.GroupBy.ToUpper = "EXPRESSION") And Not (CurrentFieldInUse.GroupBy.ToUpper = "WHERE") And ThisQuery.ShowTotals = True Then 'special test for the group by in order to add them in order to avoid errors with unwanted aggregates
-                            strTemp1 = strTemp1 & CurrentFieldInUse.GroupBy & "(" & SingleCurrentFieldTable & BIAccess & strTemp & ")"
+                            strTemp1 = strTemp1 & CurrentFieldInUse.GroupBy & "(" & SingleCurrentFieldTable & TableFieldSeparator & strTemp & ")"
                         Else
                             ' AS400 and iSeries sort by the field's alias when it has one, instead
                             ' of the qualified column.
@@ -813,11 +813,11 @@ Partial Module GlobalVariables
                                 If CurrentFieldInUse.AliasName <> "" Then
                                     AliasName = CurrentFieldInUse.AliasName
                                 Else
-                                    AliasName = SingleCurrentFieldTable & BIAccess & strTemp
+                                    AliasName = SingleCurrentFieldTable & TableFieldSeparator & strTemp
                                 End If
                                 strTemp1 = strTemp1 & AliasName
                             Else
-                                strTemp1 = strTemp1 & SingleCurrentFieldTable & BIAccess & strTemp
+                                strTemp1 = strTemp1 & SingleCurrentFieldTable & TableFieldSeparator & strTemp
                             End If
                         End If
                     End If

@@ -162,7 +162,7 @@ EndOnLoadParam:
         Dim da As OleDb.OleDbDataAdapter
         Dim Contbl As New DataTable
         Dim j As Integer = 0      ' imported connections count
-        Dim cont As Boolean = False ' nothing to import flag
+        Dim NothingToImport As Boolean = False
         ' An empty path means exqlmast.mdb in the ExqlINI.ExqlMast folder.
         If Pathtoexql = "" Then Pathtoexql = ExqlINI.ExqlMast & "\exqlmast.mdb"
         OleConn.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Pathtoexql & ";Jet OLEDB:Database Password=YOUR_DB_PASSWORD"
@@ -180,12 +180,12 @@ EndOnLoadParam:
             ' Any Fill error lands here and skips the whole import. An empty table without error
             ' imports zero connections and still saves.
             MsgBox("There are no connections in the exqlmast.mdb to import! ", MsgBoxStyle.OkOnly, "Nothing to import")
-            cont = True
+            NothingToImport = True
         End Try
         da = Nothing
         cmd = Nothing
         OleConn.Close()
-        If cont = False Then
+        If NothingToImport = False Then
 
 
             Dim line As DataRow

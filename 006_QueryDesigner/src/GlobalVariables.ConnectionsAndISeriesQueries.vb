@@ -51,7 +51,7 @@ Partial Module GlobalVariables
         rs2 = New ADODB.Recordset
         cmd = New ADODB.Command
 
-        If cn.State = 0 Then
+        If cn.State = ADODB.ObjectStateEnum.adStateClosed Then
 
             Try
 
@@ -81,7 +81,7 @@ Partial Module GlobalVariables
 
                 cn.Close()
 
-                If cn.State = 0 Then
+                If cn.State = ADODB.ObjectStateEnum.adStateClosed Then
                     cn.CursorLocation = ADODB.CursorLocationEnum.adUseServer
                     cn.Open(ThisConnection.ConnectionString(""))
                 End If
@@ -195,7 +195,7 @@ Partial Module GlobalVariables
         rs2 = New ADODB.Recordset
         cmd = New ADODB.Command
 
-        If cn.State = 0 Then
+        If cn.State = ADODB.ObjectStateEnum.adStateClosed Then
 
             cn.CursorLocation = ADODB.CursorLocationEnum.adUseServer
             cn.Open(ThisConnection.ConnectionString(""))
@@ -302,7 +302,7 @@ Partial Module GlobalVariables
 
         Dim arPieces(1000) As String
 
-        Dim sFrom As String
+        Dim sColumns As String
         Dim sSelect As String
         Dim sOrder As String
         Dim sGroup As String
@@ -329,10 +329,10 @@ Partial Module GlobalVariables
 
         ' Starts after the six letters of "SELECT", so this holds the column list. For "SELECT a,
         ' b  FROM  t", nFrom is 12 and the trimmed text is "a, b".
-        sFrom = Trim(Mid(sSql, 7, nFrom - 6))
+        sColumns = Trim(Mid(sSql, 7, nFrom - 6))
 
         'Replace CR's in the dimensions
-        nIndex = InStr(sFrom, vbCrLf)
+        nIndex = InStr(sColumns, vbCrLf)
         If nIndex > 0 Then
             ' Joins the column list onto one line, adding a single space only where neither side
             ' of the break already has one.
@@ -340,21 +340,21 @@ Partial Module GlobalVariables
                 Dim sTemp As String
                 Dim sTail As String
 
-                sTemp = Mid(sFrom, 1, nIndex - 1)
-                sTail = Mid(sFrom, nIndex + 2)
+                sTemp = Mid(sColumns, 1, nIndex - 1)
+                sTail = Mid(sColumns, nIndex + 2)
 
                 If Right(sTemp, 1) <> " " And Left(sTail, 1) <> " " Then
                     sTemp = sTemp & " "
                 End If
 
-                sFrom = sTemp & sTail
-                nIndex = InStr(sFrom, vbCrLf)
+                sColumns = sTemp & sTail
+                nIndex = InStr(sColumns, vbCrLf)
             Loop
         End If
 
         'Count the aliases
         nPieces = 0
-        vSections = Split(sFrom, ",")
+        vSections = Split(sColumns, ",")
         nCol = 0
 
         For Each vSection In vSections
@@ -395,7 +395,7 @@ Partial Module GlobalVariables
             sGroup = Mid(sSql, nFrom, Len(sSql) - nFrom)
         End If
 
-        sSql = sSelect & vbCrLf & sFrom & vbCrLf & vbCrLf & sGroup
+        sSql = sSelect & vbCrLf & sColumns & vbCrLf & vbCrLf & sGroup
 
         If ParseSummary <> "" Then
             sSql = sSql & vbCrLf & "  GROUP BY  " & ParseSummary

@@ -234,7 +234,7 @@ Partial Module GlobalVariables
                         Dim rsA, rsB, rsKeyColumns As New ADODB.Recordset
                         Dim cmd As New ADODB.Command
 
-                        If cnOrigQDT.State = 0 Then
+                        If cnOrigQDT.State = ADODB.ObjectStateEnum.adStateClosed Then
                             System.Windows.Forms.Application.DoEvents()
 
                             cnOrigQDT.CursorLocation = ADODB.CursorLocationEnum.adUseServer
@@ -325,10 +325,10 @@ Partial Module GlobalVariables
                                     Dim strDescription As String = sDescription
                                     ' Under Option Strict Off, DATA_TYPE is converted to its
                                     ' numeric text, so the cases compare strings, not numbers.
-                                    Dim lngDataType As String = rsA.Fields.Item("DATA_TYPE").Value
+                                    Dim strDataType As String = rsA.Fields.Item("DATA_TYPE").Value
 
 
-                                    Select Case lngDataType
+                                    Select Case strDataType
                                         Case "129", "128"
                                             ' Key flags are always False for iSeries, Access and
                                             ' ODBC columns.
@@ -343,9 +343,9 @@ Partial Module GlobalVariables
                                     ' DESCRIPTION column is used. When that is null the caption is
                                     ' empty.
                                     If rsA.Fields.Item("DESCRIPTION").Value Is DBNull.Value Then
-                                        Dim lngDataType As String = rsA.Fields.Item("DATA_TYPE").Value
+                                        Dim strDataType As String = rsA.Fields.Item("DATA_TYPE").Value
 
-                                        Select Case lngDataType
+                                        Select Case strDataType
                                             Case "129", "128"
                                                 ThisQuery.AddAvailFields(rsA.Fields.Item("COLUMN_NAME").Value, "", QDQuery.QDTable.FieldType.TextField, False, nPrecision)
                                             Case "14", "131"
@@ -355,9 +355,9 @@ Partial Module GlobalVariables
                                         End Select
                                     Else
                                         Dim strDescription As String = rsA.Fields.Item("DESCRIPTION").Value
-                                        Dim lngDataType As String = rsA.Fields.Item("DATA_TYPE").Value
+                                        Dim strDataType As String = rsA.Fields.Item("DATA_TYPE").Value
 
-                                        Select Case lngDataType
+                                        Select Case strDataType
                                             Case "129", "128"
                                                 ThisQuery.AddAvailFields(rsA.Fields.Item("COLUMN_NAME").Value, strDescription.Replace(" .", ""), QDQuery.QDTable.FieldType.TextField, False, nPrecision, strDescription)
                                             Case "14", "131"
@@ -376,7 +376,7 @@ Partial Module GlobalVariables
                             End While
                             rsA.Close()
                             cnOdbc.Close()
-                            If cn2.State <> 0 Then cn2.Close()
+                            If cn2.State <> ADODB.ObjectStateEnum.adStateClosed Then cn2.Close()
 
                             cnOrigQDT.Close()
                             System.Windows.Forms.Application.DoEvents()
@@ -511,7 +511,7 @@ Partial Module GlobalVariables
                     Dim rsA As New ADODB.Recordset
                     Try
 
-                        If cnOrigQDT.State = 0 Then
+                        If cnOrigQDT.State = ADODB.ObjectStateEnum.adStateClosed Then
                             System.Windows.Forms.Application.DoEvents()
 
                             cnOrigQDT.CursorLocation = ADODB.CursorLocationEnum.adUseServer
@@ -534,9 +534,9 @@ Partial Module GlobalVariables
                         While Not (rsA.EOF)
                             System.Windows.Forms.Application.DoEvents()
                             If rsA.Fields.Item("DESCRIPTION").Value Is DBNull.Value Then
-                                Dim lngDataType As String = rsA.Fields.Item("DATA_TYPE").Value
+                                Dim strDataType As String = rsA.Fields.Item("DATA_TYPE").Value
 
-                                Select Case lngDataType
+                                Select Case strDataType
 
                                     Case "11"
                                         ThisQuery.AddAvailFields(rsA.Fields.Item("COLUMN_NAME").Value, "", QDQuery.QDTable.FieldType.BooleanField)
@@ -552,9 +552,9 @@ Partial Module GlobalVariables
 
                             Else
                                 Dim strDescription As String = rsA.Fields.Item("DESCRIPTION").Value
-                                Dim lngDataType As String = rsA.Fields.Item("DATA_TYPE").Value
+                                Dim strDataType As String = rsA.Fields.Item("DATA_TYPE").Value
 
-                                Select Case lngDataType
+                                Select Case strDataType
 
                                     Case "11"
                                         ThisQuery.AddAvailFields(rsA.Fields.Item("COLUMN_NAME").Value, strDescription.Replace(" .", ""), QDQuery.QDTable.FieldType.BooleanField, False, -1, strDescription)
@@ -577,15 +577,15 @@ Partial Module GlobalVariables
                     Catch ex As Exception
                         MessageBox.Show("Failed to connect to data source")
                     Finally
-                        If rsA.State <> 0 Then rsA.Close()
-                        If cnOrigQDT.State <> 0 Then cnOrigQDT.Close()
+                        If rsA.State <> ADODB.ObjectStateEnum.adStateClosed Then rsA.Close()
+                        If cnOrigQDT.State <> ADODB.ObjectStateEnum.adStateClosed Then cnOrigQDT.Close()
                     End Try
                 Case cDataConnections.cDatabaseType.ODBC
                     Dim cnOrigQDT As New ADODB.Connection
                     Dim rsA As New ADODB.Recordset
                     Try
 
-                        If cnOrigQDT.State = 0 Then
+                        If cnOrigQDT.State = ADODB.ObjectStateEnum.adStateClosed Then
                             System.Windows.Forms.Application.DoEvents()
 
                             cnOrigQDT.CursorLocation = ADODB.CursorLocationEnum.adUseServer
@@ -602,9 +602,9 @@ Partial Module GlobalVariables
                         While Not (rsA.EOF)
                             System.Windows.Forms.Application.DoEvents()
                             If rsA.Fields.Item("DESCRIPTION").Value Is DBNull.Value Then
-                                Dim lngDataType As String = rsA.Fields.Item("DATA_TYPE").Value
+                                Dim strDataType As String = rsA.Fields.Item("DATA_TYPE").Value
 
-                                Select Case lngDataType
+                                Select Case strDataType
 
                                     Case "11"
                                         ThisQuery.AddAvailFields(rsA.Fields.Item("COLUMN_NAME").Value, "", QDQuery.QDTable.FieldType.BooleanField, False, -1)
@@ -620,9 +620,9 @@ Partial Module GlobalVariables
 
                             Else
                                 Dim strDescription As String = rsA.Fields.Item("DESCRIPTION").Value
-                                Dim lngDataType As String = rsA.Fields.Item("DATA_TYPE").Value
+                                Dim strDataType As String = rsA.Fields.Item("DATA_TYPE").Value
 
-                                Select Case lngDataType
+                                Select Case strDataType
 
                                     Case "11"
                                         ThisQuery.AddAvailFields(rsA.Fields.Item("COLUMN_NAME").Value, strDescription.Replace(" .", ""), QDQuery.QDTable.FieldType.BooleanField, False, -1, strDescription)
@@ -645,8 +645,8 @@ Partial Module GlobalVariables
                     Catch ex As Exception
                         MessageBox.Show("Failed to connect to MS Access data source")
                     Finally
-                        If rsA.State <> 0 Then rsA.Close()
-                        If cnOrigQDT.State <> 0 Then cnOrigQDT.Close()
+                        If rsA.State <> ADODB.ObjectStateEnum.adStateClosed Then rsA.Close()
+                        If cnOrigQDT.State <> ADODB.ObjectStateEnum.adStateClosed Then cnOrigQDT.Close()
                     End Try
 
             End Select

@@ -104,16 +104,16 @@ Partial Module GlobalVariables
                     ' Places the box from (20,20). Any table within 20 pixels on both axes moves
                     ' the spot 40 pixels down and right, and the whole panel is scanned again.
                     ' Tables at (20,20) and (60,60) put the new one at (100,100).
-                    Dim iswhile As Boolean = True
-                    While iswhile
-                        iswhile = False
+                    Dim keepScanning As Boolean = True
+                    While keepScanning
+                        keepScanning = False
                         For Each c As Control In frm.pnlLayout.Controls
                             System.Windows.Forms.Application.DoEvents()
                             If c.Tag = "ISTABLE" Then
                                 If (c.Top > locy - 20 And c.Top < locy + 20) And (c.Left > locx - 20 And c.Left < locx + 20) Then
                                     locy = locy + 40
                                     locx = locx + 40
-                                    iswhile = True
+                                    keepScanning = True
                                 End If
                             End If
                         Next
@@ -365,9 +365,9 @@ Partial Module GlobalVariables
         Try
             ' Errors are swallowed. The caller's retry then meets the same content and reports the
             ' failure.
-            Dim reader As String = File.ReadAllText(filename)
-            reader = reader.Replace("&#x0;", "")
-            File.WriteAllText(filename, reader)
+            Dim fileText As String = File.ReadAllText(filename)
+            fileText = fileText.Replace("&#x0;", "")
+            File.WriteAllText(filename, fileText)
         Catch ex As Exception
             'do nothing
         End Try

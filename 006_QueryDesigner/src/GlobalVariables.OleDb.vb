@@ -210,9 +210,8 @@ Partial Module GlobalVariables
                     "FROM qsys2.SYSCOLUMNS  WHERE  (((qsys2.SYSCOLUMNS.SYSTEM_TABLE_SCHEMA)='" & ilibary.Replace("'", "''") & "') ) " & _
                     "AND (((qsys2.SYSCOLUMNS.TABLE_NAME)='" & tn.Replace("'", "''") & "') ) ORDER BY qsys2.SYSCOLUMNS.ORDINAL_POSITION"
             cnn.Open(ThisConnection.ConnectionString(""), ThisConnection.UserName, ThisConnection.Password)
-            ' The cursor is forward-only and read-only. The last argument, 1, is adCmdText, so
-            ' temps is sent as SQL text.
-            rs.Open(temps, cnn, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockReadOnly, 1)
+            ' The cursor is forward-only and read-only, and adCmdText sends temps as SQL text.
+            rs.Open(temps, cnn, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockReadOnly, ADODB.CommandTypeEnum.adCmdText)
             Dim da As OleDbDataAdapter = New OleDbDataAdapter
             tbl.BeginLoadData()
             da.Fill(tbl, rs)
@@ -227,11 +226,11 @@ Partial Module GlobalVariables
                 Dim flength As Integer = -1
                 Dim fieldtext As String = ""
                 If ThisConnection.UseDataDictionary Then
-                    Dim filetoimport As String = ""
-                    filetoimport = CStr(row("COLUMN_NAME"))
+                    Dim colName As String = ""
+                    colName = CStr(row("COLUMN_NAME"))
 
                     If tn <> "F9210" Then
-                        flength = GetPrecision(tn, filetoimport, cnn2, fieldtext)
+                        flength = GetPrecision(tn, colName, cnn2, fieldtext)
                     Else
                         fieldtext = ""
                     End If

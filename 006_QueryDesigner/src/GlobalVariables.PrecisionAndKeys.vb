@@ -13,11 +13,11 @@ Partial Module GlobalVariables
 
     Public Function GetPrecision_SQL(ByVal tn As String, ByVal fn As String, ByRef cntmp As SqlConnection, ByRef descrip As String) As Integer
         'Taken from designer 2, used to be called GetPrecision
-        Dim lookpercent As Boolean
+        Dim hasDisplaySuffix As Boolean
         ' A suffix starting with two spaces and "(" is cut off, so "TABLE1  (Items)" becomes
         ' "TABLE1". A match at position 0 leaves the name as it is.
-        lookpercent = (tn.IndexOf("  (") > 0)
-        If lookpercent = True Then
+        hasDisplaySuffix = (tn.IndexOf("  (") > 0)
+        If hasDisplaySuffix = True Then
             tn = tn.Substring(0, tn.IndexOf("  ("))
         End If
 
@@ -121,9 +121,9 @@ Partial Module GlobalVariables
 
     Public Function GetPrecision(ByVal tn As String, ByVal fn As String, ByRef cntmp As ADODB.Connection, ByRef descrip As String) As Integer
         ' taken from designer 2, used to be called GetPrecision_OLEDB
-        Dim lookpercent As Boolean
-        lookpercent = (tn.IndexOf("  (") > 0)
-        If lookpercent = True Then
+        Dim hasDisplaySuffix As Boolean
+        hasDisplaySuffix = (tn.IndexOf("  (") > 0)
+        If hasDisplaySuffix = True Then
             tn = tn.Substring(0, tn.IndexOf("  ("))
         End If
 
@@ -240,9 +240,9 @@ Partial Module GlobalVariables
     Public Function GetPrecision_ODBC(ByVal tn As String, ByVal fn As String, ByRef cntmp As OdbcConnection, ByRef descrip As String) As Integer
         'Taken from designer 2, used to be named GetPrecision_ODBC
         ' This may never be the correct routine on an ODBC connection to an iSeries.  June 2004
-        Dim lookpercent As Boolean
-        lookpercent = (tn.IndexOf("  (") > 0)
-        If lookpercent = True Then
+        Dim hasDisplaySuffix As Boolean
+        hasDisplaySuffix = (tn.IndexOf("  (") > 0)
+        If hasDisplaySuffix = True Then
             tn = tn.Substring(0, tn.IndexOf("  ("))
         End If
 
@@ -333,9 +333,9 @@ Partial Module GlobalVariables
     Public Function GetPrecision_NET(ByVal tn As String, ByVal fn As String, ByRef cntmp As OdbcConnection, ByRef descrip As String) As Integer
         'Taken from designer 2, used to be called GetPrecision_ODBCnet
         ' This may never be the correct routine on an ODBC connection to an iSeries.  June 2004
-        Dim lookpercent As Boolean
-        lookpercent = (tn.IndexOf("  (") > 0)
-        If lookpercent = True Then
+        Dim hasDisplaySuffix As Boolean
+        hasDisplaySuffix = (tn.IndexOf("  (") > 0)
+        If hasDisplaySuffix = True Then
             tn = tn.Substring(0, tn.IndexOf("  ("))
         End If
 
@@ -415,9 +415,9 @@ Partial Module GlobalVariables
 
     Public Sub GetPrimaryKeys(ByVal tn As String)
 
-        Dim lookpercent As Boolean
-        lookpercent = (tn.IndexOf("  (") > 0)
-        If lookpercent = True Then
+        Dim hasDisplaySuffix As Boolean
+        hasDisplaySuffix = (tn.IndexOf("  (") > 0)
+        If hasDisplaySuffix = True Then
             tn = tn.Substring(0, tn.IndexOf("  ("))
         End If
 

@@ -76,7 +76,6 @@ Partial Friend Module GlobalVariables
 
     End Sub
     Public Function GetAvailSAPTables(ByVal tn As String, ByVal description As String) As DataTable
-        Dim ReturnDT As DataTable
         Dim strSQL As String
         Application.DoEvents()
 
@@ -108,15 +107,13 @@ Partial Friend Module GlobalVariables
         ' Any logon or query failure is swallowed, and the function then returns Nothing.
         Try
             GetSAPConnectionEstablished()
-            ReturnDT = ExecuteSQL_SAPGlobal(strSQL, ThisConnection.SAP_objZLanriDex)
-            GetAvailSAPTables = ReturnDT
+            GetAvailSAPTables = ExecuteSQL_SAPGlobal(strSQL, ThisConnection.SAP_objZLanriDex)
             Exit Function
         Catch exTL As Exception
 
         End Try
     End Function
     Public Function GetAvailSAPFields(ByVal tn As String) As DataTable
-        Dim ReturnDT As DataTable
         Dim strSQL As String
         Application.DoEvents()
 
@@ -132,8 +129,7 @@ Partial Friend Module GlobalVariables
         End Try
         Try
             GetSAPConnectionEstablished()
-            ReturnDT = ExecuteSQL_SAPGlobal(strSQL, ThisConnection.SAP_objZLanriDex)
-            GetAvailSAPFields = ReturnDT
+            GetAvailSAPFields = ExecuteSQL_SAPGlobal(strSQL, ThisConnection.SAP_objZLanriDex)
             Exit Function
         Catch exTL As Exception
 

@@ -169,16 +169,16 @@ Public Class Q_Table
         Try
             If MoveTable Then
 
-                Dim JumpMe As Point
+                Dim NewLocation As Point
                 ' New position = current position + how far the cursor moved from the grab point.
                 ' With Location.X 100, a grab at X 10 and the cursor now at X 25, the result is
                 ' 115.
-                JumpMe.X = Location.X + e.X - OffSetX
-                JumpMe.Y = Location.Y + e.Y - OffSetY
+                NewLocation.X = Location.X + e.X - OffSetX
+                NewLocation.Y = Location.Y + e.Y - OffSetY
                 ' Clamped so the box cannot move left of or above the container origin.
-                If JumpMe.X < 0 Then JumpMe.X = 0
-                If JumpMe.Y < 0 Then JumpMe.Y = 0
-                Location = JumpMe
+                If NewLocation.X < 0 Then NewLocation.X = 0
+                If NewLocation.Y < 0 Then NewLocation.Y = 0
+                Location = NewLocation
                 DrawAllRelationships(Parent.Parent.Parent.Parent.Parent, Parent)
 
                 ' The position is saved only if the cached slot still belongs to this table.
@@ -778,15 +778,15 @@ ExitThisSub:
 
             'Set up paint
             Const FontSize As Single = 8.0
-            Dim TitleText As New Font("Trebuchet MS", FontSize, FontStyle.Bold)
+            Dim TitleFont As New Font("Trebuchet MS", FontSize, FontStyle.Bold)
             Dim Brush As New SolidBrush(Color.White)
             Dim TextX As Single = 3.0, TextY As Single = 1.0, TextWidth As Single = Label1.Width - 3, TextHeight As Single = Label1.Height
-            Dim szText As New RectangleF(TextX, TextY, TextWidth, TextHeight)
+            Dim TextRect As New RectangleF(TextX, TextY, TextWidth, TextHeight)
             Dim sFormat1 As New StringFormat
             sFormat1.Alignment = StringAlignment.Near
-            e.Graphics.DrawString(szTitle, TitleText, Brush, szText, sFormat1)
+            e.Graphics.DrawString(szTitle, TitleFont, Brush, TextRect, sFormat1)
             ' Released here: under Mono a font finalized on the finalizer thread while a paint runs crashes GDI+.
-            TitleText.Dispose() : Brush.Dispose() : sFormat1.Dispose()
+            TitleFont.Dispose() : Brush.Dispose() : sFormat1.Dispose()
             ' Keeps the Search label as wide as the title text area.
             Label2.Width = TextWidth
         Catch ex As Exception
@@ -838,11 +838,11 @@ ExitThisSub:
         Try
             If moveit Then
 
-                Dim SkipRefresh As Boolean = False
+                Dim NeedsRefresh As Boolean = False
 
                 ' e is relative to the grip, so this is true whenever e.X > 0 or e.Y > 0, which
                 ' means the box is growing.
-                If e.X + Me.Width > Me.Width Or e.Y + Me.Height > Me.Height Then SkipRefresh = True
+                If e.X + Me.Width > Me.Width Or e.Y + Me.Height > Me.Height Then NeedsRefresh = True
 
                 ' Size grows by the cursor's offset from the grip. With a width of 202 and e.X 10,
                 ' the new width is 212. The minimum size is 20x40.
@@ -851,7 +851,7 @@ ExitThisSub:
                 If Me.Width < 20 Then Me.Width = 20
                 If Me.Height < 40 Then Me.Height = 40
 
-                If SkipRefresh Then Me.Refresh()
+                If NeedsRefresh Then Me.Refresh()
                 ThisQuery.QDTables(IndexToQueryTables).Width = Me.Width
                 ThisQuery.QDTables(IndexToQueryTables).Height = Me.Height
                 DrawAllRelationships(Parent.Parent.Parent.Parent.Parent, Parent)
@@ -1120,11 +1120,11 @@ ExitThisSub:
                         If Me.Height <= 40 Then Me.Height = 40
                 End Select
 
-                Dim SkipRefresh As Boolean = False
+                Dim NeedsRefresh As Boolean = False
 
                 ' True whenever e.X > 0 or e.Y > 0.
-                If e.X + Me.Width > Me.Width Or e.Y + Me.Height > Me.Height Then SkipRefresh = True
-                If SkipRefresh Then Me.Refresh()
+                If e.X + Me.Width > Me.Width Or e.Y + Me.Height > Me.Height Then NeedsRefresh = True
+                If NeedsRefresh Then Me.Refresh()
                 Try
                     ThisQuery.QDTables(IndexToQueryTables).Width = Me.Width
                     ThisQuery.QDTables(IndexToQueryTables).Height = Me.Height
@@ -1314,7 +1314,7 @@ ExitThisSub:
             If ExqlINI.Debug Then
             End If
             ' clear exising filtered item array
-            Dim NewPSF As Integer
+            Dim LastFilteredIndex As Integer
 
             If txt_SearchFor.Text.Length >= 0 Then
                 Filter = txt_SearchFor.Text.ToUpper
@@ -1335,9 +1335,9 @@ ExitThisSub:
 
             Dim i As Integer
             ' The Filtered* arrays are grown with ReDim Preserve and never shrunk here. When a
-            ' filter matches fewer fields than the previous one, the slots past NewPSF keep their
-            ' old values.
-            NewPSF = -1
+            ' filter matches fewer fields than the previous one, the slots past LastFilteredIndex keep
+            ' their old values.
+            LastFilteredIndex = -1
             For i = 0 To FieldNames.GetUpperBound(0)
                 If ExqlINI.Debug Then
 
@@ -1348,18 +1348,18 @@ ExitThisSub:
                     If FieldNames(i).ToUpper.IndexOf(Filter) > -1 Then
                         If ExqlINI.Debug Then
                         End If
-                        NewPSF += 1
+                        LastFilteredIndex += 1
 
                         Try
-                            ReDim Preserve FilteredFieldTypes(NewPSF)
-                            ReDim Preserve FilteredFieldPrecision(NewPSF)
-                            ReDim Preserve FilteredKeyFields(NewPSF)
+                            ReDim Preserve FilteredFieldTypes(LastFilteredIndex)
+                            ReDim Preserve FilteredFieldPrecision(LastFilteredIndex)
+                            ReDim Preserve FilteredKeyFields(LastFilteredIndex)
                             ' If Keyfields is Nothing, this line throws after the ReDims have
                             ' already run. The row then keeps default filtered values, but its
                             ' name is still added below.
-                            FilteredKeyFields(NewPSF) = Keyfields(i)
-                            FilteredFieldTypes(NewPSF) = FieldType(i)
-                            FilteredFieldPrecision(NewPSF) = FieldPrecision(i)
+                            FilteredKeyFields(LastFilteredIndex) = Keyfields(i)
+                            FilteredFieldTypes(LastFilteredIndex) = FieldType(i)
+                            FilteredFieldPrecision(LastFilteredIndex) = FieldPrecision(i)
                         Catch ex As Exception
 
                         End Try

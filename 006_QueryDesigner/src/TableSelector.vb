@@ -112,8 +112,8 @@ Public Class TableSelector
         gCurrentLibrary = cboLibrary.Text
         ' Tables are fetched only when none are held yet; otherwise the existing list is reused.
         If ThisQuery.QDAvailTables Is Nothing Then
-            Dim formX As TextBox = Nothing
-            GetAvailServerTables(formX)
+            Dim statusBox As TextBox = Nothing
+            GetAvailServerTables(statusBox)
         End If
         If ThisQuery.QDAvailTables Is Nothing Then
             ' For SAP an empty list is expected at load, because SAP tables are listed through the
@@ -254,8 +254,8 @@ Public Class TableSelector
         TempTableName = ""
         ListBox1.Items.Clear()
         Me.Cursor = Cursors.WaitCursor
-        Dim formX As TextBox = Nothing
-        GetAvailServerTables(formX)
+        Dim statusBox As TextBox = Nothing
+        GetAvailServerTables(statusBox)
         If ThisQuery.QDAvailTables Is Nothing Then
             MsgBox("No Tables were found to add")
         Else
@@ -388,8 +388,8 @@ Public Class TableSelector
         ListBox1.Sorted = False
         GlobalVariables.gCurrentLibrary = cboLibrary.Text
         TempTableName = ""
-        Dim formX As TextBox = Nothing
-        GetAvailServerTables(formX)
+        Dim statusBox As TextBox = Nothing
+        GetAvailServerTables(statusBox)
 
 
         If ThisQuery.QDAvailTables Is Nothing Then

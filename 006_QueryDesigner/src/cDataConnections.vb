@@ -60,9 +60,7 @@ Public Class cDataConnections
             ' Entries after n shift down one place, then the array shrinks by one, so order is
             ' kept. With duplicate IDs only the last match is removed.
             For i = n To Connections.GetUpperBound(0) - 1
-                Dim Join As New cDataConnections.cDataConnection
-                Join = Connections(i + 1)
-                Connections(i) = Join
+                Connections(i) = Connections(i + 1)
             Next
             'There must be a better way...
             ReDim Preserve Connections(x - 1)

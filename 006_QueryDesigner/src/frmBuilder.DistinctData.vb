@@ -432,19 +432,15 @@ Partial Public Class frmBuilder
     End Sub
 
     Private Sub sb_IncreaseFont_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles sb_IncreaseFont.Click
-        Dim NewFont As Font
         ' The size grows by 2 points with no upper bound. For example, 10 becomes 12.
-        NewFont = New Font(txt_Expression.Font.Name, txt_Expression.Font.Size + 2, txt_Expression.Font.Style)
-        Me.txt_Expression.Font = NewFont
+        Me.txt_Expression.Font = New Font(txt_Expression.Font.Name, txt_Expression.Font.Size + 2, txt_Expression.Font.Style)
     End Sub
 
     Private Sub sb_DecreaseFont_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles sb_DecreaseFont.Click
-        Dim NewFont As Font
         ' A Font needs a size above zero, so the size is not reduced once it would reach zero or
         ' less. For example, 3 becomes 1, while 2 stays 2.
         If txt_Expression.Font.Size - 2 <= 0 Then Exit Sub
-        NewFont = New Font(txt_Expression.Font.Name, txt_Expression.Font.Size - 2, txt_Expression.Font.Style)
-        Me.txt_Expression.Font = NewFont
+        Me.txt_Expression.Font = New Font(txt_Expression.Font.Name, txt_Expression.Font.Size - 2, txt_Expression.Font.Style)
     End Sub
 
 

@@ -27,11 +27,11 @@ Partial Public Class frmBuilder
 	End Sub
 
 	Private Sub btn_OK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_OK.Click
-		Dim a As Boolean
+		Dim found As Boolean
 
 		' Upper-cased so a smart parameter typed in any case is caught.
-		a = txt_Expression.Text.ToUpper.IndexOf("&SPARM") >= 0
-        If a Then
+		found = txt_Expression.Text.ToUpper.IndexOf("&SPARM") >= 0
+        If found Then
             ' "&SPARM" plus a two-digit ID is exactly 8 characters, so a longer trimmed text means
             ' the smart parameter has other code around it.
             If txt_Expression.Text.Trim.Length > 8 Then
@@ -44,8 +44,8 @@ Partial Public Class frmBuilder
         ' under that syntax.
         If GlobalVariables.ThisConnection.Syntaxtype <> cDataConnections.cSyntaxType.ProgressSQL92PUB Then
 
-            a = txt_Expression.Text.IndexOf(Chr(34)) >= 0
-            If a Then
+            found = txt_Expression.Text.IndexOf(Chr(34)) >= 0
+            If found Then
                 If MsgBox("Double quotation marks should not be used in the criteria; replace with single quotes." & vbCrLf & _
                     "Continue anyway?", MsgBoxStyle.YesNo) = MsgBoxResult.No Then
                     Exit Sub

@@ -110,9 +110,7 @@ Partial Public Class frm_CaseBuilder
     End Sub
 
     Private Sub sb_Larger_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles sb_Larger.Click
-        Dim NewFont As New System.Drawing.Font(MemoEdit1.Font.Name, MemoEdit1.Font.Size + 2, MemoEdit1.Font.Style)
-
-        MemoEdit1.Font = NewFont
+        MemoEdit1.Font = New System.Drawing.Font(MemoEdit1.Font.Name, MemoEdit1.Font.Size + 2, MemoEdit1.Font.Style)
     End Sub
 
     Private Sub sb_Smaller_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles sb_Smaller.Click
@@ -121,9 +119,7 @@ Partial Public Class frm_CaseBuilder
             Exit Sub
         End If
 
-        Dim NewFont As New System.Drawing.Font(MemoEdit1.Font.Name, MemoEdit1.Font.Size - 2, MemoEdit1.Font.Style)
-
-        MemoEdit1.Font = NewFont
+        MemoEdit1.Font = New System.Drawing.Font(MemoEdit1.Font.Name, MemoEdit1.Font.Size - 2, MemoEdit1.Font.Style)
 
     End Sub
 

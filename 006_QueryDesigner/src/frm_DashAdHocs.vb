@@ -230,7 +230,7 @@ Partial Public Class frm_DashAdHocs
         Dim myda As OleDbDataAdapter
         Dim myrow As DataRow
         Dim thisData As DataTable
-        Dim ConnName As String = Nothing
+        Dim QueryFileName As String = Nothing
         Try
             myacn = New OleDbConnection
             Me.Cursor = Cursors.WaitCursor
@@ -252,10 +252,10 @@ Partial Public Class frm_DashAdHocs
             mycmd = Nothing
             myacn.Close()
             For Each myrow In thisData.Rows
-                ConnName = CStr(myrow(0))
+                QueryFileName = CStr(myrow(0))
             Next
             Me.Cursor = Cursors.Default
-            Return ConnName
+            Return QueryFileName
         Catch ex As Exception
             If Not myacn Is Nothing Then myacn.Dispose()
             Me.Cursor = Cursors.Default
@@ -535,34 +535,34 @@ Partial Public Class frm_DashAdHocs
                     ' "Q2", the substring is "Q2|Recipient", the appended comma makes the cut
                     ' always find one, giving "Q2|Recipient", and removing the prefix leaves
                     ' "Recipient".
-                    Dim YYY As String = Entry.Substring(Entry.IndexOf("," & DrillFromName & "|") + 1)
-                    YYY &= ","
-                    YYY = YYY.Substring(0, YYY.IndexOf(","))
-                    YYY = YYY.Replace(DrillFromName & "|", "")
+                    Dim ParentColumn As String = Entry.Substring(Entry.IndexOf("," & DrillFromName & "|") + 1)
+                    ParentColumn &= ","
+                    ParentColumn = ParentColumn.Substring(0, ParentColumn.IndexOf(","))
+                    ParentColumn = ParentColumn.Replace(DrillFromName & "|", "")
                     Select Case X
                         Case Is = 0
                             ' A column is only shown where the label is non-empty, meaning the
                             ' query to run, as loaded by FillParmLabels, has a parameter in
                             ' that slot.
-                            If lbl_p1.Text.Length > 0 Then cbe_p1.Text = YYY
+                            If lbl_p1.Text.Length > 0 Then cbe_p1.Text = ParentColumn
                         Case Is = 1
-                            If lbl_p2.Text.Length > 0 Then cbe_p2.Text = YYY
+                            If lbl_p2.Text.Length > 0 Then cbe_p2.Text = ParentColumn
                         Case Is = 2
-                            If lbl_p3.Text.Length > 0 Then cbe_p3.Text = YYY
+                            If lbl_p3.Text.Length > 0 Then cbe_p3.Text = ParentColumn
                         Case Is = 3
-                            If lbl_p4.Text.Length > 0 Then cbe_p4.Text = YYY
+                            If lbl_p4.Text.Length > 0 Then cbe_p4.Text = ParentColumn
                         Case Is = 4
-                            If lbl_p5.Text.Length > 0 Then cbe_p5.Text = YYY
+                            If lbl_p5.Text.Length > 0 Then cbe_p5.Text = ParentColumn
                         Case Is = 5
-                            If lbl_p6.Text.Length > 0 Then cbe_p6.Text = YYY
+                            If lbl_p6.Text.Length > 0 Then cbe_p6.Text = ParentColumn
                         Case Is = 6
-                            If lbl_p7.Text.Length > 0 Then cbe_p7.Text = YYY
+                            If lbl_p7.Text.Length > 0 Then cbe_p7.Text = ParentColumn
                         Case Is = 7
-                            If lbl_p8.Text.Length > 0 Then cbe_p8.Text = YYY
+                            If lbl_p8.Text.Length > 0 Then cbe_p8.Text = ParentColumn
                         Case Is = 8
-                            If lbl_p9.Text.Length > 0 Then cbe_p9.Text = YYY
+                            If lbl_p9.Text.Length > 0 Then cbe_p9.Text = ParentColumn
                         Case Is = 9
-                            If lbl_p10.Text.Length > 0 Then cbe_p10.Text = YYY
+                            If lbl_p10.Text.Length > 0 Then cbe_p10.Text = ParentColumn
                     End Select
                 End If
             Next
@@ -619,7 +619,7 @@ Partial Public Class frm_DashAdHocs
         'ok, this routine will be used to save the users
         'STIPULATIONS of which fields from the parent
         'pass which parameters to the child query.
-        Dim Indlg As Boolean = False
+        Dim SlotEnabled As Boolean = False
         ' A parent must be selected in chk_lst_AppearOn, because its text is the key for every
         ' pair written below.
         Dim _DrillFromQueryName As DevExpress.XtraEditors.Controls.CheckedListBoxItem = CType(chk_lst_AppearOn.SelectedItem, DevExpress.XtraEditors.Controls.CheckedListBoxItem)
@@ -629,27 +629,27 @@ Partial Public Class frm_DashAdHocs
                 Case Is = 1
                     ' The Enabled state comes from FillParmLabels, so only parameters that the
                     ' query to run actually has get a pair.
-                    Indlg = cbe_p1.Enabled
+                    SlotEnabled = cbe_p1.Enabled
                 Case Is = 2
-                    Indlg = cbe_p2.Enabled
+                    SlotEnabled = cbe_p2.Enabled
                 Case Is = 3
-                    Indlg = cbe_p3.Enabled
+                    SlotEnabled = cbe_p3.Enabled
                 Case Is = 4
-                    Indlg = cbe_p4.Enabled
+                    SlotEnabled = cbe_p4.Enabled
                 Case Is = 5
-                    Indlg = cbe_p5.Enabled
+                    SlotEnabled = cbe_p5.Enabled
                 Case Is = 6
-                    Indlg = cbe_p6.Enabled
+                    SlotEnabled = cbe_p6.Enabled
                 Case Is = 7
-                    Indlg = cbe_p7.Enabled
+                    SlotEnabled = cbe_p7.Enabled
                 Case Is = 8
-                    Indlg = cbe_p8.Enabled
+                    SlotEnabled = cbe_p8.Enabled
                 Case Is = 9
-                    Indlg = cbe_p9.Enabled
+                    SlotEnabled = cbe_p9.Enabled
                 Case Is = 10
-                    Indlg = cbe_p10.Enabled
+                    SlotEnabled = cbe_p10.Enabled
             End Select
-            If Indlg Then
+            If SlotEnabled Then
                 If ThisAdhoc.ColToParms Is Nothing Then
                     ThisAdhoc.AddColToParms(X, _DrillFromQueryName.ToString & "|NONE")
                 End If
@@ -662,13 +662,13 @@ Partial Public Class frm_DashAdHocs
                 'a: on a selected <ParentQuery>|2,<SuperParent>|NONE string
                 'b: we are on a <NONE> instance of a Pparent,SuperParent
                 Dim Y() As String = ThisAdhoc.ColToParms(X - 1).Split(","c)
-                Dim BB As Boolean = False
+                Dim ParentFound As Boolean = False
                 For Z As Integer = 0 To Y.GetUpperBound(0)
                     ' Every entry must contain a "|", since Ysplit(1) is read and written
                     ' below.
                     Dim Ysplit() As String = Y(Z).Split("|"c)
                     If Ysplit(0) = _DrillFromQueryName.ToString Then
-                        BB = True
+                        ParentFound = True
                         'ok, this is the parent that we are currently
                         'editing, we'll replace this entry with the new one
                         Select Case X
@@ -701,7 +701,7 @@ Partial Public Class frm_DashAdHocs
                 Next
                 ' If the parent has no pair yet, one is appended. Editing "Q1|2" for parent Q2
                 ' with column Name gives "Q1|2,Q2|Name".
-                If BB = False Then
+                If ParentFound = False Then
                     TColToParms &= "," & _DrillFromQueryName.ToString & "|"
                     Select Case X
                         Case Is = 1
@@ -726,7 +726,7 @@ Partial Public Class frm_DashAdHocs
                             TColToParms &= cbe_p10.Text
                     End Select
                 End If
-                BB = False
+                ParentFound = False
                 ThisAdhoc.ColToParms(X - 1) = TColToParms
                 TColToParms = ""
             End If
