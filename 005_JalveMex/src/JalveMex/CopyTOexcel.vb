@@ -153,7 +153,7 @@ Public Class CopyToExcel
                 ' TextBox1 must hold an A1-style reference. Its cell becomes ActiveCell, the
                 ' anchor for all offsets.
                 myxl.Range(TextBox1.Text).Select
-                Dim Row, Column, PrevColumn As Integer
+                Dim Row, Column, RowOffset As Integer
                 Row = 0
                 If (cb_IncludeHeadings.Checked = True) Then
                     Row = 1
@@ -189,9 +189,9 @@ Public Class CopyToExcel
                 ' the Catch, and when the long-copy prompt is declined.
                 myxl.application.ScreenUpdating = False
                 If (SGrid.SelectedRows.Count() > 0) Then
-                    ' PrevColumn is the row offset from the anchor cell. It starts at 1 when
+                    ' RowOffset counts rows down from the anchor cell. It starts at 1 when
                     ' headings occupy the first row.
-                    PrevColumn = 0 + Row
+                    RowOffset = 0 + Row
                     For Each row_i As Long In SGrid.SelectedRows
                         Column += 1
                         ' Moving the grid's current row makes each column's Text return this row's
@@ -208,7 +208,7 @@ Public Class CopyToExcel
                             myxl.Sheets(newSheet).select
 
                             myxl.Range(TextBox1.Text).Select()
-                            PrevColumn = 0 + Row
+                            RowOffset = 0 + Row
                             If (cb_IncludeHeadings.Checked = True) Then
                                 Row = 1
                                 Dim HeadingColumn As Integer = 0
@@ -229,20 +229,20 @@ Public Class CopyToExcel
                         End If
 
                         If (SGrid.SelRange = True) Then
-                            Dim spaces As Integer = 0
+                            Dim ColOffset As Integer = 0
                             For Each cell As C1DataColumn In SGrid.SelectedCols
-                                myxl.ActiveCell.Offset(PrevColumn, spaces).value = NN(cell.Text)
-                                spaces += 1
+                                myxl.ActiveCell.Offset(RowOffset, ColOffset).value = NN(cell.Text)
+                                ColOffset += 1
                             Next
 
                         Else
-                            Dim spaces As Integer = 0
+                            Dim ColOffset As Integer = 0
                             For Each cell As C1DataColumn In SGrid.Columns
-                                myxl.ActiveCell.Offset(PrevColumn, spaces).value = NN(cell.Text)
-                                spaces += 1
+                                myxl.ActiveCell.Offset(RowOffset, ColOffset).value = NN(cell.Text)
+                                ColOffset += 1
                             Next
                         End If
-                        PrevColumn += 1
+                        RowOffset += 1
                     Next
                 Else
                     MsgBox("Please select a range of cells")
@@ -271,7 +271,7 @@ Public Class CopyToExcel
     Private Sub CopySelectedToClipboard()
         Dim sout As String = ""
         Dim badrows As Integer = 0
-        Dim copy_back As String = ""
+        Dim colName As String = ""
         Dim colselect As ArrayList = New ArrayList
         Dim cm As CurrencyManager = CType(Me.BindingContext(SGrid.DataSource, SGrid.DataMember), CurrencyManager)
         ' In GroupBy view a selected group row has no DataRowView behind it. The cast then throws,
@@ -282,7 +282,7 @@ Public Class CopyToExcel
             For Each index As Integer In SGrid.SelectedRows
                 Dim rowData As System.Data.DataRow
                 Try
-                    rowData = CType(CType(cm.List(SGrid.RowBookmark(index)), System.Data.DataRowView).Row, System.Data.DataRow)
+                    rowData = CType(cm.List(SGrid.RowBookmark(index)), System.Data.DataRowView).Row
                 Catch ex As Exception
                     badrows = 1
                     Exit For
@@ -303,16 +303,16 @@ Public Class CopyToExcel
                 Me.Cursor = Cursors.WaitCursor
                 Application.DoEvents()
                 For Each cname As C1DisplayColumn In SGrid.Splits(0).DisplayColumns
-                    copy_back = cname.Name.Replace(Chr(34), "")
+                    colName = cname.Name.Replace(Chr(34), "")
 
                     If (cname.Visible = True) Then
-                        colselect.Add(copy_back)
-                        sout &= copy_back & vbTab
+                        colselect.Add(colName)
+                        sout &= colName & vbTab
                     Else
                         For groupcnt As Integer = 0 To SGrid.GroupedColumns.Count - 1
                             If (SGrid.GroupedColumns(groupcnt).Caption = cname.Name) Then
-                                colselect.Add(copy_back)
-                                sout &= copy_back & vbTab
+                                colselect.Add(colName)
+                                sout &= colName & vbTab
                             End If
                         Next
                     End If
@@ -323,7 +323,7 @@ Public Class CopyToExcel
                     prog += 1
                     Application.DoEvents()
                     SGrid.Row = index
-                    Dim row As System.Data.DataRow = CType(CType(cm.List(SGrid.RowBookmark(index)), System.Data.DataRowView).Row, System.Data.DataRow)
+                    Dim row As System.Data.DataRow = CType(cm.List(SGrid.RowBookmark(index)), System.Data.DataRowView).Row
                     For Each cname As C1DisplayColumn In SGrid.Splits(0).DisplayColumns
                         If (cname.Visible = True) Then
                             ' Values come from the underlying DataRow by column name, not from the

@@ -16,8 +16,7 @@ Partial Public Class EXQLAction
     Dim RowsFilledDown As Integer
     Dim MaxColumn As Integer
     Dim NumberOfColumnsFillDown As Integer
-    Dim FileName As String
-    Dim FileNameCol As String
+    Dim LineText As String
     ' StartingCell may carry a fill-down count after a colon, as in "C5:2", meaning two formula
     ' columns to the right of the data.
     Dim StartFromRefreshCell() As String = StartingCell.Split(New Char() {":"c})
@@ -27,8 +26,7 @@ Partial Public Class EXQLAction
     ' Anything that is not a cell reference is treated as a range name and handled elsewhere.
     If Not IsACellRef(StartingCell) Then
       'fill down is named range based
-      FileName = FillAtRangeNameEXETXT(StartingCell, IncludeHeadings, ClearSheet, OriginalStartingCell)
-      Return FileName
+      Return FillAtRangeNameEXETXT(StartingCell, IncludeHeadings, ClearSheet, OriginalStartingCell)
     End If
     CutPasteFixStart(ExqlINI.CutAndPasteEnglishLocale)
     RowsFilledDown = 0
@@ -86,17 +84,17 @@ Partial Public Class EXQLAction
           If IncludeHeadings = "N" Then 'for fill down to work we must know where to fill down, headings are almost always present
             'If we skip headings then we know that header adds 1 to our fill down row
             If ExqlINI.Debug Then AddToErrorLog(ExqlINI.InstalledPath, "Skiping headings", TraceEventType.Information)
-            FileNameCol = sr.ReadLine
+            LineText = sr.ReadLine
           End If
           Do
             If ExqlINI.Debug Then AddToErrorLog(ExqlINI.InstalledPath, "Reading line in loop", TraceEventType.Information)
-            FileNameCol = sr.ReadLine
-            If ExqlINI.Debug Then AddToErrorLog(ExqlINI.InstalledPath, "line=" & FileNameCol, TraceEventType.Information)
-            If FileNameCol Is Nothing Then
+            LineText = sr.ReadLine
+            If ExqlINI.Debug Then AddToErrorLog(ExqlINI.InstalledPath, "line=" & LineText, TraceEventType.Information)
+            If LineText Is Nothing Then
               sr.Close()
               Exit Do
             Else
-              FieldsArray = FileNameCol.Split(New Char() {"|"c})
+              FieldsArray = LineText.Split(New Char() {"|"c})
             End If
             If MaxColumn = 0 Then 'capture our max column
               ' Taken from the first line only. The loop below writes fields 0 to UpperBound-1, so
@@ -132,7 +130,7 @@ Partial Public Class EXQLAction
               If ExqlINI.Debug Then AddToErrorLog(ExqlINI.InstalledPath, "64k Limit reached per settings", TraceEventType.Information)
               Exit Do
             End If
-          Loop While Not FileNameCol Is Nothing
+          Loop While Not LineText Is Nothing
           Try
             sr.Close()
             If ExqlINI.Debug Then AddToErrorLog(ExqlINI.InstalledPath, "File Closed", TraceEventType.Information)

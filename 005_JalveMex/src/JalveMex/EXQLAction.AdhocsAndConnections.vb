@@ -133,27 +133,27 @@ Partial Public Class EXQLAction
             Dim connMast As New OleDbConnection
             Dim sql As String = ""
             Dim adapterMast As OleDbDataAdapter
-            Dim daMast As New OleDbCommand
+            Dim cmdMast As New OleDbCommand
 
             'open the master catalog.
             connMast.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & ExqlINI.ExqlMast & "\exqlmast.mdb;Jet OLEDB:Database Password=CATALOG_PASSWORD"
             connMast.Open()
 
 
-            daMast.Connection = connMast
+            cmdMast.Connection = connMast
 
-            daMast.CommandText = "ALTER TABLE exqlMAST ADD COLUMN SQLQueryFileName TEXT(255)"
+            cmdMast.CommandText = "ALTER TABLE exqlMAST ADD COLUMN SQLQueryFileName TEXT(255)"
             'so that if it fails, it fails and we don't halt the execution here.
             On Error Resume Next
-            daMast.ExecuteNonQuery()
-            daMast.CommandText = "ALTER TABLE exqlMAST ADD COLUMN SQLQueryConnectionString TEXT(255)"
-            daMast.ExecuteNonQuery()
-            daMast.CommandText = "ALTER TABLE exqlMAST ADD COLUMN SQLConnectionName TEXT(255)"
-            daMast.ExecuteNonQuery()
-            daMast.CommandText = "ALTER TABLE exqlMAST ADD COLUMN FromWebService TEXT(255)"
-            daMast.ExecuteNonQuery()
+            cmdMast.ExecuteNonQuery()
+            cmdMast.CommandText = "ALTER TABLE exqlMAST ADD COLUMN SQLQueryConnectionString TEXT(255)"
+            cmdMast.ExecuteNonQuery()
+            cmdMast.CommandText = "ALTER TABLE exqlMAST ADD COLUMN SQLConnectionName TEXT(255)"
+            cmdMast.ExecuteNonQuery()
+            cmdMast.CommandText = "ALTER TABLE exqlMAST ADD COLUMN FromWebService TEXT(255)"
+            cmdMast.ExecuteNonQuery()
 
-            daMast = Nothing
+            cmdMast = Nothing
             adapterMast = Nothing
             'and finally close our connections
             connMast.Close()
@@ -224,39 +224,39 @@ Partial Public Class EXQLAction
                         Next
                     End If
                     If NotInCurrent Then
-                        Dim tmpConnection As Integer = TheseConnections.AddConnection()
+                        Dim NewConnectionIndex As Integer = TheseConnections.AddConnection()
                         rowsadded += 1
-                        TheseConnections.Connections(tmpConnection).Name = dr("ConnectionName")
-                        TheseConnections.Connections(tmpConnection).UserName = dr("UserID").ToString()
-                        TheseConnections.Connections(tmpConnection).Password = dr("UserPW").ToString()
-                        TheseConnections.Connections(tmpConnection).DatabasePassword = dr("DatabasePW").ToString()
+                        TheseConnections.Connections(NewConnectionIndex).Name = dr("ConnectionName")
+                        TheseConnections.Connections(NewConnectionIndex).UserName = dr("UserID").ToString()
+                        TheseConnections.Connections(NewConnectionIndex).Password = dr("UserPW").ToString()
+                        TheseConnections.Connections(NewConnectionIndex).DatabasePassword = dr("DatabasePW").ToString()
                         ' Only the exact value "Y" turns Prompt on. Any other value leaves it off.
                         If dr("Prompt") = "Y" Then
-                            TheseConnections.Connections(tmpConnection).Prompt = True
+                            TheseConnections.Connections(NewConnectionIndex).Prompt = True
                         Else
-                            TheseConnections.Connections(tmpConnection).Prompt = False
+                            TheseConnections.Connections(NewConnectionIndex).Prompt = False
                         End If
                         ' Types other than these three keep the default DatabaseType and get only
                         ' the name and credentials.
                         Select Case UCase(dr("ConnectionType"))
                             Case "ISERIES"
-                                TheseConnections.Connections(tmpConnection).DatabaseType = cDataConnections.cDatabaseType.AS400
+                                TheseConnections.Connections(NewConnectionIndex).DatabaseType = cDataConnections.cDatabaseType.AS400
                                 ' For iSeries the default database becomes both the library list
                                 ' and the single library.
-                                TheseConnections.Connections(tmpConnection).AllLibaries = dr("DefaultDatabase")
-                                TheseConnections.Connections(tmpConnection).LibaryName = dr("DefaultDatabase")
-                                TheseConnections.Connections(tmpConnection).ServerName = dr("DataSource")
+                                TheseConnections.Connections(NewConnectionIndex).AllLibaries = dr("DefaultDatabase")
+                                TheseConnections.Connections(NewConnectionIndex).LibaryName = dr("DefaultDatabase")
+                                TheseConnections.Connections(NewConnectionIndex).ServerName = dr("DataSource")
                             Case "SQLSERVER"
-                                TheseConnections.Connections(tmpConnection).DatabaseType = cDataConnections.cDatabaseType.SQLServer
-                                TheseConnections.Connections(tmpConnection).Catalog = dr("DefaultDatabase")
-                                TheseConnections.Connections(tmpConnection).Datasource = dr("DataSource")
+                                TheseConnections.Connections(NewConnectionIndex).DatabaseType = cDataConnections.cDatabaseType.SQLServer
+                                TheseConnections.Connections(NewConnectionIndex).Catalog = dr("DefaultDatabase")
+                                TheseConnections.Connections(NewConnectionIndex).Datasource = dr("DataSource")
                             Case "ACCESS"
-                                TheseConnections.Connections(tmpConnection).DatabaseType = cDataConnections.cDatabaseType.Access
+                                TheseConnections.Connections(NewConnectionIndex).DatabaseType = cDataConnections.cDatabaseType.Access
                                 ' For Access the old DataSource field holds the database file
                                 ' path.
-                                TheseConnections.Connections(tmpConnection).DatabaseName = dr("DataSource")
+                                TheseConnections.Connections(NewConnectionIndex).DatabaseName = dr("DataSource")
                         End Select
-                        TheseConnections.Connections(tmpConnection).Name = dr("ConnectionName")
+                        TheseConnections.Connections(NewConnectionIndex).Name = dr("ConnectionName")
                     End If
                 Next
                 ' The file is rewritten even when no row was added.
@@ -334,8 +334,8 @@ Partial Public Class EXQLAction
         For i As Integer = 0 To If(TheseConnections.Connections Is Nothing, -1, TheseConnections.Connections.GetUpperBound(0))
             If TheseConnections.Connections(i).Name = "Northwind" Then Exit Sub
         Next
-        Dim tmpConnection As Integer = TheseConnections.AddConnection()
-        With TheseConnections.Connections(tmpConnection)
+        Dim NewConnectionIndex As Integer = TheseConnections.AddConnection()
+        With TheseConnections.Connections(NewConnectionIndex)
             Try
                 .Name = "Northwind"
                 .DatabaseType = cDataConnections.cDatabaseType.Access

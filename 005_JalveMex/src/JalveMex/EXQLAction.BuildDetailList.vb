@@ -38,7 +38,7 @@ Partial Public Class EXQLAction
                              , Optional ByVal P24 As String = "^", Optional ByVal P25 As String = "^") As String
 
         Dim Msg As String
-        Dim SQLCN As String
+        Dim QueryFileName As String
         Dim RecLimit As Integer
         Dim NewConnection As Boolean
         Dim LogMessage As String
@@ -52,7 +52,7 @@ Partial Public Class EXQLAction
         RecLimit = 0
         'Determine if Connection has previously been made
         NewConnection = True
-        SQLCN = ""
+        QueryFileName = ""
         SQLName = AdjustForFileSystemEnforcement(SQLName)
 
 
@@ -77,7 +77,7 @@ Partial Public Class EXQLAction
                 BuildConnectionType = QD.ThisConnectionType
                 BuildConnectionName = QD.ThisConnectionName
                 RecLimit = QD.NumRecsToReturn
-                SQLCN = SQLName
+                QueryFileName = SQLName
                 For I = 0 To TheseConnections.Connections.GetUpperBound(0)
                     If TheseConnections.Connections(I).Name = BuildConnectionName Then
                         BuildConnection = TheseConnections.Connections(I).ConnectionString("")
@@ -100,7 +100,7 @@ Partial Public Class EXQLAction
                 MsgBox("Error in connection string in query catalog: " & ex.Message)
                 GlobalDefResults.AddToErrorLog(ExqlINI.InstalledPath, "Error in connection string in query catalog: " & ex.Message, TraceEventType.Information)
             End Try
-            SQLCN = NewRow.Item("SQLQueryFileName")
+            QueryFileName = NewRow.Item("SQLQueryFileName")
         End If
         'Get Connection Information
         Try
@@ -371,7 +371,7 @@ Partial Public Class EXQLAction
 
                     'Special Parameter Substitution
                     SparmName = "&SParm" & Format(I, "00")
-                    BuildDetailSQL = EvaluateSmartParm(BuildDetailSQL, SparmName, neededValue, SQLCN, BuildConnectionType, False)
+                    BuildDetailSQL = EvaluateSmartParm(BuildDetailSQL, SparmName, neededValue, QueryFileName, BuildConnectionType, False)
                 Next
 
                 'Special Parameter Substitution
@@ -834,10 +834,10 @@ Partial Public Class EXQLAction
                 newfile.Write("|")
             Next
             newfile.WriteLine()
-            For Each DOW As DataRow In tmpdt.Rows
+            For Each ResultRow As DataRow In tmpdt.Rows
                 For colrow = 0 To tmpdt.Columns.Count - 1
-                    If DOW(colrow) IsNot Nothing Then
-                        newfile.Write(DOW(colrow))
+                    If ResultRow(colrow) IsNot Nothing Then
+                        newfile.Write(ResultRow(colrow))
                     Else
                         newfile.Write("")
                     End If

@@ -20,7 +20,7 @@ Partial Public Class EXQLAction
                         , Optional ByVal P23 As String = "^", Optional ByVal P24 As String = "^", Optional ByVal P25 As String = "^") As String
 
 
-        Dim ThisAddress As String
+        Dim ThisConnectionString As String
 
         Dim ThisType As String
         Dim CalcSheet_Cell As String = P25
@@ -61,7 +61,7 @@ Partial Public Class EXQLAction
             If SQLName.ToUpper.Contains(".EDQ") Then
 
                 'GOAL: to SET needed variables including:
-                ' 1) ThisAddress - the path to the EDQ file
+                ' 1) ThisConnectionString - the connection string of the EDQ file's connection
                 ' 2) ThisType - the Connection Type (ie Excel, Oracle, AS400, etc)
                 ' 3) ThisSQL - the body of the query
 
@@ -105,7 +105,7 @@ Partial Public Class EXQLAction
 
                     For i As Integer = 0 To TheseConnections.Connections.GetUpperBound(0)
                         If TheseConnections.Connections(i).Name = ThisConnectionName Then
-                            ThisAddress = TheseConnections.Connections(i).ConnectionString
+                            ThisConnectionString = TheseConnections.Connections(i).ConnectionString
                             gUserName = TheseConnections.Connections(i).UserName
                             Me.ThisConnection = New cConnection2
                             Me.ThisConnection.ConnType = CType(TheseConnections.Connections(i).DatabaseType, ConnectionType)
@@ -117,7 +117,7 @@ Partial Public Class EXQLAction
                             Exit For
                         End If
                     Next
-                    If ThisAddress Is Nothing Then
+                    If ThisConnectionString Is Nothing Then
                         MsgBox("The connection String in the Catalog is missing!")
                         Exit Try
                     End If
@@ -128,7 +128,7 @@ Partial Public Class EXQLAction
             Else
                 If ExqlINI.Debug Then GlobalDefResults.AddToErrorLog(ExqlINI.InstalledPath, "EXQ Getting Query from Catalog", System.Diagnostics.TraceEventType.Information)
                 'GOAL: to SET needed variables including:
-                ' 1) ThisAddress - the NAME of the Connection String
+                ' 1) ThisConnectionString - the connection string stored in the catalog
                 ' 2) ThisType - the Connection Type (ie Excel, Oracle, AS400, etc)
                 ' 3) ThisSQL - the body of the query
 
@@ -152,15 +152,15 @@ Partial Public Class EXQLAction
                 GotConnection = True
 
                 Try
-                    ThisAddress = thisRow("SQLQueryConnectionString")
+                    ThisConnectionString = thisRow("SQLQueryConnectionString")
                 Catch ex As Exception
                     MsgBox("Error in connection string in query catalog: " & ex.Message)
                     GlobalDefResults.AddToErrorLog(ExqlINI.InstalledPath, "Error in connection string in query catalog: " & ex.Message, System.Diagnostics.TraceEventType.Information)
                 End Try
 
-                If ExqlINI.Debug Then GlobalDefResults.AddToErrorLog(ExqlINI.InstalledPath, "EXQ Connection String length= " & Len(ThisAddress), System.Diagnostics.TraceEventType.Information)
+                If ExqlINI.Debug Then GlobalDefResults.AddToErrorLog(ExqlINI.InstalledPath, "EXQ Connection String length= " & Len(ThisConnectionString), System.Diagnostics.TraceEventType.Information)
 
-                If String.IsNullOrEmpty(ThisAddress) Then
+                If String.IsNullOrEmpty(ThisConnectionString) Then
                     MsgBox("The connection String in the Catalog is missing!")
                     Exit Try
                 End If
@@ -277,16 +277,16 @@ Partial Public Class EXQLAction
                 Dim ThisQD As QDQuery
                 ThisQD = GetThisQuery(QueryFileName, False)
 
-                For Each DQD As QDQuery.QDSelectedField In ThisQD.QDSelectedFields
+                For Each SelectedField As QDQuery.QDSelectedField In ThisQD.QDSelectedFields
                     Try
-                        If ExqlINI.Debug Then GlobalDefResults.AddToErrorLog(ExqlINI.InstalledPath, "Checking " & DQD.AliasName, System.Diagnostics.TraceEventType.Information)
-                        Dim QueryName As String
-                        QueryName = DQD.AliasName.Replace("""", "").Replace("[", "").Replace("]", "").Replace("'", "")
-                        If QueryName.ToUpper = SmartField.ToUpper Then
+                        If ExqlINI.Debug Then GlobalDefResults.AddToErrorLog(ExqlINI.InstalledPath, "Checking " & SelectedField.AliasName, System.Diagnostics.TraceEventType.Information)
+                        Dim CleanAlias As String
+                        CleanAlias = SelectedField.AliasName.Replace("""", "").Replace("[", "").Replace("]", "").Replace("'", "")
+                        If CleanAlias.ToUpper = SmartField.ToUpper Then
                             If ExqlINI.Debug Then GlobalDefResults.AddToErrorLog(ExqlINI.InstalledPath, "Found the alias ", System.Diagnostics.TraceEventType.Information)
 
-                            If DQD.TableName.Length > 0 And DQD.TableName.ToUpper <> "(NONE)" Then
-                                Select Case DQD.FieldPrecision
+                            If SelectedField.TableName.Length > 0 And SelectedField.TableName.ToUpper <> "(NONE)" Then
+                                Select Case SelectedField.FieldPrecision
                                     Case 0 : Factor = ""
                                     Case 1 : Factor = "/10"
                                     Case 2 : Factor = "/100"
@@ -301,63 +301,63 @@ Partial Public Class EXQLAction
                                     Case Else : Factor = ""
                                 End Select
                                 Dim NeedBracket1 As Boolean = False
-                                NeedBracket1 = NeedBrackets(DQD.TableName)
+                                NeedBracket1 = NeedBrackets(SelectedField.TableName)
                                 Dim TheTable As String
                                 If NeedBracket1 Then
                                     Select Case ThisType
-                                        Case "Oracle" : TheTable = Chr(34) & DQD.TableName & Chr(34)
+                                        Case "Oracle" : TheTable = Chr(34) & SelectedField.TableName & Chr(34)
                                         Case "SQLServer"
-                                            TheTable = "[" & DQD.TableName & "]"
+                                            TheTable = "[" & SelectedField.TableName & "]"
                                             TheTable = TheTable.Replace(".", "].[")
                                             TheTable = TheTable.Replace("[[", "[").Replace("]]", "]")
-                                        Case "SystemDSN" : If ThisConnection.Syntaxtype = cSyntaxType.ProgressSQL92PUB Then TheTable = DQD.TableName.Replace(".", "." & Chr(34)) & Chr(34) Else TheTable = Chr(34) & DQD.TableName & Chr(34)
-                                        Case Else : TheTable = "[" & DQD.TableName & "]"
+                                        Case "SystemDSN" : If ThisConnection.Syntaxtype = cSyntaxType.ProgressSQL92PUB Then TheTable = SelectedField.TableName.Replace(".", "." & Chr(34)) & Chr(34) Else TheTable = Chr(34) & SelectedField.TableName & Chr(34)
+                                        Case Else : TheTable = "[" & SelectedField.TableName & "]"
                                     End Select
                                 Else
-                                    TheTable = DQD.TableName
+                                    TheTable = SelectedField.TableName
                                 End If
 
 
                                 Dim NeedBracket As Boolean = False
-                                NeedBracket = NeedBrackets(DQD.FieldName)
+                                NeedBracket = NeedBrackets(SelectedField.FieldName)
                                 Dim TheField As String
                                 If NeedBracket Then
                                     If ExqlINI.Debug Then GlobalDefResults.AddToErrorLog(ExqlINI.InstalledPath, "Adjusting for Space in FieldName ", System.Diagnostics.TraceEventType.Information)
                                     Select Case ThisType
-                                        Case "Oracle" : TheField = Chr(34) & DQD.FieldName & Chr(34)
+                                        Case "Oracle" : TheField = Chr(34) & SelectedField.FieldName & Chr(34)
                                         Case "SQLServer"
-                                            TheField = "[" & DQD.FieldName & "]"
+                                            TheField = "[" & SelectedField.FieldName & "]"
                                             TheField = TheField.Replace(".", "].[")
                                             TheField = TheField.Replace("[[", "[").Replace("]]", "]")
-                                        Case "SystemDSN" : TheField = Chr(34) & DQD.FieldName & Chr(34)
-                                        Case Else : TheField = "[" & DQD.FieldName & "]"
+                                        Case "SystemDSN" : TheField = Chr(34) & SelectedField.FieldName & Chr(34)
+                                        Case Else : TheField = "[" & SelectedField.FieldName & "]"
                                     End Select
                                 Else
-                                    TheField = DQD.FieldName
+                                    TheField = SelectedField.FieldName
                                 End If
 
                                 field = field & TheTable & TabFieldDelim & TheField
 
                             Else
                                 Dim NeedBracket As Boolean = False
-                                NeedBracket = NeedBrackets(DQD.FieldName)
-                                If NeedBracket = True And DQD.TableName.ToUpper <> "(NONE)" Then
+                                NeedBracket = NeedBrackets(SelectedField.FieldName)
+                                If NeedBracket = True And SelectedField.TableName.ToUpper <> "(NONE)" Then
                                     If ExqlINI.Debug Then GlobalDefResults.AddToErrorLog(ExqlINI.InstalledPath, "Adjusting for Space in FieldName Only ", System.Diagnostics.TraceEventType.Information)
                                     Select Case ThisType
-                                        Case "SQLServer" : field = field & "[" & DQD.FieldName & "]"
-                                        Case "SystemDSN" : field = field & Chr(34) & DQD.FieldName & Chr(34)
-                                        Case "Oracle" : field = field & Chr(34) & DQD.FieldName & Chr(34)
-                                        Case Else : field = field & "[" & DQD.FieldName & "]"
+                                        Case "SQLServer" : field = field & "[" & SelectedField.FieldName & "]"
+                                        Case "SystemDSN" : field = field & Chr(34) & SelectedField.FieldName & Chr(34)
+                                        Case "Oracle" : field = field & Chr(34) & SelectedField.FieldName & Chr(34)
+                                        Case Else : field = field & "[" & SelectedField.FieldName & "]"
                                     End Select
                                 Else
                                     If ExqlINI.Debug Then GlobalDefResults.AddToErrorLog(ExqlINI.InstalledPath, "NOT Adjusting for Spaces in Calculated FieldName Only ", System.Diagnostics.TraceEventType.Information)
-                                    field = field & DQD.FieldName
+                                    field = field & SelectedField.FieldName
                                 End If
                             End If
                             Exit For
                         End If
                     Catch ex As Exception
-                        If DQD.AliasName IsNot Nothing AndAlso DQD.AliasName.Replace("""", "").Replace("[", "").Replace("]", "").Replace("'", "").ToUpper = SmartField.ToUpper Then Throw
+                        If SelectedField.AliasName IsNot Nothing AndAlso SelectedField.AliasName.Replace("""", "").Replace("[", "").Replace("]", "").Replace("'", "").ToUpper = SmartField.ToUpper Then Throw
                     End Try
                 Next
 
@@ -443,7 +443,7 @@ Partial Public Class EXQLAction
             Dim QueryEndTime As DateTime
             QueryStartTime = Now
             Dim Returned As String
-            Returned = QueryDatabaseForValue(Conntype, ThisAddress, ThisSQL, ThisConnectionName, WebService)
+            Returned = QueryDatabaseForValue(Conntype, ThisConnectionString, ThisSQL, ThisConnectionName, WebService)
             QueryEndTime = Now
             If ExqlINI.Debug Then
                 Dim TotalQueryTime As Single

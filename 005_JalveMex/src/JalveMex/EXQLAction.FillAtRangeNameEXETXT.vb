@@ -152,23 +152,23 @@ Partial Public Class EXQLAction
 
             Dim xSheet As Object = xApp.ActiveSheet
 
-            Dim xRange As Microsoft.Office.Interop.Excel.ListObject = xSheet.listobjects(rangename)
+            Dim MyListObject As Microsoft.Office.Interop.Excel.ListObject = xSheet.listobjects(rangename)
 
             ' These four tests run in order. When headings are wanted but hidden, the first line
             ' shows them, so the third line also applies and takes one more row off.
-            If IncludeHeadings = "Y" And xRange.ShowHeaders = False Then xRange.ShowHeaders = True
-            If IncludeHeadings = "N" And xRange.ShowHeaders = False Then filerowcount = filerowcount - 1
-            If IncludeHeadings = "Y" And xRange.ShowHeaders = True Then filerowcount = filerowcount - 1
-            If IncludeHeadings = "N" And xRange.ShowHeaders = True And ClearSheet = "Y" Then filerowcount = filerowcount - 1
+            If IncludeHeadings = "Y" And MyListObject.ShowHeaders = False Then MyListObject.ShowHeaders = True
+            If IncludeHeadings = "N" And MyListObject.ShowHeaders = False Then filerowcount = filerowcount - 1
+            If IncludeHeadings = "Y" And MyListObject.ShowHeaders = True Then filerowcount = filerowcount - 1
+            If IncludeHeadings = "N" And MyListObject.ShowHeaders = True And ClearSheet = "Y" Then filerowcount = filerowcount - 1
 
             If ClearSheet = "Y" Then
                 ClearAndResizeListObject(rangename, filecolumncount)
                 origrowcount = 0
             Else
-                Dim thisuwbs As Microsoft.Office.Interop.Excel.Worksheet = xApp.ActiveSheet
+                Dim wsheet As Microsoft.Office.Interop.Excel.Worksheet = xApp.ActiveSheet
                 Dim thisobject As Microsoft.Office.Interop.Excel.ListObject
                 Dim s As String
-                For Each thisobject In thisuwbs.ListObjects
+                For Each thisobject In wsheet.ListObjects
                     s = thisobject.Name.ToUpper
                     ' Same upper-case match as in isThisAListObject. If no table matches,
                     ' origrowcount stays 0 and the fill starts at the top of the table.

@@ -205,15 +205,15 @@ Partial Public Class EXQLAction
     ''' </summary>
     Public Sub GetSAPConnectionEstablished()
 
-        Dim bSuccess As Boolean
-        Dim LONG_LOGON As Int16 = 1 'LOGON
-        bSuccess = False
+        Dim bSilentLogon As Boolean
+        Dim ConnectedState As Int16 = 1 'LOGON
+        bSilentLogon = False
 
         Try
             'Check if already connected and return
             If Not ThisConnection.SAP_SapFunctions.connection Is Nothing Then
                 ' Returning here leaves the saved settings untouched.
-                If ThisConnection.SAP_SapFunctions.connection.isconnected = LONG_LOGON Then
+                If ThisConnection.SAP_SapFunctions.connection.isconnected = ConnectedState Then
                     Exit Sub
                 End If
             End If
@@ -241,7 +241,7 @@ Partial Public Class EXQLAction
                 ThisConnection.SAPConnection.SystemNumber = SavedSAPSystemNumber
 
                 If ThisConnection.SAPConnection.Logon(0, True) Then
-                    If ThisConnection.SAPConnection.IsConnected = LONG_LOGON Then
+                    If ThisConnection.SAPConnection.IsConnected = ConnectedState Then
                         ' The function object is added on the new SAP.Functions object before
                         ' this path returns.
                         If Not ThisConnection.SAP_SapFunctions Is Nothing Then
@@ -256,7 +256,7 @@ Partial Public Class EXQLAction
         Catch ex As Exception
             ' Any failure in the reuse path is swallowed, including one from a missing
             ' SAP_SapFunctions, and a fresh logon follows.
-            bSuccess = False
+            bSilentLogon = False
         End Try
 
         'If failed, then create a new connection
@@ -268,12 +268,12 @@ Partial Public Class EXQLAction
         ' The stored password is applied only when it is non-empty.
         If Not ThisConnection.Password = "" Then
             ThisConnection.SAPConnection.password = ThisConnection.Password
-            bSuccess = False
+            bSilentLogon = False
         End If
-        ' bSuccess is always False by this point, unlike the True used on the reuse path. The
+        ' bSilentLogon is always False by this point, unlike the True used on the reuse path. The
         ' error text below ties this path to the SAP login dialog.
-        If ThisConnection.SAPConnection.Logon(0, bSuccess) Then
-            If ThisConnection.SAPConnection.IsConnected <> LONG_LOGON Then
+        If ThisConnection.SAPConnection.Logon(0, bSilentLogon) Then
+            If ThisConnection.SAPConnection.IsConnected <> ConnectedState Then
                 ' This exception is not caught in this method, so the saved settings keep their
                 ' earlier values.
                 Throw New Exception("Error connecting to SAP via SAP Login dialog")

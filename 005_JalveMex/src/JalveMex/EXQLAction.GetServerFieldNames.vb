@@ -14,8 +14,8 @@ Partial Public Class EXQLAction
     Public Sub GetServerFieldNames(ByVal tn As String, ByRef AvailFields() As String, ByVal QuerySource As ConnectionType, ByVal ConnectionString As String, Optional ByVal Username As String = "", Optional ByVal password As String = "", Optional ByVal inLib As String = "")
         ' A display suffix starting with two spaces and a parenthesis is cut off, so "Orders
         ' (12)" becomes "Orders"; a suffix at position 0 is kept.
-        Dim Tstart As Boolean = tn.IndexOf("  (") > 0
-        If Tstart = True Then tn = tn.Substring(0, tn.IndexOf("  ("))
+        Dim HasSuffix As Boolean = tn.IndexOf("  (") > 0
+        If HasSuffix = True Then tn = tn.Substring(0, tn.IndexOf("  ("))
         ' The list is rebuilt from nothing, so "*" is always the first entry.
         Erase AvailFields
         '------------------------------------------------------------------------------------------------

@@ -47,8 +47,8 @@ Partial Public Class EXQLAction
             Next
 
 
-            Dim SubstFieldDatatype As String
-            SubstFieldDatatype = ""
+            Dim SQLFieldCriteria As String
+            SQLFieldCriteria = ""
             'Get  referanced field and table for this JP
             If Parmval = "" Or Parmval = "*" Or Parmval = "^" Or Parmval = "%" Then
                 'This is a blank or a single *
@@ -110,9 +110,9 @@ Partial Public Class EXQLAction
                             End If
                             If sTableName.ToUpper.Trim = "(NONE)" Then
                                 sTableName = ""
-                                SubstFieldDatatype = " = " & ThisQDField.FieldName
+                                SQLFieldCriteria = " = " & ThisQDField.FieldName
                             Else
-                                SubstFieldDatatype = " = " & sTableName & TabFieldDelim & sFieldname
+                                SQLFieldCriteria = " = " & sTableName & TabFieldDelim & sFieldname
                             End If
 
                             GoTo PerformSubstitution
@@ -176,7 +176,7 @@ Partial Public Class EXQLAction
                             Next
                         End If
 
-                        SubstFieldDatatype = FirstParmval
+                        SQLFieldCriteria = FirstParmval
 
 
                     End If
@@ -195,7 +195,7 @@ Partial Public Class EXQLAction
                     If sTestList.Length > 0 Or TestFieldDatatype = "TextField" Then
                         sTestList = SqlText(Parmval).Replace("[", "('").Replace("]", "')")
                         sTestList = sTestList.Replace(",", "','").Replace("|", "','")
-                        SubstFieldDatatype = " IN " & sTestList & "  "
+                        SQLFieldCriteria = " IN " & sTestList & "  "
                     Else
                         sTestList = Parmval.Replace("[", "").Replace("]", "").Replace("0", "").Replace("1", "").Replace("2", "").Replace("3", "").Replace("4", "")
                         sTestList = sTestList.Replace("5", "").Replace("6", "").Replace("7", "").Replace("8", "").Replace("9", "").Replace(".", "").Replace(",", "")
@@ -208,44 +208,44 @@ Partial Public Class EXQLAction
                             Else
                                 ftArray = Parmval.Replace("[", "").Replace("]", "").Split(",")
                             End If
-                            SubstFieldDatatype = " IN ("
+                            SQLFieldCriteria = " IN ("
 
 
                             For fti As Integer = 0 To ftArray.GetUpperBound(0)
 
                                 Select Case CNType
                                     Case Is = "AS400", "iSeriesODBC", "7", Is = "0"
-                                        SubstFieldDatatype = SubstFieldDatatype & "  DATE('" & SqlText(ftArray(fti)) & "') "
+                                        SQLFieldCriteria = SQLFieldCriteria & "  DATE('" & SqlText(ftArray(fti)) & "') "
                                     Case Is = "SQLServer", "1"
-                                        SubstFieldDatatype = SubstFieldDatatype & "  CONVERT(DATETIME ,'" & SqlText(ftArray(fti)) & "') "
+                                        SQLFieldCriteria = SQLFieldCriteria & "  CONVERT(DATETIME ,'" & SqlText(ftArray(fti)) & "') "
                                     Case Is = "Oracle", "2"
                                         If Parmval.IndexOf("-") >= 0 Then
-                                            SubstFieldDatatype = SubstFieldDatatype & " TO_DATE('" & SqlText(ftArray(fti)) & "' ,'YYYY-MM-DD')"
+                                            SQLFieldCriteria = SQLFieldCriteria & " TO_DATE('" & SqlText(ftArray(fti)) & "' ,'YYYY-MM-DD')"
                                         Else
-                                            SubstFieldDatatype = SubstFieldDatatype & " TO_DATE('" & SqlText(ftArray(fti)) & "' ,'MM/DD/YYYY')"
+                                            SQLFieldCriteria = SQLFieldCriteria & " TO_DATE('" & SqlText(ftArray(fti)) & "' ,'MM/DD/YYYY')"
 
                                         End If
                                     Case Is = "Access", "3"
-                                        SubstFieldDatatype = SubstFieldDatatype & " #" & AccessDateText(ftArray(fti)) & "# "
+                                        SQLFieldCriteria = SQLFieldCriteria & " #" & AccessDateText(ftArray(fti)) & "# "
                                     Case Else
-                                        SubstFieldDatatype = SubstFieldDatatype & "  DATE('" & SqlText(ftArray(fti)) & "') "
+                                        SQLFieldCriteria = SQLFieldCriteria & "  DATE('" & SqlText(ftArray(fti)) & "') "
                                 End Select
 
 
 
                                 If fti < ftArray.GetUpperBound(0) Then
-                                    SubstFieldDatatype = SubstFieldDatatype & ", "
+                                    SQLFieldCriteria = SQLFieldCriteria & ", "
                                 End If
                             Next
-                            SubstFieldDatatype = SubstFieldDatatype & " ) "
+                            SQLFieldCriteria = SQLFieldCriteria & " ) "
 
                         Else
                             If TestFieldDatatype = "TextField" Then
                                 sTestList = SqlText(Parmval).Replace("[", "('").Replace("]", "')")
                                 sTestList = sTestList.Replace(",", "','").Replace("|", "','")
-                                SubstFieldDatatype = " IN " & sTestList & "  "
+                                SQLFieldCriteria = " IN " & sTestList & "  "
                             Else
-                                SubstFieldDatatype = " IN (" & Parmval.Replace("[", "").Replace("]", "").Replace("|", ",") & ") "
+                                SQLFieldCriteria = " IN (" & Parmval.Replace("[", "").Replace("]", "").Replace("|", ",") & ") "
                             End If
                         End If
 
@@ -253,7 +253,7 @@ Partial Public Class EXQLAction
                 End If
             Else
 
-                SubstFieldDatatype = EvaluateSingleParmValue(Parmval, CNType, TestFieldDatatype)
+                SQLFieldCriteria = EvaluateSingleParmValue(Parmval, CNType, TestFieldDatatype)
             End If
 
 PerformSubstitution:
@@ -261,10 +261,10 @@ PerformSubstitution:
                 GlobalDefResults.AddToErrorLog(ExqlINI.InstalledPath, "Perform the Substitution", TraceEventType.Information)
             End If
             'do the replace
-            If SubstFieldDatatype.Length > 0 Then
-                SQLStr = SQLStr.Replace(SmartParm, SubstFieldDatatype)
-                SQLStr = SQLStr.Replace(SmartParm.ToUpper, SubstFieldDatatype)
-                SQLStr = SQLStr.Replace(SmartParm.ToLower, SubstFieldDatatype)
+            If SQLFieldCriteria.Length > 0 Then
+                SQLStr = SQLStr.Replace(SmartParm, SQLFieldCriteria)
+                SQLStr = SQLStr.Replace(SmartParm.ToUpper, SQLFieldCriteria)
+                SQLStr = SQLStr.Replace(SmartParm.ToLower, SQLFieldCriteria)
             Else
                 SQLStr = SQLStr.Replace(SmartParm, "")
                 SQLStr = SQLStr.Replace(SmartParm.ToUpper, "")

@@ -34,9 +34,7 @@ Partial Public Class EXQLAction
                         Dim myTable As New DataTable
                         Dim a_oraConn As New CoreLab.Oracle.OracleConnection
                         Dim a_oraCmd As New CoreLab.Oracle.OracleCommand
-                        Dim strSQL As String
-                        strSQL = ThisConnection.PreExecSQL
-                        a_oraCmd.CommandText = strSQL
+                        a_oraCmd.CommandText = ThisConnection.PreExecSQL
                         a_oraCmd.Connection = ThisConnection.Corelab_Oracle_cn
                         a_oraCmd.ExecuteNonQuery()
                         a_oraConn.Close()
@@ -45,9 +43,7 @@ Partial Public Class EXQLAction
                         Dim myTable As New DataTable
                         Dim a_oraConn As New OracleClient.OracleConnection
                         Dim a_oraCmd As New OracleClient.OracleCommand
-                        Dim strSQL As String
-                        strSQL = ThisConnection.PreExecSQL
-                        a_oraCmd.CommandText = strSQL
+                        a_oraCmd.CommandText = ThisConnection.PreExecSQL
                         a_oraCmd.Connection = ThisConnection.OracleNet
                         a_oraCmd.ExecuteNonQuery()
                     End If
@@ -190,7 +186,7 @@ Partial Public Class EXQLAction
                                 ThisConnection.ADODB_CN.ConnectionString = ThisConnection.connectionstring
                                 ThisConnection.ADODB_CN.Open()
 
-                                ' SystemDSN keeps two open connections, ADODB and OLE DB, built
+                                ' AS400 keeps two open connections, ADODB and OLE DB, built
                                 ' from the same connection string.
                                 ThisConnection.OpenOleDbBesideAdodb()
 
@@ -409,7 +405,7 @@ Partial Public Class EXQLAction
         AvailFields(AvailFields.GetUpperBound(0)) = fn
     End Sub
     Public Sub GetAvailServerTables(ByRef AvailTables() As String, ByVal QuerySource As ConnectionType, ByVal ConnectionString As String, Optional ByVal Username As String = "", Optional ByVal password As String = "", Optional ByVal inLib As String = "")
-        Dim rSys As Integer = 0
+        Dim TableCount As Integer = 0
         ' Cleared first, so a source with no tables, an unsupported connection type, or an early
         ' error returns Nothing rather than an empty array.
         AvailTables = Nothing
@@ -427,7 +423,7 @@ Partial Public Class EXQLAction
                         ' Column 2 of INFORMATION_SCHEMA.TABLES is TABLE_NAME. Views are included
                         ' because TABLE_TYPE is not filtered.
                         AddAvailTable(AvailTables, CStr(myReader(2)), "")
-                        rSys = rSys + 1
+                        TableCount = TableCount + 1
                     End While
                     myReader.Close()
                     SQLConnection.Close()
@@ -438,16 +434,14 @@ Partial Public Class EXQLAction
                 Dim connection As New ADODB.Connection
                 Dim rs As New ADODB.Recordset
                 Try
-                    Dim rs1 As New ADODB.Recordset, InLib1 As String, command As New ADODB.Command
+                    Dim rs1 As New ADODB.Recordset, command As New ADODB.Command
                     If connection.State = ADODB.ObjectStateEnum.adStateClosed Then
                         connection.CursorLocation = CursorLocationEnum.adUseServer
                         connection.Open(ConnectionString, Username, password)
-                        InLib1 = inLib
-
                         ' The restriction array is catalog, schema, table and type, so inLib
                         ' filters by schema. An empty inLib is passed as-is.
                         rs = connection.OpenSchema(SchemaEnum.adSchemaTables, _
-                             New [Object]() {Nothing, InLib1, Nothing, Nothing})
+                             New [Object]() {Nothing, inLib, Nothing, Nothing})
 
 
                         While Not rs.EOF
@@ -455,7 +449,7 @@ Partial Public Class EXQLAction
                             ' tables are skipped.
                             If UCase(rs.Fields("TABLE_TYPE").Value) = "TABLE" Or UCase(rs.Fields("TABLE_TYPE").Value) = "VIEW" Then
                                 AddAvailTable(AvailTables, CStr(rs.Fields("TABLE_NAME").Value), If(IsDBNull(rs.Fields("DESCRIPTION").Value), "", CStr(rs.Fields("DESCRIPTION").Value)))
-                                rSys = rSys + 1
+                                TableCount = TableCount + 1
                             End If
 
                             rs.MoveNext()
@@ -480,7 +474,7 @@ Partial Public Class EXQLAction
                         ' Everything except SYSTEM TABLE is listed. When DESCRIPTION is null,
                         ' TABLE_TYPE is shown in its place.
                         If Not (recordset.Fields("TABLE_TYPE").Value = "SYSTEM TABLE") Then
-                            rSys = rSys + 1
+                            TableCount = TableCount + 1
                             If recordset.Fields("DESCRIPTION").Value Is System.DBNull.Value Then
                                 AddAvailTable(AvailTables, CStr(recordset.Fields("TABLE_NAME").Value), CStr(recordset.Fields("TABLE_TYPE").Value))
 

@@ -344,9 +344,9 @@ Partial Public Class EXQLAction
                     If ExqlINI.Debug Then
                         GlobalDefResults.AddToErrorLog(ExqlINI.InstalledPath, "Running Query: " & SQLText, TraceEventType.Information)
                     End If
-                    ' The last argument 1 is adCmdText, so the SQL runs as text. The cursor is
+                    ' The last argument adCmdText makes the SQL run as text. The cursor is
                     ' forward-only and read-only, which is enough for one pass into the DataTable.
-                    o_recordset.Open(SQLText, ThisConnection.ADODB_CN, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockReadOnly, 1)
+                    o_recordset.Open(SQLText, ThisConnection.ADODB_CN, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockReadOnly, ADODB.CommandTypeEnum.adCmdText)
                     ' The ADO recordset is copied into the DataTable here, so it must happen
                     ' before the recordset is closed.
                     dbAdapter.Fill(dbDataset, o_recordset)
@@ -368,7 +368,7 @@ Partial Public Class EXQLAction
                     Dim o_recordset As ADODB.Recordset = New ADODB.Recordset
                     Dim dbAdapter As New ADODB.RecordsetAdapter
                     Dim dbDataset As New DataTable
-                    o_recordset.Open(SQLText, ThisConnection.ADODB_CN, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockReadOnly, 1)
+                    o_recordset.Open(SQLText, ThisConnection.ADODB_CN, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockReadOnly, ADODB.CommandTypeEnum.adCmdText)
                     dbAdapter.Fill(dbDataset, o_recordset)
                     o_recordset.Close()
                     dbAdapter = Nothing
@@ -548,7 +548,7 @@ Partial Public Class EXQLAction
 
                     ' The SQL is run as text with a forward-only, read-only cursor and copied into
                     ' dtAS400 before the recordset is closed.
-                    rstmp.Open(SQLText, ThisConnection.ADODB_CN, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockReadOnly, 1)
+                    rstmp.Open(SQLText, ThisConnection.ADODB_CN, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockReadOnly, ADODB.CommandTypeEnum.adCmdText)
                     oadp.Fill(dtAS400, rstmp)
                     rstmp.Close()
                     Dim NumCols As Integer = dtAS400.Columns.Count

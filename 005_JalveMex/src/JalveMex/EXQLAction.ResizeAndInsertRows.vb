@@ -203,21 +203,21 @@ Partial Public Class EXQLAction
         ref = ref.Replace("$", "")
         IsACellRef = True
         Try
-            Dim nums As Integer = 0
-            Dim letters As Boolean = False
+            Dim letters As Integer = 0
+            Dim letterThenNumber As Boolean = False
             If ref.Length > 0 Then
                 For i As Integer = 0 To ref.Length - 1
                     If Asc(ref.Substring(i, 1)) >= 65 Then
-                        nums += 1
-                        If letters = True Then
+                        letters += 1
+                        If letterThenNumber = True Then
                             IsACellRef = False
                         End If
                     Else
-                        letters = True
+                        letterThenNumber = True
                     End If
                 Next
-                If letters = False Then IsACellRef = False
-                If nums > 2 Or nums = 0 Then IsACellRef = False
+                If letterThenNumber = False Then IsACellRef = False
+                If letters > 2 Or letters = 0 Then IsACellRef = False
             End If
         Catch ex As Exception
 

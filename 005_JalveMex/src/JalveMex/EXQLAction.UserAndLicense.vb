@@ -324,9 +324,7 @@ Partial Public Class EXQLAction
     End Sub
 
     Public Function GetText(ByVal key As String) As String
-        Dim sOut As String
-        sOut = rm.GetString(key)
-        Return sOut
+        Return rm.GetString(key)
     End Function
 
     Public Function IsConnectionAvailable() As Boolean

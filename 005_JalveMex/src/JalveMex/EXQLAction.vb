@@ -62,14 +62,14 @@ Partial Public Class EXQLAction
     Sub GetPublicFolder()
         Try
             Dim CSIDL_COMMON_DOCUMENTS As Long = &H2E
-            Dim success As Integer
+            Dim nRet As Integer
             Dim pathStr As New Text.StringBuilder(300)
 
             ' &H2E is CSIDL_COMMON_DOCUMENTS. A nonzero result is a failure HRESULT and is turned
             ' into an exception, which the catch below reports. The 300-character buffer is larger
             ' than the 260-character Windows path limit.
-            success = SHGetFolderPath(Nothing, CInt(CSIDL_COMMON_DOCUMENTS), Nothing, 0, pathStr)
-            If success <> 0 Then _
+            nRet = SHGetFolderPath(Nothing, CInt(CSIDL_COMMON_DOCUMENTS), Nothing, 0, pathStr)
+            If nRet <> 0 Then _
                Throw New ApplicationException("Can't get window's directory")
 
             ' An empty result leaves PublicDocumentsPath and the global copy as they were.
@@ -103,8 +103,8 @@ Partial Public Class EXQLAction
     Function GetIndexOfQuery(ByVal QueryFileName As String) As Integer
         Try
             Dim i As Integer
-            Dim testnumber As Integer
-            testnumber = -1
+            Dim FoundIndex As Integer
+            FoundIndex = -1
 
 
             AdjustForFileSystemEnforcement(QueryFileName)
@@ -140,11 +140,11 @@ Partial Public Class EXQLAction
                 If CurrentlyRunningQueries(i).QueryfileName.ToUpper = QueryFileName.ToUpper _
                                  Or QueryFileName.ToUpper.EndsWith(CurrentlyRunningQueries(i).QueryTitle.ToUpper & ".EDQ") Then
 
-                    testnumber = i
+                    FoundIndex = i
                 End If
             Next
 
-            Return testnumber
+            Return FoundIndex
         Catch EX As Exception
 
             If ExqlINI.Debug Then

@@ -78,12 +78,12 @@ Public Module GlobalDefResults
             Try
                 Clipboard.SetDataObject(SQLText, False)
             Catch ecx As Exception
-                ' 4 is TraceEventType.Warning. A clipboard failure does not stop execution.
-                AddToErrorLog(String.Empty, "GlobalDefinitions:ExecuteSQL_SAPGlobal> " & ecx.Message & ", " & ecx.StackTrace, 4)
+                ' A clipboard failure does not stop execution.
+                AddToErrorLog(String.Empty, "GlobalDefinitions:ExecuteSQL_SAPGlobal> " & ecx.Message & ", " & ecx.StackTrace, TraceEventType.Warning)
             End Try
             System.Windows.Forms.Application.DoEvents()
         Catch ex As Exception
-            AddToErrorLog(String.Empty, "GlobalDefinitions:ExecuteSQL_SAPGlobal> " & ex.Message & ", " & ex.StackTrace, 2)
+            AddToErrorLog(String.Empty, "GlobalDefinitions:ExecuteSQL_SAPGlobal> " & ex.Message & ", " & ex.StackTrace, TraceEventType.Error)
         End Try
 
         Try
@@ -127,7 +127,7 @@ Public Module GlobalDefResults
             End If
 
         Catch ex As Exception
-            AddToErrorLog(String.Empty, "GlobalDefinitions:ExecuteSQL_SAPGlobal> " & ex.Message & ", " & ex.StackTrace, 2)
+            AddToErrorLog(String.Empty, "GlobalDefinitions:ExecuteSQL_SAPGlobal> " & ex.Message & ", " & ex.StackTrace, TraceEventType.Error)
         End Try
         System.Windows.Forms.Application.DoEvents()
 
@@ -153,8 +153,7 @@ Public Module GlobalDefResults
             End If
             If tmp_NumFields = 0 Then Return Nothing
             For cnt As Int32 = 0 To tmp_NumFields - 1
-                Dim dcdc = New DataColumn
-                convertOutTable.Columns.Add(dcdc)
+                convertOutTable.Columns.Add(New DataColumn)
             Next
             For a As Int32 = 1 To InTBL.RowCount
                 For c As Int32 = 1 To InTBL.ColumnCount
@@ -175,7 +174,7 @@ Public Module GlobalDefResults
             Next
         Catch ex As Exception
             MsgBox("Error converting Z Table to DT " & ex.Message)
-            AddToErrorLog(String.Empty, "GlobalDefinitions:ConvertOutTable> " & ex.Message & ", " & ex.StackTrace, 2)
+            AddToErrorLog(String.Empty, "GlobalDefinitions:ConvertOutTable> " & ex.Message & ", " & ex.StackTrace, TraceEventType.Error)
         End Try
     End Function
 

@@ -24,16 +24,16 @@ Partial Public Class frmFormulaAssist
         '
         'RESIZE HERE
         '
-        For Each sResults As Excel.ListObject In w.ListObjects
+        For Each ListObj As Excel.ListObject In w.ListObjects
 
-            sName = sResults.Name.ToUpper
-            sType = sResults.SourceType
+            sName = ListObj.Name.ToUpper
+            sType = ListObj.SourceType
             If sName = Name.ToUpper Then
                 If NumberofFields > 0 Then
                     ' A new table starts with one column, so NumberofFields - 1 are added.
                     ' ColumnHeadings is read 1-based, across from the top-left cell.
                     For i As Integer = 1 To NumberofFields - 1
-                        sResults.ListColumns.Add()
+                        ListObj.ListColumns.Add()
                     Next
 
                     'TAKE CARE OF COLUMN HEADERS
@@ -42,7 +42,7 @@ Partial Public Class frmFormulaAssist
                     Next
                 End If
 
-                sResults.ShowTotals = True
+                ListObj.ShowTotals = True
 
                 Exit For
 
@@ -165,7 +165,7 @@ NoQuerySelected:
         ' box.
         LastCell = myxl.ActiveCell
         MyTextBox = CType(sender, System.Windows.Forms.TextBox)
-        parmboxToEdit = CType(MyTextBox, System.Windows.Forms.TextBox)
+        parmboxToEdit = MyTextBox
         Timer1.Enabled = True
 
     End Sub
@@ -553,13 +553,13 @@ NoQuerySelected:
 
         ' Separates EXQ arguments. It switches to ";" when the decimal separator is ",", so the
         ' two never collide.
-        Dim sexweb As String = ","
+        Dim argSeparator As String = ","
 
         Dim nmbFmt As System.Globalization.NumberFormatInfo = System.Globalization.NumberFormatInfo.CurrentInfo
 
         If nmbFmt.NumberDecimalSeparator = "," Then
             'Playing with fire Eh?
-            sexweb = ";"
+            argSeparator = ";"
         Else
 
         End If
@@ -615,7 +615,7 @@ NoQuerySelected:
                     If Not ThisParam.ParamDesc = "" Then
                         tpv = ThisParam.ParamDesc
                     End If
-                    TempFormula = TempFormula & sexweb & """" & tpv & """"
+                    TempFormula = TempFormula & argSeparator & """" & tpv & """"
                 End If
             Next
             TempFormula = TempFormula & ")"

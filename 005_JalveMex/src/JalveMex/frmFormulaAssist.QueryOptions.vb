@@ -419,7 +419,7 @@ Partial Public Class frmFormulaAssist
                 JalveMex.GlobalDefResults.AddToErrorLog(ExqlINI.InstalledPath, "Return from Filling Parm Descriptions", TraceEventType.Information)
             End If
 
-            Dim ThisSQLStr As String, RowCount As Integer
+            Dim ThisSQLStr As String, MatchCount As Integer
             Dim TempParmDescr As String
             Try
                 Me.txt_QueryName.Text = Me.cbo_QueryNames.Text
@@ -442,19 +442,19 @@ Partial Public Class frmFormulaAssist
                                 JalveMex.GlobalDefResults.AddToErrorLog(ExqlINI.InstalledPath, "Found Parm for this Query", TraceEventType.Information)
                             End If
                             TempParmDescr = "&PARM" & TableRow("ParmNum")
-                            ' RowCount is 1 when the placeholder is in the SQL and not followed by a
+                            ' MatchCount is 1 when the placeholder is in the SQL and not followed by a
                             ' digit ("&PARM1" does not match "&PARM10"), else 0. The SQL is
                             ' upper-cased, so "&parm2" in the SQL still matches "&PARM2".
-                            RowCount = If(System.Text.RegularExpressions.Regex.IsMatch(Me.txt_SQL.Text.ToUpper, System.Text.RegularExpressions.Regex.Escape(TempParmDescr) & "(?!\d)"), 1, 0)
+                            MatchCount = If(System.Text.RegularExpressions.Regex.IsMatch(Me.txt_SQL.Text.ToUpper, System.Text.RegularExpressions.Regex.Escape(TempParmDescr) & "(?!\d)"), 1, 0)
                             ' If the plain placeholder is not in the SQL, the "&SPARM" form is
                             ' tried. A parameter found under neither form is left out of the
                             ' formula.
-                            If RowCount = 0 Then
+                            If MatchCount = 0 Then
                                 TempParmDescr = "&SPARM" & TableRow("ParmNum")
-                                RowCount = If(System.Text.RegularExpressions.Regex.IsMatch(Me.txt_SQL.Text.ToUpper, System.Text.RegularExpressions.Regex.Escape(TempParmDescr) & "(?!\d)"), 1, 0)
+                                MatchCount = If(System.Text.RegularExpressions.Regex.IsMatch(Me.txt_SQL.Text.ToUpper, System.Text.RegularExpressions.Regex.Escape(TempParmDescr) & "(?!\d)"), 1, 0)
 
                             End If
-                            If RowCount > 0 Then
+                            If MatchCount > 0 Then
                                 If TableRow("ParmDscr") <> "" Then
                                     TempParmDescr = TableRow("ParmDscr")
                                 Else
@@ -675,21 +675,21 @@ Partial Public Class frmFormulaAssist
     ''' the caller when Excel is not running.
     ''' </summary>
     Private Function isThisARangeName(ByVal rangename As String) As Boolean
-        Dim glbx, ExcelRange As Object
+        Dim xlApp, ExcelRange As Object
 
-        glbx = GetObject(, "Excel.Application")
+        xlApp = GetObject(, "Excel.Application")
 
         isThisARangeName = False
         Try
             ' Range throws for a name it cannot resolve. A plain cell address such as "A1" also
             ' resolves and returns True.
-            ExcelRange = glbx.Range(rangename) ' returns true if it is a range name
+            ExcelRange = xlApp.Range(rangename) ' returns true if it is a range name
             isThisARangeName = True
         Catch ex As Exception
             isThisARangeName = False
         End Try
 
-        glbx = Nothing
+        xlApp = Nothing
     End Function
 
     ''' <summary>
@@ -697,22 +697,22 @@ Partial Public Class frmFormulaAssist
     ''' so rangename must be passed in upper case to match.
     ''' </summary>
     Private Function isThisAListObject(ByVal rangename As String) As Boolean
-        Dim glbx As Object, lo As Excel.ListObject
+        Dim xlApp As Object, lo As Excel.ListObject
 
-        glbx = GetObject(, "Excel.Application")
+        xlApp = GetObject(, "Excel.Application")
         Dim TestSheet As Object
-        TestSheet = glbx.ActiveSheet
-        Dim MySheetName As String
+        TestSheet = xlApp.ActiveSheet
+        Dim ListObjectName As String
         isThisAListObject = False
         For Each lo In TestSheet.ListObjects
-            MySheetName = lo.Name.ToUpper
-            If MySheetName = rangename Then
+            ListObjectName = lo.Name.ToUpper
+            If ListObjectName = rangename Then
                 isThisAListObject = True
                 Exit For
             End If
         Next
 
-        glbx = Nothing
+        xlApp = Nothing
 
     End Function
 

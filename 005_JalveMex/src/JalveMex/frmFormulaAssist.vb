@@ -402,7 +402,7 @@ Partial Public Class frmFormulaAssist
         ' on its own separator. Both must agree for a built formula to parse back.
         gListSeparator = System.Globalization.CultureInfo.CurrentCulture.TextInfo.ListSeparator
         Dim quote As String
-        Dim thingy As String
+        Dim separator As String
         Dim Querynametopass As String
         ' A query file name takes precedence over the dropdown selection.
         If txt_QueryFileName.Text.Length > 0 Then
@@ -419,7 +419,7 @@ Partial Public Class frmFormulaAssist
             Exit Sub
         Else
 
-            thingy = gListSeparator
+            separator = gListSeparator
             quote = Chr(34)
 
             If rb_EXQ.Checked Then
@@ -427,85 +427,85 @@ Partial Public Class frmFormulaAssist
                 ' The pipe form is written only when both alias boxes are filled, matching the
                 ' pipe handling in ParseCurrentFormula.
                 If cbo_AliasFunction.Text.Length > 0 And cbo_Aliases.Text.Length > 0 Then
-                    txt_EXQFormula.Text = "=EXQ(" & quote & Querynametopass & "|" & cbo_AliasFunction.Text & "|" & cbo_Aliases.Text & quote & thingy
+                    txt_EXQFormula.Text = "=EXQ(" & quote & Querynametopass & "|" & cbo_AliasFunction.Text & "|" & cbo_Aliases.Text & quote & separator
                 Else
-                    txt_EXQFormula.Text = "=EXQ(" & quote & Querynametopass & quote & thingy
+                    txt_EXQFormula.Text = "=EXQ(" & quote & Querynametopass & quote & separator
 
                 End If
             End If
             If rb_EXD.Checked Then
 
-                txt_EXQFormula.Text = "=EXD(" & quote & Querynametopass & quote & thingy
-                txt_EXQFormula.Text &= quote & cbo_EXDWorksheet.Text & quote & thingy
+                txt_EXQFormula.Text = "=EXD(" & quote & Querynametopass & quote & separator
+                txt_EXQFormula.Text &= quote & cbo_EXDWorksheet.Text & quote & separator
                 If txt_EXD_FillDownColumns.Text.Length > 0 Then
-                    txt_EXQFormula.Text &= quote & txt_EXD_StartingCell.Text & ":" & txt_EXD_FillDownColumns.Text & quote & thingy
+                    txt_EXQFormula.Text &= quote & txt_EXD_StartingCell.Text & ":" & txt_EXD_FillDownColumns.Text & quote & separator
                 Else
-                    txt_EXQFormula.Text &= quote & txt_EXD_StartingCell.Text & quote & thingy
+                    txt_EXQFormula.Text &= quote & txt_EXD_StartingCell.Text & quote & separator
                 End If
 
                 If chk_includeheadings.Checked Then
-                    txt_EXQFormula.Text &= quote & "Y" & quote & thingy
+                    txt_EXQFormula.Text &= quote & "Y" & quote & separator
                 Else
-                    txt_EXQFormula.Text &= quote & "N" & quote & thingy
+                    txt_EXQFormula.Text &= quote & "N" & quote & separator
                 End If
                 If chk_AutoFit.Checked Then
-                    txt_EXQFormula.Text &= quote & "Y" & quote & thingy
+                    txt_EXQFormula.Text &= quote & "Y" & quote & separator
                 Else
-                    txt_EXQFormula.Text &= quote & "N" & quote & thingy
+                    txt_EXQFormula.Text &= quote & "N" & quote & separator
 
                 End If
                 ' Clearing the whole sheet wins over a clear range. N is written only when neither
                 ' is given.
                 If chk_ClearSheet.Checked Then
-                    txt_EXQFormula.Text &= quote & "Y" & quote & thingy
+                    txt_EXQFormula.Text &= quote & "Y" & quote & separator
                 ElseIf txt_EXD_ClearRange.Text.Length > 0 Then
 
-                    txt_EXQFormula.Text &= quote & txt_EXD_ClearRange.Text & quote & thingy
+                    txt_EXQFormula.Text &= quote & txt_EXD_ClearRange.Text & quote & separator
                 Else
-                    txt_EXQFormula.Text &= quote & "N" & quote & thingy
+                    txt_EXQFormula.Text &= quote & "N" & quote & separator
 
                 End If
 
             End If
             If rb_EXI.Checked Then
 
-                txt_EXQFormula.Text = "=EXI(" & quote & Querynametopass & quote & thingy
+                txt_EXQFormula.Text = "=EXI(" & quote & Querynametopass & quote & separator
 
             End If
             If rb_EXS.Checked Then
-                txt_EXQFormula.Text = "=EXS(" & quote & Querynametopass & quote & thingy
+                txt_EXQFormula.Text = "=EXS(" & quote & Querynametopass & quote & separator
 
-                txt_EXQFormula.Text &= quote & txt_EXS_Selector_Text.Text & quote & thingy
-                txt_EXQFormula.Text &= txt_EXS_CellforValue.Text & thingy
+                txt_EXQFormula.Text &= quote & txt_EXS_Selector_Text.Text & quote & separator
+                txt_EXQFormula.Text &= txt_EXS_CellforValue.Text & separator
             End If
 
             ' Label5 to Label29 pair with TextBox1 to TextBox25. A box is written only when its
             ' label is not N/A, so the parameter count follows the labels.
-            If Label5.Text <> "N/A" Then txt_EXQFormula.Text &= TextBox1.Text & thingy
-            If Label6.Text <> "N/A" Then txt_EXQFormula.Text &= TextBox2.Text & thingy
-            If Label7.Text <> "N/A" Then txt_EXQFormula.Text &= TextBox3.Text & thingy
-            If Label8.Text <> "N/A" Then txt_EXQFormula.Text &= TextBox4.Text & thingy
-            If Label9.Text <> "N/A" Then txt_EXQFormula.Text &= TextBox5.Text & thingy
-            If Label10.Text <> "N/A" Then txt_EXQFormula.Text &= TextBox6.Text & thingy
-            If Label11.Text <> "N/A" Then txt_EXQFormula.Text &= TextBox7.Text & thingy
-            If Label12.Text <> "N/A" Then txt_EXQFormula.Text &= TextBox8.Text & thingy
-            If Label13.Text <> "N/A" Then txt_EXQFormula.Text &= TextBox9.Text & thingy
-            If Label14.Text <> "N/A" Then txt_EXQFormula.Text &= TextBox10.Text & thingy
-            If Label15.Text <> "N/A" Then txt_EXQFormula.Text &= TextBox11.Text & thingy
-            If Label16.Text <> "N/A" Then txt_EXQFormula.Text &= TextBox12.Text & thingy
-            If Label17.Text <> "N/A" Then txt_EXQFormula.Text &= TextBox13.Text & thingy
-            If Label18.Text <> "N/A" Then txt_EXQFormula.Text &= TextBox14.Text & thingy
-            If Label19.Text <> "N/A" Then txt_EXQFormula.Text &= TextBox15.Text & thingy
-            If Label20.Text <> "N/A" Then txt_EXQFormula.Text &= TextBox16.Text & thingy
-            If Label21.Text <> "N/A" Then txt_EXQFormula.Text &= TextBox17.Text & thingy
-            If Label22.Text <> "N/A" Then txt_EXQFormula.Text &= TextBox18.Text & thingy
-            If Label23.Text <> "N/A" Then txt_EXQFormula.Text &= TextBox19.Text & thingy
-            If Label24.Text <> "N/A" Then txt_EXQFormula.Text &= TextBox20.Text & thingy
-            If Label25.Text <> "N/A" Then txt_EXQFormula.Text &= TextBox21.Text & thingy
-            If Label26.Text <> "N/A" Then txt_EXQFormula.Text &= TextBox22.Text & thingy
-            If Label27.Text <> "N/A" Then txt_EXQFormula.Text &= TextBox23.Text & thingy
-            If Label28.Text <> "N/A" Then txt_EXQFormula.Text &= TextBox24.Text & thingy
-            If Label29.Text <> "N/A" Then txt_EXQFormula.Text &= TextBox25.Text & thingy
+            If Label5.Text <> "N/A" Then txt_EXQFormula.Text &= TextBox1.Text & separator
+            If Label6.Text <> "N/A" Then txt_EXQFormula.Text &= TextBox2.Text & separator
+            If Label7.Text <> "N/A" Then txt_EXQFormula.Text &= TextBox3.Text & separator
+            If Label8.Text <> "N/A" Then txt_EXQFormula.Text &= TextBox4.Text & separator
+            If Label9.Text <> "N/A" Then txt_EXQFormula.Text &= TextBox5.Text & separator
+            If Label10.Text <> "N/A" Then txt_EXQFormula.Text &= TextBox6.Text & separator
+            If Label11.Text <> "N/A" Then txt_EXQFormula.Text &= TextBox7.Text & separator
+            If Label12.Text <> "N/A" Then txt_EXQFormula.Text &= TextBox8.Text & separator
+            If Label13.Text <> "N/A" Then txt_EXQFormula.Text &= TextBox9.Text & separator
+            If Label14.Text <> "N/A" Then txt_EXQFormula.Text &= TextBox10.Text & separator
+            If Label15.Text <> "N/A" Then txt_EXQFormula.Text &= TextBox11.Text & separator
+            If Label16.Text <> "N/A" Then txt_EXQFormula.Text &= TextBox12.Text & separator
+            If Label17.Text <> "N/A" Then txt_EXQFormula.Text &= TextBox13.Text & separator
+            If Label18.Text <> "N/A" Then txt_EXQFormula.Text &= TextBox14.Text & separator
+            If Label19.Text <> "N/A" Then txt_EXQFormula.Text &= TextBox15.Text & separator
+            If Label20.Text <> "N/A" Then txt_EXQFormula.Text &= TextBox16.Text & separator
+            If Label21.Text <> "N/A" Then txt_EXQFormula.Text &= TextBox17.Text & separator
+            If Label22.Text <> "N/A" Then txt_EXQFormula.Text &= TextBox18.Text & separator
+            If Label23.Text <> "N/A" Then txt_EXQFormula.Text &= TextBox19.Text & separator
+            If Label24.Text <> "N/A" Then txt_EXQFormula.Text &= TextBox20.Text & separator
+            If Label25.Text <> "N/A" Then txt_EXQFormula.Text &= TextBox21.Text & separator
+            If Label26.Text <> "N/A" Then txt_EXQFormula.Text &= TextBox22.Text & separator
+            If Label27.Text <> "N/A" Then txt_EXQFormula.Text &= TextBox23.Text & separator
+            If Label28.Text <> "N/A" Then txt_EXQFormula.Text &= TextBox24.Text & separator
+            If Label29.Text <> "N/A" Then txt_EXQFormula.Text &= TextBox25.Text & separator
 
 
             ' Every piece above ends with the separator, so the last character is always a

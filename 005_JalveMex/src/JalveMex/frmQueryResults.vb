@@ -37,8 +37,8 @@ Public Class frmQueryResults
     Private qtime As Single
     Private pbform As New frm_Progress(Me)
     ''' <summary>
-    ''' Read by Sub2 on every fetched row while the progress handler is attached. Setting it True
-    ''' ends the current fill at the next row.
+    ''' Read by DataTable_RowChanging on every fetched row while the progress handler is attached.
+    ''' Setting it True ends the current fill at the next row.
     ''' </summary>
     Public abortQuery As Boolean = False
 
@@ -69,7 +69,7 @@ Public Class frmQueryResults
     ''' lets the progress form stay responsive and set abortQuery while the fill runs on this
     ''' thread.
     ''' </summary>
-    Public Sub Sub2(ByVal sender As Object, ByVal e As System.Data.DataRowChangeEventArgs)
+    Public Sub DataTable_RowChanging(ByVal sender As Object, ByVal e As System.Data.DataRowChangeEventArgs)
 
         If pbform.pb.Position Mod 100 = 0 Then
             pbform.Label1.Text = "Retrieving Record " & pbform.pb.Position & " of "
@@ -285,20 +285,20 @@ Public Class frmQueryResults
             Select Case Querysource
                 Case EXQLAction.ConnectionType.Access
                     Try
-                        Dim Getit As New ADODB.Recordset
+                        Dim AccessRecordset As New ADODB.Recordset
                         Dim A As New ADODB.RecordsetAdapter
                         If GetRecords > 0 Then
                             ' Replace is case-sensitive and changes every "SELECT" in the text,
                             ' including ones in subqueries. Lowercase "select" gets no TOP clause.
                             SQLTEXT = SQLTEXT.Replace("SELECT", "SELECT TOP " & GetRecords & " ")
                         End If
-                        ' Forward-only, read-only recordset. The last argument 1 is adCmdText, so
-                        ' the string is sent as SQL text.
-                        Getit.Open(SQLTEXT, frm.ThisConnection.ADODB_CN, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly, 1)
+                        ' Forward-only, read-only recordset. The last argument, adCmdText, makes
+                        ' the string be sent as SQL text.
+                        AccessRecordset.Open(SQLTEXT, frm.ThisConnection.ADODB_CN, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly, CommandTypeEnum.adCmdText)
                         ' This OleDbDataAdapter overload copies an open ADO recordset into the
                         ' DataTable. No OleDb command is involved.
-                        A.Fill(thisDT, Getit)
-                        Getit.Close()
+                        A.Fill(thisDT, AccessRecordset)
+                        AccessRecordset.Close()
                         DataGrid1.DataSource = thisDT
                         ResultCount = thisDT.Rows.Count
                         lbl_NumRecords.Text = "Query Retrieved " & ResultCount & " Record(s)"
@@ -318,7 +318,7 @@ Public Class frmQueryResults
 
                     Try
                         Dim adoCommand2 As New ADODB.Connection
-                        Dim DTAdodbCN As New Recordset
+                        Dim DsnRecordset As New Recordset
                         Dim adapter2 As New ADODB.RecordsetAdapter
                         If frm.ExqlINI.Debug Then GlobalDefResults.AddToErrorLog(frm.ExqlINI.InstalledPath, "SystemDSN query setup", TraceEventType.Information)
                         If GetRecords > 0 Then
@@ -342,10 +342,10 @@ Public Class frmQueryResults
                         If frm.ExqlINI.Debug Then GlobalDefResults.AddToErrorLog(frm.ExqlINI.InstalledPath, "DSN SQL Text set: " & SQLTEXT, TraceEventType.Information)
                         thisDT.BeginLoadData()
                         stime = Now
-                        DTAdodbCN.Open(SQLTEXT, frm.ThisConnection.ADODB_CN, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly, 1)
-                        adapter2.Fill(thisDT, DTAdodbCN)
+                        DsnRecordset.Open(SQLTEXT, frm.ThisConnection.ADODB_CN, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly, CommandTypeEnum.adCmdText)
+                        adapter2.Fill(thisDT, DsnRecordset)
                         If frm.ExqlINI.Debug = True And (thisDT Is Nothing) = False Then GlobalDefResults.AddToErrorLog(frm.ExqlINI.InstalledPath, "DSN Table filled: " & thisDT.Rows.Count, TraceEventType.Information)
-                        DTAdodbCN.Close()
+                        DsnRecordset.Close()
                         etime = Now()
                         qtime = DateDiff(DateInterval.Second, etime, stime, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
                         Me.Text = ThisQueriesName & "   Results retrieved in " & qtime & " Seconds"
@@ -398,11 +398,11 @@ Public Class frmQueryResults
                             If frm.ExqlINI.ProgressBar Then
                                 ' Attached just before Fill and removed right after it, so later
                                 ' edits in the grid do not drive the progress form.
-                                AddHandler thisDT.RowChanging, AddressOf Sub2
+                                AddHandler thisDT.RowChanging, AddressOf DataTable_RowChanging
                             End If
                             da.Fill(thisDT)
                             If frm.ExqlINI.ProgressBar Then
-                                RemoveHandler thisDT.RowChanging, AddressOf Sub2
+                                RemoveHandler thisDT.RowChanging, AddressOf DataTable_RowChanging
                             End If
                             DataGrid1.DataSource = thisDT
                             pbform.label1.Text = "Formatting Grid "
@@ -415,8 +415,8 @@ Public Class frmQueryResults
                             pbform.Hide()
                         End If
                     Catch ex As Exception
-                        ' Catches the "Results Aborted" exception thrown from Sub2 as well as SQL
-                        ' errors. The connection is closed in both cases.
+                        ' Catches the "Results Aborted" exception thrown from DataTable_RowChanging as
+                        ' well as SQL errors. The connection is closed in both cases.
                         pbform.Hide()
                         If Not conn.State = ConnectionState.Closed Then conn.Close()
                         If ex.Message = "Thread was being aborted." Or ex.Message = "Results Aborted" Then
@@ -450,14 +450,14 @@ Public Class frmQueryResults
                         DtCmd.CommandTimeout = frm.ExqlINI.QueryTimeOut
                         da = New System.Data.Odbc.OdbcDataAdapter(DtCmd)
                         If frm.ExqlINI.ProgressBar Then
-                            AddHandler dt.RowChanging, AddressOf Sub2
+                            AddHandler dt.RowChanging, AddressOf DataTable_RowChanging
                         End If
                         stime = Now
                         dt.BeginLoadData()
                         da.Fill(dt)
                         dt.EndLoadData()
                         pbform.Hide()
-                        If frm.ExqlINI.ProgressBar Then RemoveHandler dt.RowChanging, AddressOf Sub2
+                        If frm.ExqlINI.ProgressBar Then RemoveHandler dt.RowChanging, AddressOf DataTable_RowChanging
                         etime = Now()
 
                         ' Elapsed seconds are taken from the minute, second and millisecond of
@@ -520,14 +520,14 @@ Public Class frmQueryResults
 
                         da = New System.Data.Odbc.OdbcDataAdapter(DtCmd)
                         If frm.ExqlINI.ProgressBar Then
-                            AddHandler dt.RowChanging, AddressOf Sub2
+                            AddHandler dt.RowChanging, AddressOf DataTable_RowChanging
                         End If
                         stime = Now
                         dt.BeginLoadData()
                         da.Fill(dt)
                         dt.EndLoadData()
                         pbform.Hide()
-                        If frm.ExqlINI.ProgressBar Then RemoveHandler dt.RowChanging, AddressOf Sub2
+                        If frm.ExqlINI.ProgressBar Then RemoveHandler dt.RowChanging, AddressOf DataTable_RowChanging
                         etime = Now()
 
                         ' Same elapsed-seconds arithmetic as the iSeries .NET branch.
@@ -597,7 +597,7 @@ Public Class frmQueryResults
                         Dim CDA As OracleDataAdapter
                         CDA = New OracleDataAdapter(DtCmd)
                         If frm.ExqlINI.ProgressBar Then
-                            AddHandler thisDT.RowChanging, AddressOf Sub2
+                            AddHandler thisDT.RowChanging, AddressOf DataTable_RowChanging
                         End If
                         stime = Now
                         thisDT.BeginLoadData()
@@ -607,7 +607,7 @@ Public Class frmQueryResults
                         qtime = DateDiff(DateInterval.Second, etime, stime, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
                         pbform.Hide()
                         If frm.ExqlINI.ProgressBar Then
-                            RemoveHandler thisDT.RowChanging, AddressOf Sub2
+                            RemoveHandler thisDT.RowChanging, AddressOf DataTable_RowChanging
                         End If
                         Me.Text = ThisQueriesName & "   Results retrieved in " & qtime & " Seconds"
                         dt.Dispose()
@@ -650,7 +650,7 @@ Public Class frmQueryResults
 
                         dtCalc.BeginLoadData()
                         stime = Now
-                        AdoRecordSet.Open(SQLTEXT, frm.ThisConnection.ADODB_CN, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly, 1)
+                        AdoRecordSet.Open(SQLTEXT, frm.ThisConnection.ADODB_CN, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly, CommandTypeEnum.adCmdText)
                         A.Fill(dtCalc, AdoRecordSet)
                         dtCalc.EndLoadData()
                         etime = Now()
@@ -828,14 +828,14 @@ Public Class frmQueryResults
     ''' and -1234.567 as "(1,234.57)".
     ''' </summary>
     Private Sub SetFootersToSum()
-        Dim ColCount As Integer, RowCount As Integer, DataCount As Double
+        Dim ColCount As Integer, RowCount As Integer, ColumnTotal As Double
         For ColCount = 0 To thisDT.Columns.Count - 1
-            DataCount = CType(0, Double)
+            ColumnTotal = CType(0, Double)
             Try
                 For RowCount = 0 To thisDT.Rows.Count - 1
-                    DataCount = DataCount + thisDT.Rows(RowCount)(ColCount)
+                    ColumnTotal = ColumnTotal + thisDT.Rows(RowCount)(ColCount)
                 Next
-                DataGrid1.Columns(ColCount).FooterText = Format(DataCount, "#,##0.##;(#,##0.##)")
+                DataGrid1.Columns(ColCount).FooterText = Format(ColumnTotal, "#,##0.##;(#,##0.##)")
             Catch ex0 As Exception
             End Try
 
@@ -1016,7 +1016,7 @@ Public Class frmQueryResults
     ''' writes delimited text from the selected grid rows.
     ''' </summary>
     Private Sub SaveFileDialog1_FileOk(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles SaveFileDialog1.FileOk
-        Dim b As Boolean, ColCount As Integer, HeaderCount As Integer, NewColCount As Integer, NewHeaderCount As Integer
+        Dim IncludeHeadings As Boolean, ColCount As Integer, HeaderCount As Integer, NewColCount As Integer, NewHeaderCount As Integer
         Dim headernav As Integer, DelimiterText As String, DataCell As C1.Win.C1TrueDBGrid.C1DataColumn
         Dim irowcount As Long, RowCount As Integer, FileIndex As Integer, NewRowCount As Integer
         Me.Cursor = Cursors.WaitCursor
@@ -1044,7 +1044,7 @@ Public Class frmQueryResults
 
                     DelimiterText = InputBox("Character for separator", "Separator", ",")
                     If MsgBox("Include Column headings?", MsgBoxStyle.YesNo, "Include headings in CSV File") = MsgBoxResult.Yes Then
-                        b = True
+                        IncludeHeadings = True
                         headernav = 1
                         If DataGrid1.SelRange Then
                             For Each DataCell In DataGrid1.SelectedCols
@@ -1087,7 +1087,7 @@ Public Class frmQueryResults
                                 strNewfile = strNewfile & SaveFileDialog1.FileName.Substring(SaveFileDialog1.FileName.IndexOf("."))
 
                                 objWriter = New System.IO.StreamWriter(strNewfile, False)
-                                If b Then
+                                If IncludeHeadings Then
                                     If DataGrid1.SelRange Then
                                         For Each DataCell In DataGrid1.SelectedCols
                                             objWriter.Write(NN(DataCell.Caption) & DelimiterText)

@@ -23,7 +23,7 @@ Partial Public Class frmQueryResultsV2
         Dim thisDDRef As DrillDown
 
         Dim allAdHocOK As Boolean
-        Dim thisexecuteif As String
+        Dim thisRowData As String
 
         Dim i As Integer
         Dim executeif As String
@@ -39,10 +39,10 @@ Partial Public Class frmQueryResultsV2
         End If
 
         DataGrid1.Row = DataGrid1.SelectedRows.Item(0)
-        thisexecuteif = buildrowdata()
+        thisRowData = buildrowdata()
         Dim parms() As String
-        If thisexecuteif <> "" Then
-            parms = (thisexecuteif.Split("|"c))
+        If thisRowData <> "" Then
+            parms = (thisRowData.Split("|"c))
         End If
         thisdrilldowncol = ""
         allAdHocOK = True

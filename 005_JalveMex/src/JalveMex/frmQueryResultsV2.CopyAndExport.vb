@@ -13,7 +13,7 @@ Partial Public Class frmQueryResultsV2
     Private Sub CopySelectedToClipboard(ByVal WithHeadings As Boolean)
 
         Dim i As Integer = 0
-        Dim colindx As String = ""
+        Dim clipText As String = ""
         Dim Rowindx As Integer
         Dim row As DataRow
         Dim ColumnIndex As Integer
@@ -30,7 +30,7 @@ Partial Public Class frmQueryResultsV2
         ' The clipboard is replaced with the still-empty buffer before any rows are read, so
         ' earlier clipboard content is gone even if the copy is refused or fails.
         Clipboard.Clear()
-        Clipboard.SetDataObject(colindx)
+        Clipboard.SetDataObject(clipText)
         ' bm maps grid row bookmarks to the underlying DataRowView list.
         bm = Me.BindingContext(Me.DataGrid1.DataSource, Me.DataGrid1.DataMember)
 
@@ -69,13 +69,13 @@ Partial Public Class frmQueryResultsV2
         If DataGrid1.SelectedRows.Count = 0 And DataGrid1.SelectedCols.Count = 0 Then
             MessageBox.Show("No grid rows or columns were selected")
         Else
-            Dim ColIndex As String = ""
+            Dim ColName As String = ""
             vlist.Clear()
             ' vlist holds the names of visible columns; selected columns whose caption is not
             ' among them are left out of both headings and rows.
             For Each c1col In DataGrid1.Splits(0).DisplayColumns
-                ColIndex = c1col.Name.Replace(Chr(34), "")
-                If c1col.Visible Then vlist.Add(ColIndex)
+                ColName = c1col.Name.Replace(Chr(34), "")
+                If c1col.Visible Then vlist.Add(ColName)
             Next
             Try
                 Me.Cursor = Cursors.WaitCursor
@@ -86,33 +86,33 @@ Partial Public Class frmQueryResultsV2
 
                         'column headings
                         For Each grdcol In DataGrid1.SelectedCols
-                            ColIndex = grdcol.Caption.Replace(Chr(34), "")
-                            If vlist.IndexOf(ColIndex) >= 0 Then
+                            ColName = grdcol.Caption.Replace(Chr(34), "")
+                            If vlist.IndexOf(ColName) >= 0 Then
                                 ' Every field, including the last, ends with a tab, and every line
                                 ' ends with vbNewLine.
-                                colindx = colindx + ColIndex & Chr(9)
+                                clipText = clipText + ColName & Chr(9)
                             End If
                         Next
 
                     Else
                         For Each c1col In DataGrid1.Splits(0).DisplayColumns
-                            ColIndex = c1col.Name.Replace(Chr(34), "")
+                            ColName = c1col.Name.Replace(Chr(34), "")
                             If c1col.Visible Then
-                                colindx = colindx + ColIndex & Chr(9)
+                                clipText = clipText + ColName & Chr(9)
                             Else
                                 ' A hidden column is still copied when it is one of the grouped
                                 ' columns, so the grouping value stays in the output.
                                 For ColumnIndex = 0 To DataGrid1.GroupedColumns.Count - 1
                                     If DataGrid1.GroupedColumns(ColumnIndex).Caption = c1col.Name Then
 
-                                        colindx = colindx + ColIndex & Chr(9)
+                                        clipText = clipText + ColName & Chr(9)
                                     End If
                                 Next
                             End If
                         Next
                     End If
 
-                    colindx = colindx & vbNewLine
+                    clipText = clipText & vbNewLine
 
                 End If
                 Dim Rcnt As Integer = 0
@@ -128,15 +128,15 @@ Partial Public Class frmQueryResultsV2
 
                             row = CType(bm.List(DataGrid1.RowBookmark(Rowindx)), DataRowView).Row
                             For Each grdcol In DataGrid1.SelectedCols
-                                ColIndex = grdcol.Caption.Replace(Chr(34), "")
-                                If vlist.IndexOf(ColIndex) >= 0 Then
+                                ColName = grdcol.Caption.Replace(Chr(34), "")
+                                If vlist.IndexOf(ColName) >= 0 Then
                                     ' The value is looked up by caption, so a selected column's
                                     ' caption must match a DataTable column name.
-                                    colindx = colindx + row(grdcol.Caption).ToString & Chr(9)
+                                    clipText = clipText + row(grdcol.Caption).ToString & Chr(9)
                                 End If
                             Next
 
-                            colindx = colindx & vbNewLine
+                            clipText = clipText & vbNewLine
                         Next
                         total = DataGrid1.Splits(0).Rows.Count
 
@@ -150,12 +150,12 @@ Partial Public Class frmQueryResultsV2
 
                             row = CType(bm.List(DataGrid1.RowBookmark(Rowindx)), DataRowView).Row
                             For Each grdcol In DataGrid1.SelectedCols
-                                ColIndex = grdcol.Caption.Replace(Chr(34), "")
-                                If vlist.IndexOf(ColIndex) >= 0 Then
-                                    colindx = colindx + row(grdcol.Caption).ToString & Chr(9)
+                                ColName = grdcol.Caption.Replace(Chr(34), "")
+                                If vlist.IndexOf(ColName) >= 0 Then
+                                    clipText = clipText + row(grdcol.Caption).ToString & Chr(9)
                                 End If
                             Next
-                            colindx = colindx & vbNewLine
+                            clipText = clipText & vbNewLine
                         Next
 
                     End If
@@ -173,23 +173,23 @@ Partial Public Class frmQueryResultsV2
                             If c1col.Visible Then
                                 ' The display column name must match a DataTable column name for
                                 ' this lookup.
-                                colindx = colindx + row(c1col.Name).ToString & Chr(9)
+                                clipText = clipText + row(c1col.Name).ToString & Chr(9)
                             Else
                                 For ColumnIndex = 0 To DataGrid1.GroupedColumns.Count - 1
                                     If DataGrid1.GroupedColumns(ColumnIndex).Caption = c1col.Name Then
-                                        colindx = colindx + row(c1col.Name).ToString & Chr(9)
+                                        clipText = clipText + row(c1col.Name).ToString & Chr(9)
                                     End If
                                 Next
 
                             End If
 
                         Next
-                        colindx = colindx & vbNewLine
+                        clipText = clipText & vbNewLine
                     Next
                 End If
                 lbl_RowsCopied.Text = ""
                 Clipboard.Clear()
-                Clipboard.SetDataObject(colindx)
+                Clipboard.SetDataObject(clipText)
             Catch ex As Exception
                 Me.Cursor = Cursors.Default
                 lbl_RowsCopied.Text = ""

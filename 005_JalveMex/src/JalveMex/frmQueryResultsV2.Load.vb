@@ -14,8 +14,8 @@ Partial Public Class frmQueryResultsV2
     ' This is a Shared setting, so it turns off the cross-thread control check for every form in
     ' the application, not just this one.
     Control.CheckForIllegalCrossThreadCalls = False
-    Dim RightToLeft As Boolean = frm.ExqlINI.RTLRender
-    If RightToLeft = True Then DataGrid1.RightToLeft = System.Windows.Forms.RightToLeft.Yes Else DataGrid1.RightToLeft = System.Windows.Forms.RightToLeft.No
+    Dim UseRightToLeft As Boolean = frm.ExqlINI.RTLRender
+    If UseRightToLeft = True Then DataGrid1.RightToLeft = System.Windows.Forms.RightToLeft.Yes Else DataGrid1.RightToLeft = System.Windows.Forms.RightToLeft.No
 
     ' Color.FromArgb throws if a component is outside 0 to 255. These lines run before the Try, so
     ' a bad INI value makes Load fail.
@@ -72,7 +72,7 @@ Partial Public Class frmQueryResultsV2
 
         Case EXQLAction.ConnectionType.Access
           Try
-            Dim MyAdapterADO As New ADODB.Recordset
+            Dim MyRecordsetADO As New ADODB.Recordset
             Dim thisAdapter As New ADODB.RecordsetAdapter
             ' The match is case-sensitive and caps only the first whole-word "SELECT", so subqueries
             ' are left as written. A query written as "select" gets no TOP cap.
@@ -85,12 +85,11 @@ Partial Public Class frmQueryResultsV2
             Catch
             End Try
             stime = Now
-            ' ADO arguments: 0 = forward-only cursor, 1 = read-only lock, 1 = command text.
-            MyAdapterADO.Open(SQLTEXT, frm.ThisConnection.ADODB_CN, 0, 1, 1)
+            MyRecordsetADO.Open(SQLTEXT, frm.ThisConnection.ADODB_CN, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockReadOnly, ADODB.CommandTypeEnum.adCmdText)
             ' This Fill overload imports the open ADO recordset into the DataTable. The recordset
             ' is closed only after the import finishes.
-            thisAdapter.Fill(thisDT, MyAdapterADO)
-            MyAdapterADO.Close()
+            thisAdapter.Fill(thisDT, MyRecordsetADO)
+            MyRecordsetADO.Close()
             etime = Now
             ' Elapsed seconds are built from hours, minutes, seconds and milliseconds, leaving out
             ' the date, so the result holds only when both stamps fall on the same day. For example,
@@ -116,7 +115,7 @@ Partial Public Class frmQueryResultsV2
           End Try
 
         Case EXQLAction.ConnectionType.SystemDSN
-          Dim MyAdapterADO As New ADODB.Recordset
+          Dim MyRecordsetADO As New ADODB.Recordset
           Try
             Dim ThisCN As New ADODB.Connection
             Dim thisAdapter As New ADODB.RecordsetAdapter
@@ -151,11 +150,11 @@ Partial Public Class frmQueryResultsV2
             If frm.ExqlINI.Debug = True Then GlobalDefResults.AddToErrorLog(frm.ExqlINI.InstalledPath, "DSN SQL Text set: " & SQLTEXT, TraceEventType.Information)
             thisDT.BeginLoadData()
             stime = Now
-            MyAdapterADO.Open(SQLTEXT, frm.ThisConnection.ADODB_CN, 0, 1, 1)
-            thisAdapter.Fill(thisDT, MyAdapterADO)
+            MyRecordsetADO.Open(SQLTEXT, frm.ThisConnection.ADODB_CN, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockReadOnly, ADODB.CommandTypeEnum.adCmdText)
+            thisAdapter.Fill(thisDT, MyRecordsetADO)
             thisDT.EndLoadData()
             If frm.ExqlINI.Debug = True And thisDT IsNot Nothing Then GlobalDefResults.AddToErrorLog(frm.ExqlINI.InstalledPath, "DSN Table filled: " & thisDT.Rows.Count, TraceEventType.Information)
-            MyAdapterADO.Close()
+            MyRecordsetADO.Close()
             etime = Now
             qtime = (etime.Hour * 3600 + etime.Minute * 60 + etime.Second) + (etime.Millisecond / 1000)
             qtime -= stime.Hour * 3600 + stime.Minute * 60 + stime.Second + (stime.Millisecond / 1000)
@@ -176,7 +175,7 @@ Partial Public Class frmQueryResultsV2
               GlobalDefResults.AddToErrorLog(frm.ExqlINI.InstalledPath, ex.Message & vbCrLf & SQLTEXT, TraceEventType.Information)
             End If
           Finally
-            If MyAdapterADO.State <> 0 Then MyAdapterADO.Close()
+            If MyRecordsetADO.State <> ADODB.ObjectStateEnum.adStateClosed Then MyRecordsetADO.Close()
             If GetRecords > 0 And frm.ThisConnection.ConnSyntax = EXQLAction.cSyntaxType.SQLServer Then
               Try
                 frm.ThisConnection.ADODB_CN.Execute("SET ROWCOUNT 0")
@@ -442,7 +441,7 @@ Partial Public Class frmQueryResultsV2
 
         Case EXQLAction.ConnectionType.AS400
           ' Declared outside the Try so the Catch can release it.
-          Dim MyAdapter As New ADODB.Recordset
+          Dim MyRecordsetADO As New ADODB.Recordset
           Try
             Dim ThisDT2 As New data.DataTable
             Dim ThisADO As New ADODB.Recordset
@@ -460,11 +459,11 @@ Partial Public Class frmQueryResultsV2
 
             ThisDT2.BeginLoadData()
             stime = Now
-            MyAdapter.Open(SQLTEXT, frm.ThisConnection.ADODB_CN, 0, 1, 1)
-            thisOleAdapter.Fill(ThisDT2, MyAdapter)
+            MyRecordsetADO.Open(SQLTEXT, frm.ThisConnection.ADODB_CN, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockReadOnly, ADODB.CommandTypeEnum.adCmdText)
+            thisOleAdapter.Fill(ThisDT2, MyRecordsetADO)
             ThisDT2.EndLoadData()
             etime = Now
-            MyAdapter.Close()
+            MyRecordsetADO.Close()
             qtime = (etime.Hour * 3600 + etime.Minute * 60 + etime.Second) + (etime.Millisecond / 1000)
             qtime -= stime.Hour * 3600 + stime.Minute * 60 + stime.Second + (stime.Millisecond / 1000)
             qrytime = qtime
@@ -534,8 +533,8 @@ Partial Public Class frmQueryResultsV2
             RowCount = thisDT.Rows.Count
             Cursor = Cursors.Default
           Catch ex As Exception
-            If (MyAdapter.State And ADODB.ObjectStateEnum.adStateOpen) <> 0 Then MyAdapter.Close()
-            MyAdapter = Nothing
+            If (MyRecordsetADO.State And ADODB.ObjectStateEnum.adStateOpen) <> 0 Then MyRecordsetADO.Close()
+            MyRecordsetADO = Nothing
             If ex.Message = "Thread was being aborted." Or ex.Message = "Results Aborted" Then
             Else
               MsgBox("There is an error in the SQL Statement, " & vbCrLf & ex.Message, MsgBoxStyle.OkOnly, "Error in SQL")

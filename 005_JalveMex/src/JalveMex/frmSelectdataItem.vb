@@ -130,7 +130,7 @@ Public Class frmSelectdataItem
                 End If
             Else ' need to check if already connected
                 ' Reuse path: a connection found by name is reopened only when it is not already
-                ' open. For the ADODB types, a State of 1 is adStateOpen.
+                ' open.
                 Select Case QuerySource
                     Case ConnectionType.Oracle
                         If (frm.ThisConnection.OracleDirect) Then
@@ -154,7 +154,7 @@ Public Class frmSelectdataItem
                         End If
 
                     Case ConnectionType.AS400  'when entered by user use ODBC
-                        If frm.ThisConnection.ADODB_CN.State <> 1 Then 'closed so open
+                        If frm.ThisConnection.ADODB_CN.State <> ADODB.ObjectStateEnum.adStateOpen Then 'closed so open
                             frm.ThisConnection.ADODB_CN.Open()
                         End If
                     Case ConnectionType.SQLServer
@@ -162,11 +162,11 @@ Public Class frmSelectdataItem
                             frm.ThisConnection.SQL_CN.Open()
                         End If
                     Case ConnectionType.SystemDSN
-                        If frm.ThisConnection.ADODB_CN.State <> 1 Then 'closed so open
+                        If frm.ThisConnection.ADODB_CN.State <> ADODB.ObjectStateEnum.adStateOpen Then 'closed so open
                             frm.ThisConnection.ADODB_CN.Open()
                         End If
                     Case ConnectionType.ACCESS
-                        If frm.ThisConnection.ADODB_CN.State <> 1 Then 'closed so open
+                        If frm.ThisConnection.ADODB_CN.State <> ADODB.ObjectStateEnum.adStateOpen Then 'closed so open
                             frm.ThisConnection.ADODB_CN.Open()
                         End If
                 End Select
@@ -647,15 +647,15 @@ Public Class frmSelectdataItem
         Try
             Dim tstring As String
             Dim astring As String
-            Dim anyone As Object
+            Dim selItem As Object
 
             If Not (ListView1.SelectedItems Is Nothing) Then
 
                 If isText = True Then
                     If ListView1.SelectedItems.Count > 1 Then
                         tstring = " IN("
-                        For Each anyone In ListView1.SelectedItems
-                            tstring &= "'" & anyone.text & "',"
+                        For Each selItem In ListView1.SelectedItems
+                            tstring &= "'" & selItem.text & "',"
                         Next
                         ' Drops the trailing comma left by the loop, so " IN('A','B'," becomes "
                         ' IN('A','B'".
@@ -668,8 +668,8 @@ Public Class frmSelectdataItem
                 Else
                     If ListView1.SelectedItems.Count > 1 Then
                         tstring = " IN("
-                        For Each anyone In ListView1.SelectedItems
-                            tstring &= anyone.text & ","
+                        For Each selItem In ListView1.SelectedItems
+                            tstring &= selItem.text & ","
                         Next
                         tstring = tstring.Remove(tstring.Length - 1, 1)
                         frm.gSelectedVal = tstring & ")"
@@ -722,12 +722,12 @@ Public Class frmSelectdataItem
         Try
             Dim tstring As String
             Dim astring As String
-            Dim anyone As Object
+            Dim selItem As Object
             If Not (ListView1.SelectedItems Is Nothing) Then
                 If ListView1.SelectedItems.Count > 1 Then
                     tstring = "["
-                    For Each anyone In ListView1.SelectedItems
-                        tstring &= anyone.text & ","
+                    For Each selItem In ListView1.SelectedItems
+                        tstring &= selItem.text & ","
                     Next
                     tstring = tstring.Remove(tstring.Length - 1, 1)
                     ' Several selections give "[A,B]", with values unquoted whatever their type.
@@ -754,7 +754,7 @@ Public Class frmSelectdataItem
         Try
             Dim tstring As String
             Dim astring As String
-            Dim anyone As Object
+            Dim selItem As Object
             If Not (ListView1.SelectedItems Is Nothing) Then
                 If isText Then
                     ' Answering No leaves the dialog open with gSelectedVal unchanged.
@@ -765,8 +765,8 @@ Public Class frmSelectdataItem
                 End If
                 If ListView1.SelectedItems.Count > 1 Then
                     tstring = " IN("
-                    For Each anyone In ListView1.SelectedItems
-                        tstring &= anyone.text & ","
+                    For Each selItem In ListView1.SelectedItems
+                        tstring &= selItem.text & ","
                     Next
                     tstring = tstring.Remove(tstring.Length - 1, 1)
                     frm.gSelectedVal = tstring & ")"
@@ -792,7 +792,7 @@ Public Class frmSelectdataItem
         Try
             Dim tstring As String
             Dim astring As String
-            Dim anyone As Object
+            Dim selItem As Object
 
             ' Unlike the other insert buttons, the start call sits inside the Try, so an exception
             ' from it is also caught and returns an empty value.
@@ -808,8 +808,8 @@ Public Class frmSelectdataItem
                 End If
                 If ListView1.SelectedItems.Count > 1 Then
                     tstring = " IN("
-                    For Each anyone In ListView1.SelectedItems
-                        tstring &= "'" & anyone.text & "',"
+                    For Each selItem In ListView1.SelectedItems
+                        tstring &= "'" & selItem.text & "',"
                     Next
                     tstring = tstring.Remove(tstring.Length - 1, 1)
                     frm.gSelectedVal = tstring & ")"

@@ -71,10 +71,10 @@ Public Class frmWebSearch
             ' The proxy must be set before Navigate. Authority gives the host:port form, e.g. host
             ' "proxy" with port 8080 gives "proxy:8080".
             If ExqlINI.Proxy = True Then
-                Dim strsearchpath As String
-                Dim proxypath As New System.Net.WebProxy(ExqlINI.ProxyAddress, CInt(ExqlINI.ProxyPort))
-                strsearchpath = proxypath.Address.OriginalString
-                RefreshIESettings(proxypath.Address.Authority)
+                Dim strProxy As String
+                Dim proxy As New System.Net.WebProxy(ExqlINI.ProxyAddress, CInt(ExqlINI.ProxyPort))
+                strProxy = proxy.Address.OriginalString
+                RefreshIESettings(proxy.Address.Authority)
                 webBrowser1.Navigate(Str_Popupparam)
             Else
                 webBrowser1.Navigate(Str_Popupparam)
@@ -106,17 +106,17 @@ Public Class frmWebSearch
         ' Debug logging records only the address.
         If ExqlINI.Proxy = True Then
 
-            Dim proxyURI As WebProxy = New System.Net.WebProxy(ExqlINI.ProxyAddress, CInt(ExqlINI.ProxyPort))
+            Dim proxy As WebProxy = New System.Net.WebProxy(ExqlINI.ProxyAddress, CInt(ExqlINI.ProxyPort))
             Dim proxyusername As String = ExqlINI.ProxyUsername
             Dim proxypassword As String = ExqlINI.ProxyPassword
 
             Dim strProxy As String
-            strProxy = proxyURI.Address.OriginalString
+            strProxy = proxy.Address.OriginalString
 
             Dim uri As New Uri(strProxy)
-            proxyURI.Address = uri
-            proxyURI.Credentials = New System.Net.NetworkCredential(proxyusername, proxypassword)
-            request.Proxy = proxyURI
+            proxy.Address = uri
+            proxy.Credentials = New System.Net.NetworkCredential(proxyusername, proxypassword)
+            request.Proxy = proxy
 
             If ExqlINI.Debug Then
                 AddToErrorLog("", "WebSearch Download Proxy: " & strProxy, Diagnostics.TraceEventType.Information)
@@ -127,9 +127,9 @@ Public Class frmWebSearch
         request.ContentType = "application/xml"
         bytext = Encoding.UTF8.GetBytes(String.Empty)
         request.ContentLength = bytext.Length
-        Dim writers As Stream = request.GetRequestStream
-        writers.Write(bytext, 0, bytext.Length)
-        writers.Close()
+        Dim requestStream As Stream = request.GetRequestStream
+        requestStream.Write(bytext, 0, bytext.Length)
+        requestStream.Close()
 
         Dim wr As HttpWebResponse = CType(request.GetResponse, HttpWebResponse)
         Dim responseStream As Stream = wr.GetResponseStream()
@@ -149,7 +149,7 @@ Public Class frmWebSearch
         encode = Nothing
         responseStream.Dispose()
         wr = Nothing
-        writers.Dispose()
+        requestStream.Dispose()
         request = Nothing
 
         Dim QuerySerializer As New XmlSerializer(GetType(QDQuery))
@@ -239,8 +239,8 @@ Public Class frmWebSearch
         Dim ptrIPI As IntPtr = Runtime.InteropServices.Marshal.AllocCoTaskMem(Runtime.InteropServices.Marshal.SizeOf(_IPI))
         Runtime.InteropServices.Marshal.StructureToPtr(_IPI, ptrIPI, True)
 
-        Dim IE As Boolean = InternetSetOption(IntPtr.Zero, 38, ptrIPI, Runtime.InteropServices.Marshal.SizeOf(_IPI))
-        Debug.WriteLine(IE.ToString)
+        Dim B_Return As Boolean = InternetSetOption(IntPtr.Zero, 38, ptrIPI, Runtime.InteropServices.Marshal.SizeOf(_IPI))
+        Debug.WriteLine(B_Return.ToString)
         Runtime.InteropServices.Marshal.FreeCoTaskMem(ptrIPI)
         Runtime.InteropServices.Marshal.FreeHGlobal(_IPI.proxy)
         Runtime.InteropServices.Marshal.FreeHGlobal(_IPI.proxyBypass)
