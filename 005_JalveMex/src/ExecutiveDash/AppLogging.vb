@@ -102,7 +102,7 @@ Public Class AppLogging
 
             End If
 
-            LogFile.WriteEntry(CStr(Date.Now.ToShortDateString) & " " & Date.Now.ToLongTimeString & vbTab & message, severity)
+            LogFile.WriteEntry(Date.Now.ToShortDateString & " " & Date.Now.ToLongTimeString & vbTab & message, severity)
 
         Catch ex As Exception
 

@@ -140,9 +140,9 @@ Public Class CopyToExcel
             Dim Row As Long
             Dim WSName As String
             Dim NewWSName As String
-            Dim RowIndex As Integer
+            Dim SheetIndex As Integer
             Dim Col As C1.Win.C1TrueDBGrid.C1DataColumn
-            Dim iColIndex As Integer
+            Dim iHeaderRows As Integer
             Dim iRowIndex As Integer
             Dim iRowCount As Integer
             Dim iSelHeadCol As Integer
@@ -175,9 +175,9 @@ Public Class CopyToExcel
                 myxl.Sheets(WSName).select()
 
                 myxl.Range(Me.TextBox1.Text).Select()
-                iColIndex = 0
+                iHeaderRows = 0
                 If cb_IncludeHeadings.Checked Then
-                    iColIndex = 1
+                    iHeaderRows = 1
                     ' Headings and data both choose between selected columns and all columns by
                     ' SelRange, so the captions line up over their values.
                     If SGrid.SelRange Then
@@ -200,7 +200,7 @@ Public Class CopyToExcel
                 myxl.Selection.Columns.AutoFit()
                 myxl.Range(Me.TextBox1.Text).Select()
                 iRowCount = 0
-                RowIndex = 0
+                SheetIndex = 0
                 If SGrid.SelectedRows.Count > 64000 Then
                     MsgBox("You have selected more than 64k rows, Multiple sheets will be use!")
 
@@ -208,9 +208,9 @@ Public Class CopyToExcel
                 ' Screen updating is turned back on after the loop and in the Catch block.
                 myxl.application.ScreenUpdating = False
                 If SGrid.SelectedRows.Count > 0 Then
-                    ' Data starts one row lower when headings were written, because iColIndex is 1
+                    ' Data starts one row lower when headings were written, because iHeaderRows is 1
                     ' in that case.
-                    iRowIndex = 0 + iColIndex
+                    iRowIndex = 0 + iHeaderRows
 
                     For Each Row In SGrid.SelectedRows
 
@@ -224,21 +224,21 @@ Public Class CopyToExcel
                         ' starts a new sheet, and the count restarts from that row.
                         If iRowCount > 64000 Then
                             iRowCount = 1
-                            RowIndex = RowIndex + 1
+                            SheetIndex = SheetIndex + 1
 
                             ' The new sheet is named after the base sheet with a running suffix,
                             ' e.g. "Data" becomes "Data_1", then "Data_2".
-                            NewWSName = WSName & "_" & RowIndex
+                            NewWSName = WSName & "_" & SheetIndex
                             NewWSName = AddWorksheet(NewWSName)
                             myxl.Sheets(NewWSName).select()
 
 
                             myxl.Range(Me.TextBox1.Text).Select()
-                            iRowIndex = 0 + iColIndex
+                            iRowIndex = 0 + iHeaderRows
                             iNewSelHeadCol = 0
                             iNewAllHeadCol = 0
                             If cb_IncludeHeadings.Checked Then
-                                iColIndex = 1
+                                iHeaderRows = 1
                                 If SGrid.SelRange Then
                                     For Each Col In SGrid.SelectedCols
                                         myxl.ActiveCell.Offset(0, iNewSelHeadCol).value = NN(Col.Caption)
@@ -300,7 +300,7 @@ Public Class CopyToExcel
         Dim ColL As String = ""
         Dim ox As Integer = 0
 
-        Dim CR As String = ""
+        Dim strOut As String = ""
         Dim DIsplayCol As C1.Win.C1TrueDBGrid.C1DisplayColumn
         Dim cm As CurrencyManager = DirectCast(Me.BindingContext(SGrid.DataSource, SGrid.DataMember),  _
         CurrencyManager)
@@ -354,20 +354,20 @@ Public Class CopyToExcel
 
                 If DIsplayCol.Visible Then
                     alColHeader.Add(ColL)
-                    CR = CR & ColL & Chr(9)
+                    strOut = strOut & ColL & Chr(9)
                 Else
                     ' Hidden columns are still output when they are grouped. Headers and rows use
                     ' the same rule so the columns stay aligned.
                     For ox = 0 To SGrid.GroupedColumns.Count - 1
                         If SGrid.GroupedColumns(ox).Caption = DIsplayCol.Name Then
                             alColHeader.Add(ColL)
-                            CR = CR & ColL & Chr(9)
+                            strOut = strOut & ColL & Chr(9)
                         End If
                     Next
                 End If
 
             Next
-            CR += vbCrLf
+            strOut += vbCrLf
 
             Dim iRowCounter As Integer = 0
 
@@ -388,24 +388,24 @@ Public Class CopyToExcel
                 For Each DIsplayCol In SGrid.Splits(0).DisplayColumns
 
                     If DIsplayCol.Visible Then
-                        CR = CR & row.Item(DIsplayCol.Name).ToString & Chr(9)
+                        strOut = strOut & row.Item(DIsplayCol.Name).ToString & Chr(9)
                     Else
                         For ox = 0 To SGrid.GroupedColumns.Count - 1
                             If SGrid.GroupedColumns(ox).Caption = DIsplayCol.Name Then
-                                CR = CR & row(DIsplayCol.Name).ToString & Chr(9)
+                                strOut = strOut & row(DIsplayCol.Name).ToString & Chr(9)
                             End If
                         Next
                     End If
 
                 Next
-                CR += vbCrLf
+                strOut += vbCrLf
 
             Next
 
             Clipboard.Clear()
             ' Every field is followed by a tab, including the last one, and every line ends with
             ' CRLF.
-            Clipboard.SetDataObject(CR)
+            Clipboard.SetDataObject(strOut)
             Me.Cursor = Cursors.Default
 
         Catch ex As Exception

@@ -16,19 +16,19 @@ Partial Public Class EXQLAction
                                  Optional ByVal P21 As String = "^", Optional ByVal P22 As String = "^", Optional ByVal P23 As String = "^", Optional ByVal P24 As String = "^", Optional ByVal P25 As String = "^") As String
         Dim M As String
         Dim NewConnection As Boolean
-        Dim ConString As String
+        Dim BuildConnectionName As String
         Dim ConnType As String
         Dim ConType As ConnectionType
         Dim errorReturn As String = ""
         Dim sqlDR As DataRow
-        Dim sqlQuery As String
+        Dim QueryFileName As String
         Dim aDCRow As DataRow
         Dim ThisUser As ExecutiveDash.cUser
         Dim UserIndex As Integer
         Dim ADOCmd As [ADODB].Recordset
         Dim OleAdapt As System.Data.OleDb.OleDbDataAdapter
         Dim OLERecord As System.Data.OleDb.OleDbDataAdapter
-        Dim cmd30 As SqlClient.SqlCommand
+        Dim uSqlCmd As SqlClient.SqlCommand
         Dim connString As String
         Dim RecLimit As Integer = 0
         Dim sAccessCon As [ADODB].Connection
@@ -62,10 +62,10 @@ Partial Public Class EXQLAction
 
 
         Dim aQuery As QDQuery
-        Dim TempS1 As String
+        Dim NetUserID As String
         NewConnection = True
 
-        sqlQuery = ""
+        QueryFileName = ""
         SQLName = AdjustForFileSystemEnforcement(SQLName)
         If SQLName.ToUpper.Contains(".EDQ") Then
             'This is the new style catalyze entry
@@ -78,12 +78,12 @@ Partial Public Class EXQLAction
                 End If
 
                 ConnType = aQuery.ThisConnectionType
-                ConString = aQuery.ThisConnectionName
+                BuildConnectionName = aQuery.ThisConnectionName
                 RecLimit = aQuery.NumRecsToReturn
-                sqlQuery = SQLName
+                QueryFileName = SQLName
                 
                 For ad = 0 To TheseConnections.Connections.GetUpperBound(0)
-                    If TheseConnections.Connections(ad).Name = ConString Then
+                    If TheseConnections.Connections(ad).Name = BuildConnectionName Then
                         CurrentCon = TheseConnections.Connections(ad).ConnectionString("")
                         gUserName = TheseConnections.Connections(ad).UserName
                         Exit For
@@ -96,7 +96,7 @@ Partial Public Class EXQLAction
             'read DT
             sqlDR = DT.Rows.Find(SQLName)
 
-            ConString = CType(sqlDR("SQLConnectionName"), String)
+            BuildConnectionName = CType(sqlDR("SQLConnectionName"), String)
             sqlDR = DT.Rows.Find(SQLName)
             M = sqlDR("SQLDetail").Replace(ControlChars.Cr, " ").Replace(ControlChars.Lf, " ").Replace("  ", " ")
             RecLimit = CInt(sqlDR("EXDRecordLimit"))
@@ -108,7 +108,7 @@ Partial Public Class EXQLAction
                 AddToErrorLog(ExqlINI.InstalledPath, "Error in connection string in query catalog: " & ex.Message)
             End Try
 
-            sqlQuery = sqlDR("SQLQueryFileName")
+            QueryFileName = sqlDR("SQLQueryFileName")
         End If
         Try
             If ExqlINI.Debug = True Then
@@ -144,7 +144,7 @@ Partial Public Class EXQLAction
 
                 'see if the connection is already open
                 For j As Integer = 0 To ConnectionStringCol.Count - 1
-                    If ConnectionStringCol(j).ConnectionName = ConString Then
+                    If ConnectionStringCol(j).ConnectionName = BuildConnectionName Then
                         NewConnection = False
                         ThisConnection = ConnectionStringCol.Item(j)
                         If ExqlINI.Debug = True Then
@@ -159,7 +159,7 @@ Partial Public Class EXQLAction
                         AddToErrorLog(ExqlINI.InstalledPath, " BUILD Detail List -Creating a new connection")
                     End If
                     ThisConnection = New cConnection2
-                    ThisConnection.ConnectionName = ConString
+                    ThisConnection.ConnectionName = BuildConnectionName
                     ValidLogin = True
                     Select Case ConnType
                         Case "iSeries"
@@ -183,25 +183,25 @@ Partial Public Class EXQLAction
                         Select Case ConType
                             Case ConnectionType.SAP
                                 Try
-                                    Dim bLogonResult As Short
+                                    Dim ConnectedState As Short
                                     Dim objSAP
-                                    Dim bUseDialogBox As Boolean
-                                    bLogonResult = 1
+                                    Dim bSilentLogon As Boolean
+                                    ConnectedState = 1
                                     objSAP = CreateObject("SAP.Functions")
                                     ThisConnection.SAPConnection = objSAP.connection
 
-                                    bUseDialogBox = False
+                                    bSilentLogon = False
                                     If ThisConnection.Password = "" Then
-                                        bUseDialogBox = False
+                                        bSilentLogon = False
                                     Else
                                         ThisConnection.SAPConnection.password = ThisConnection.Password
-                                        bUseDialogBox = False
+                                        bSilentLogon = False
                                     End If
 
 
-                                    If ThisConnection.SAPConnection.Logon(0, bUseDialogBox) Then
+                                    If ThisConnection.SAPConnection.Logon(0, bSilentLogon) Then
 
-                                        If ThisConnection.SAPConnection.IsConnected <> bLogonResult Then
+                                        If ThisConnection.SAPConnection.IsConnected <> ConnectedState Then
                                             Throw New Exception("Error connecting to SAP via SAP Login dialog")
                                         Else
 
@@ -375,7 +375,7 @@ Partial Public Class EXQLAction
                         M = M.Replace(parm.ToLower, ParmSub)
                         M = M.Replace("|", ",")
                         SParmSub = "&SParm" + Format(ad, "00")
-                        M = EvaluateSmartParm(M, SParmSub, ParmSub, sqlQuery, ConnType, False)
+                        M = EvaluateSmartParm(M, SParmSub, ParmSub, QueryFileName, ConnType, False)
 
                     Next
 
@@ -442,9 +442,9 @@ Partial Public Class EXQLAction
         Dim uRecLimit As Integer = RecLimit
         Dim usqltype As ConnectionType = ConType
         Dim uconnectionstring As String = CurrentCon
-        Dim uCCOnNew As New SqlConnection
-        Dim uACONADODB As New ADODB.Connection
-        Dim uEXQCA As New ADODB.Recordset
+        Dim uSqlConn As New SqlConnection
+        Dim uAdodbConn As New ADODB.Connection
+        Dim uRecordset As New ADODB.Recordset
 
         Select Case usqltype
             Case ConnectionType.SAP
@@ -516,40 +516,40 @@ Partial Public Class EXQLAction
             Case ConnectionType.SQLServer
                 Try
 
-                    If TempS1 Is Nothing Then
-                        TempS1 = ""
+                    If NetUserID Is Nothing Then
+                        NetUserID = ""
                     End If
 
-                    If TempS1.Length <= 0 Then
+                    If NetUserID.Length <= 0 Then
 
-                        cmd30 = New SqlCommand()
+                        uSqlCmd = New SqlCommand()
 
-                        uCCOnNew.ConnectionString = uconnectionstring
-                        cmd30.Connection = uCCOnNew
+                        uSqlConn.ConnectionString = uconnectionstring
+                        uSqlCmd.Connection = uSqlConn
                         If uRecLimit > 0 Then
-                            cmd30.CommandText = "SET ROWCOUNT " & uRecLimit & " " & uSql
+                            uSqlCmd.CommandText = "SET ROWCOUNT " & uRecLimit & " " & uSql
                         Else
-                            cmd30.CommandText = "SET ROWCOUNT 0 " & uSql
+                            uSqlCmd.CommandText = "SET ROWCOUNT 0 " & uSql
                         End If
-                        cmd30.CommandTimeout = ExqlINI.QueryTimeOut()
+                        uSqlCmd.CommandTimeout = ExqlINI.QueryTimeOut()
 
 
-                        If uCCOnNew.State <> ConnectionState.Open Then
-                            uCCOnNew.Open()
+                        If uSqlConn.State <> ConnectionState.Open Then
+                            uSqlConn.Open()
                         End If
 
-                        Dim du As SqlDataAdapter = New SqlDataAdapter(cmd30)
+                        Dim du As SqlDataAdapter = New SqlDataAdapter(uSqlCmd)
 
 
 
                         du.Fill(uniTable)
                         du = Nothing
-                        uCCOnNew.Close()
+                        uSqlConn.Close()
                     End If
 
                 Catch ex As Exception
-                    If uCCOnNew.State <> ConnectionState.Closed Then
-                        uCCOnNew.Close()
+                    If uSqlConn.State <> ConnectionState.Closed Then
+                        uSqlConn.Close()
                     End If
 
                     errorReturn = errorReturn & "Error executing SQL against SQL Server " & ex.Message & vbCrLf
@@ -786,9 +786,9 @@ Partial Public Class EXQLAction
                     End If
                     iser = New Data.OleDb.OleDbDataAdapter
 
-                    uEXQCA.Open(uSql, ThisConnection.ADODB_CN, [ADODB].CursorTypeEnum.adOpenForwardOnly, [ADODB].LockTypeEnum.adLockReadOnly, [ADODB].CommandTypeEnum.adCmdText)
-                    iser.Fill(TmpDT, uEXQCA)
-                    uEXQCA.Close()
+                    uRecordset.Open(uSql, ThisConnection.ADODB_CN, [ADODB].CursorTypeEnum.adOpenForwardOnly, [ADODB].LockTypeEnum.adLockReadOnly, [ADODB].CommandTypeEnum.adCmdText)
+                    iser.Fill(TmpDT, uRecordset)
+                    uRecordset.Close()
 
                     ColCount = TmpDT.Columns.Count
                     I = 0
@@ -837,9 +837,9 @@ Partial Public Class EXQLAction
                     TmpDT = Nothing
                     iser = Nothing
                 Catch ex As Exception
-                    If uEXQCA.State <> 0 Then
-                        uEXQCA.Close()
-                        uEXQCA = Nothing
+                    If uRecordset.State <> ADODB.ObjectStateEnum.adStateClosed Then
+                        uRecordset.Close()
+                        uRecordset = Nothing
                     End If
                     errorReturn = errorReturn & "Error executing SQL against iSeries/AS400 " & ex.Message & vbCrLf
                     MsgBox("There is an error in the SQL Statement, " & ex.Message, , "Error in SQL")
@@ -859,9 +859,9 @@ Partial Public Class EXQLAction
                 File.Delete(TextPath)
             End If
             Using TextFile As New StreamWriter(TextPath)
-            Dim sotrcounter As Integer
-            For sotrcounter = 0 To uniTable.Columns.Count - 1
-                TextFile.Write(uniTable.Columns(sotrcounter).ColumnName)
+            Dim colIndex As Integer
+            For colIndex = 0 To uniTable.Columns.Count - 1
+                TextFile.Write(uniTable.Columns(colIndex).ColumnName)
 
                 TextFile.Write("|")
             Next
@@ -869,9 +869,9 @@ Partial Public Class EXQLAction
             Dim SRow As DataRow
 
             For Each SRow In uniTable.Rows
-                For sotrcounter = 0 To uniTable.Columns.Count - 1
-                    If Not SRow(sotrcounter) Is Nothing Then
-                        TextFile.Write(SRow(sotrcounter))
+                For colIndex = 0 To uniTable.Columns.Count - 1
+                    If Not SRow(colIndex) Is Nothing Then
+                        TextFile.Write(SRow(colIndex))
                     Else
                         TextFile.Write("")
 

@@ -238,7 +238,7 @@ Partial Public Class EXQLAction
 
     End Sub
     Public Sub ImportConnectionsFromOldDash()
-        Dim procede As Boolean
+        Dim RecordError As Boolean
         Dim cmd As OleDbCommand
         Dim newcon As OleDbConnection
         Dim adapter As OleDbDataAdapter
@@ -246,7 +246,7 @@ Partial Public Class EXQLAction
         Dim cnt As Integer
         Dim ex As Exception
         Dim row As DataRow
-        Dim flag As Boolean
+        Dim NotInCurrent As Boolean
         Dim i As Integer
         Dim ndx2 As Integer
         If ExqlINI.EnforceFileSystemView = False Then
@@ -254,7 +254,7 @@ Partial Public Class EXQLAction
             cmd = New OleDbCommand
             ds = New DataTable
             cnt = 0
-            procede = False
+            RecordError = False
             newcon.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & ExqlINI.ExqlMast & "\exqlmast.mdb;Jet OLEDB:Database Password=YOUR_CATALOG_PASSWORD"
             cmd.CommandText = "SELECT ConnectionName,ConnectionType,Prompt,DataSource,UserID,UserPW,DefaultDatabase,DatabasePW FROM Connections order by ConnectionName"
             cmd.Connection = newcon
@@ -264,27 +264,27 @@ Partial Public Class EXQLAction
                 adapter = New OleDbDataAdapter(cmd)
                 adapter.Fill(ds)
             Catch ex
-                procede = True
+                RecordError = True
             End Try
             adapter = Nothing
             cmd = Nothing
             newcon.Close()
-            If procede = False Then
+            If RecordError = False Then
                 For Each row In ds.Rows
-                    flag = True
+                    NotInCurrent = True
                     If TheseConnections.Connections IsNot Nothing Then
 
                         For i = 0 To TheseConnections.Connections.GetUpperBound(0)
                             ' Names are compared without regard to case, and a connection already
                             ' in the list wins over the legacy row.
                             If TheseConnections.Connections(i).Name.ToUpper = UCase(row("ConnectionName")) Then
-                                flag = False
+                                NotInCurrent = False
                             End If
                         Next
                     End If
 
 
-                    If flag = True Then
+                    If NotInCurrent = True Then
 
                         ndx2 = TheseConnections.AddConnection
                         cnt = cnt + 1

@@ -28,7 +28,7 @@ Partial Public Class EXQLAction
 
         Dim RetStr As String
         Dim Paraml_dtStart As DateTime, Paraml_dtFinish As DateTime
-        Dim sDB2Connect As String
+        Dim RestOfSQL As String
         Dim ConnectionString As String
         Dim bFoundDefinition As Boolean
         Dim sQuery As String
@@ -37,8 +37,8 @@ Partial Public Class EXQLAction
         Dim ConnectionType As EXQLAction.ConnectionType
         Dim thisquery As QDQuery
         Dim ip As Integer
-        Dim sw As String
-        Dim PDS As String
+        Dim ParmValue As String
+        Dim QueryFileName As String
 
         Dim ThisDataRow As DataRow
 
@@ -52,17 +52,17 @@ Partial Public Class EXQLAction
         Dim SelQuery As QDQuery
         Dim selparam As QDQuery.QDSelectedField
         Dim ssqlAlias As String
-        Dim okt2, okf1 As Boolean
+        Dim NeedBracketTable, NeedBracketField As Boolean
         Dim Efield As String
         Dim sOverrideQuery As String
 
         Dim NewP25 As String = P25
 
         bFoundDefinition = False
-        PDS = ""
+        QueryFileName = ""
 
         Dim OPER As String = "DEFAULT"
-        Dim opercav As String = "DEFAULT"
+        Dim SmartField As String = "DEFAULT"
 
         SQLName = AdjustForFileSystemEnforcement(SQLName)
 
@@ -70,7 +70,7 @@ Partial Public Class EXQLAction
             Dim sa() As String = SQLName.Split("|")
             SQLName = sa(0)
             If sa.GetUpperBound(0) >= 1 Then OPER = sa(1)
-            If sa.GetUpperBound(0) >= 2 Then opercav = sa(2)
+            If sa.GetUpperBound(0) >= 2 Then SmartField = sa(2)
         End If
 
 
@@ -116,7 +116,7 @@ Partial Public Class EXQLAction
                     sConnectionType = thisquery.ThisConnectionType
                     sConnectionName = thisquery.ThisConnectionName
                     FromWebService = ""
-                    PDS = SQLName
+                    QueryFileName = SQLName
                     For ip = 0 To TheseConnections.Connections.GetUpperBound(0)
                         If TheseConnections.Connections(ip).Name = sConnectionName Then
                             ConnectionString = TheseConnections.Connections(ip).ConnectionString("")
@@ -167,7 +167,7 @@ Partial Public Class EXQLAction
                     MsgBox("The connection String in the Catalog is missing!")
                     Exit Try
                 End If
-                PDS = ThisDataRow("SQLQueryFileName")
+                QueryFileName = ThisDataRow("SQLQueryFileName")
             End If
             TabFieldDelim = "."
 
@@ -206,75 +206,75 @@ Partial Public Class EXQLAction
 
                 Select Case ip
                     Case 1
-                        sw = P01
+                        ParmValue = P01
                     Case 2
-                        sw = P02
+                        ParmValue = P02
                     Case 3
-                        sw = P03
+                        ParmValue = P03
                     Case 4
-                        sw = P04
+                        ParmValue = P04
                     Case 5
-                        sw = P05
+                        ParmValue = P05
                     Case 6
-                        sw = P06
+                        ParmValue = P06
                     Case 7
-                        sw = P07
+                        ParmValue = P07
                     Case 8
-                        sw = P08
+                        ParmValue = P08
                     Case 9
-                        sw = P09
+                        ParmValue = P09
                     Case 10
-                        sw = P10
+                        ParmValue = P10
                     Case 11
-                        sw = P11
+                        ParmValue = P11
                     Case 12
-                        sw = P12
+                        ParmValue = P12
                     Case 13
-                        sw = P13
+                        ParmValue = P13
                     Case 14
-                        sw = P14
+                        ParmValue = P14
                     Case 15
-                        sw = P15
+                        ParmValue = P15
                     Case 16
-                        sw = P16
+                        ParmValue = P16
                     Case 17
-                        sw = P17
+                        ParmValue = P17
                     Case 18
-                        sw = P18
+                        ParmValue = P18
                     Case 19
-                        sw = P19
+                        ParmValue = P19
                     Case 20
-                        sw = P20
+                        ParmValue = P20
                     Case 21
-                        sw = P21
+                        ParmValue = P21
                     Case 22
-                        sw = P22
+                        ParmValue = P22
                     Case 23
-                        sw = P23
+                        ParmValue = P23
                     Case 24
-                        sw = P24
+                        ParmValue = P24
                     Case 25
-                        sw = P25
+                        ParmValue = P25
                 End Select
 
                 Select Case sConnectionType
                     Case "iSeries" ' or: AS400 or as400 etc
-                        sw = ConvertParmToDB2(sw)
+                        ParmValue = ConvertParmToDB2(ParmValue)
                     Case "AS400"
-                        sw = ConvertParmToDB2(sw)
+                        ParmValue = ConvertParmToDB2(ParmValue)
                     Case "iSeriesNET"
-                        sw = ConvertParmToDB2(sw)
+                        ParmValue = ConvertParmToDB2(ParmValue)
                 End Select
 
 
-                If sw Is Nothing Then sw = ""
+                If ParmValue Is Nothing Then ParmValue = ""
 
-                sQuery = sQuery.Replace(Parameter, sw)
-                sQuery = sQuery.Replace(Parameter.ToUpper, sw)
-                sQuery = sQuery.Replace(Parameter.ToLower, sw)
+                sQuery = sQuery.Replace(Parameter, ParmValue)
+                sQuery = sQuery.Replace(Parameter.ToUpper, ParmValue)
+                sQuery = sQuery.Replace(Parameter.ToLower, ParmValue)
 
                 SmartParm = "&SParm" & Format(ip, "00")
-                sQuery = EvaluateSmartParm(sQuery, SmartParm, sw, PDS, sConnectionType, False)
+                sQuery = EvaluateSmartParm(sQuery, SmartParm, ParmValue, QueryFileName, sConnectionType, False)
 
 
             Next
@@ -289,14 +289,14 @@ Partial Public Class EXQLAction
 
             'Check for operator override
 
-            If opercav <> "DEFAULT" And OPER <> "DEFAULT" Then
+            If SmartField <> "DEFAULT" And OPER <> "DEFAULT" Then
 
                 ' The SQl has to be modified to match a different operator then the original.
                 'Gotta find the first field
                 If ThisConnection.ConnType = EXQLAction.ConnectionType.SAP Then
-                    sDB2Connect = sQuery.Substring(sQuery.IndexOf("FROM "))
+                    RestOfSQL = sQuery.Substring(sQuery.IndexOf("FROM "))
                 Else
-                    sDB2Connect = sQuery.Substring(sQuery.IndexOf("as EXQ"))
+                    RestOfSQL = sQuery.Substring(sQuery.IndexOf("as EXQ"))
                 End If
 
                 If OPER <> "EMBEDDED" Then
@@ -309,13 +309,13 @@ Partial Public Class EXQLAction
                     sOverrideQuery = "SELECT "
                 End If
                 
-                SelQuery = GetThisQuery(PDS, False)
+                SelQuery = GetThisQuery(QueryFileName, False)
                 For Each selparam In SelQuery.QDSelectedFields
                     Try
 
                         If ExqlINI.Debug Then AddToErrorLog(ExqlINI.InstalledPath, "Checking " & selparam.AliasName)
                         ssqlAlias = selparam.AliasName.Replace(Chr(34), "").Replace("[", "").Replace("]", "").Replace("'", "")
-                        If ssqlAlias.ToUpper = opercav.ToUpper Then
+                        If ssqlAlias.ToUpper = SmartField.ToUpper Then
                             If ExqlINI.Debug Then AddToErrorLog(ExqlINI.InstalledPath, "Found the alias ")
                             If selparam.TableName.Length > 0 And selparam.TableName.ToUpper <> "(NONE)" Then
                                 Select Case selparam.FieldPrecision
@@ -345,9 +345,9 @@ Partial Public Class EXQLAction
                                         sAddOn = ""
                                 End Select
 
-                                okt2 = False
-                                okt2 = NeedBrackets(selparam.TableName)
-                                If okt2 = True Then
+                                NeedBracketTable = False
+                                NeedBracketTable = NeedBrackets(selparam.TableName)
+                                If NeedBracketTable = True Then
                                     Select Case sConnectionType
                                         Case "Oracle"
                                             stableName = Chr(34) & selparam.TableName & Chr(34)
@@ -367,9 +367,9 @@ Partial Public Class EXQLAction
                                 Else
                                     stableName = selparam.TableName
                                 End If
-                                okf1 = False
-                                okf1 = NeedBrackets(selparam.FieldName)
-                                If okf1 = True Then
+                                NeedBracketField = False
+                                NeedBracketField = NeedBrackets(selparam.FieldName)
+                                If NeedBracketField = True Then
                                     If ExqlINI.Debug Then AddToErrorLog(ExqlINI.InstalledPath, "Adjusting for Space in FieldName ")
                                     Select Case sConnectionType
                                         Case "Oracle"
@@ -391,11 +391,11 @@ Partial Public Class EXQLAction
                                 sOverrideQuery &= stableName & TabFieldDelim & sfieldname  ' Replaces the field for the average or sum function
                             Else
 
-                                Dim Cancel2 As Boolean
-                                Cancel2 = False
-                                Cancel2 = NeedBrackets(selparam.FieldName)
+                                Dim NeedBracket As Boolean
+                                NeedBracket = False
+                                NeedBracket = NeedBrackets(selparam.FieldName)
 
-                                If Cancel2 = True And selparam.TableName.ToUpper <> "(NONE)" Then
+                                If NeedBracket = True And selparam.TableName.ToUpper <> "(NONE)" Then
                                     If ExqlINI.Debug Then AddToErrorLog(ExqlINI.InstalledPath, "Adjusting for Space in FieldName Only ")
 
                                     Select Case sConnectionType
@@ -416,18 +416,18 @@ Partial Public Class EXQLAction
                             Exit For
                         End If
                     Catch exx As Exception
-                        If ssqlAlias IsNot Nothing AndAlso ssqlAlias.ToUpper = opercav.ToUpper Then Throw
+                        If ssqlAlias IsNot Nothing AndAlso ssqlAlias.ToUpper = SmartField.ToUpper Then Throw
                     End Try
                 Next
 
                 If OPER <> "EMBEDDED" Then
                     If sConnectionType = "Oracle" And OPER = "AVG" Then
-                        sOverrideQuery &= sAddOn & "),6) " & sDB2Connect
+                        sOverrideQuery &= sAddOn & "),6) " & RestOfSQL
                     Else
-                        sOverrideQuery &= sAddOn & ") " & sDB2Connect   ' completes the reformatt of the sql to support the operator override
+                        sOverrideQuery &= sAddOn & ") " & RestOfSQL   ' completes the reformatt of the sql to support the operator override
                     End If
                 Else
-                    sOverrideQuery &= sAddOn & " " & sDB2Connect
+                    sOverrideQuery &= sAddOn & " " & RestOfSQL
                 End If
                 sQuery = sOverrideQuery
 

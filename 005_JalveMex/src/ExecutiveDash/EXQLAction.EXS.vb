@@ -22,11 +22,11 @@ Partial Public Class EXQLAction
                          Optional ByVal P18 As String = "^", Optional ByVal P19 As String = "^", Optional ByVal P20 As String = "^", _
                          Optional ByVal P21 As String = "^", Optional ByVal P22 As String = "^", Optional ByVal P23 As String = "^", Optional ByVal P24 As String = "^", Optional ByVal P25 As String = "^") As String
 
-        Dim ErrorDesc As String, ErrorInit As String
+        Dim FieldNumber As String, FullOnly As String
         Dim Parms() As String
         Dim SelectQuery As String
         Dim ParmVal As String
-        Dim TempSTR As String, ConnectionString As String, SQLConnectionType As String
+        Dim ConnectionString As String, SQLConnectionType As String
         Dim SQLConnectionName As String, StoredQueryFileName As String
         Dim gWebService As String
         Dim FoundQuery As Boolean
@@ -35,8 +35,8 @@ Partial Public Class EXQLAction
         StoredQueryFileName = ""
         FoundQuery = False
 
-        ErrorInit = "DEFAULT"
-        ErrorDesc = "DEFAULT"
+        FullOnly = "DEFAULT"
+        FieldNumber = "DEFAULT"
 
 
         SQLName = AdjustForFileSystemEnforcement(SQLName)
@@ -45,10 +45,10 @@ Partial Public Class EXQLAction
             Parms = SQLName.Split("|")
             SQLName = Parms(0)
             If Parms.GetUpperBound(0) >= 1 Then
-                ErrorInit = Parms(1)
+                FullOnly = Parms(1)
             End If
             If Parms.GetUpperBound(0) >= 2 Then
-                ErrorDesc = Parms(2)
+                FieldNumber = Parms(2)
             End If
         End If
 
@@ -204,8 +204,7 @@ Partial Public Class EXQLAction
             frm.ShowDialog()
             frm.Dispose()
 
-            TempSTR = gSelectedVal
-            Return TempSTR
+            Return gSelectedVal
 
 
 EXS_Exit:

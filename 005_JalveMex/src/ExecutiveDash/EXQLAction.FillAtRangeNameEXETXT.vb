@@ -88,14 +88,14 @@ Partial Public Class EXQLAction
 
         ' CHECK FILE EXISTS 
         '   First we need the dimensions of the file so we can ERASE the correct amount of columns and set up the size of the listobject correctly
-        Dim inistringdefault As String = ExqlINI.ExqlMast + "\" + Environment.UserName + "exd.txt"
-        If ExqlINI.Debug Then AddToErrorLog(ExqlINI.InstalledPath, "File = " + inistringdefault)
+        Dim inputfile As String = ExqlINI.ExqlMast + "\" + Environment.UserName + "exd.txt"
+        If ExqlINI.Debug Then AddToErrorLog(ExqlINI.InstalledPath, "File = " + inputfile)
         Dim rowcount As Integer = 0
         Dim CountOfColumns As Integer = 0
         Try
-            If System.IO.File.Exists(inistringdefault) = True Then
+            If System.IO.File.Exists(inputfile) = True Then
                 Dim objReader As System.IO.StreamReader
-                objReader = System.IO.File.OpenText(inistringdefault)
+                objReader = System.IO.File.OpenText(inputfile)
                 Dim mystring As String
                 mystring = objReader.ReadLine()
                 While (Not mystring Is Nothing)
@@ -230,8 +230,8 @@ Partial Public Class EXQLAction
             ' Now the blank rows should be inserted into the listobject and the cell that is to become the top left of the listobject is now selected.
         Else
             '   now no list object we will just insert rows and name the range if we need to 
-            Dim tsn As Integer = 0
-            Dim nsn As Integer = 0
+            Dim headingRow As Integer = 0
+            Dim origrowcount As Integer = 0
             Dim newrowsneeded As Integer
             If xlApp.Calculation = Excel.XlCalculation.xlCalculationAutomatic Then
                 ' this is used to turn off the stupid EXCEL 2007 autocalculate bug as it really slows down the importing of the data when there is a lot of rows.
@@ -245,12 +245,12 @@ Partial Public Class EXQLAction
             xlApp.Application.EnableEvents = ShowEventsInExcel
             '   if one of the include headings is set to Y then we add an extra row 
             If IncludeHeadings = "Y" Then
-                tsn = 1
+                headingRow = 1
                 ' Example with 11 lines in the file: newrowsneeded is 11 with headings and 10
                 ' without. rowcount becomes 10 or 9 for ClearSheet "Y", and 11 or 10 for "N".
-                newrowsneeded = rowcount - 1 + tsn
+                newrowsneeded = rowcount - 1 + headingRow
             Else
-                tsn = 0
+                headingRow = 0
                 newrowsneeded = rowcount - 1
             End If
             '   if we are Clearing The Sheet down existing rows included, then we reduce the total number of rows needed by one always, then if we don't want to keep the headings we reduce by one again
@@ -270,16 +270,16 @@ Partial Public Class EXQLAction
             xlApp.Application.ScreenUpdating = ShowEventsInExcel
             xlApp.Application.EnableEvents = ShowEventsInExcel
             If ClearSheet = "Y" Then       '    Insert the heading in the right place ; only one will be added. 
-                nsn = 0
+                origrowcount = 0
                 '   selects the current regions since we have asked to clear the sheet remember lets make sure we know what is currently selected clear stuff 
                 '   this will also select the cells we intended to for ClearSheet = Y and include headings Y
                 '   only insert rows for cells that are not going to be cleared
                 ClearAndResize(rangename, 1)
             Else
-                Dim wantnewrows As Excel.Range
-                wantnewrows = xlApp.Range(rangename)
-                ' nsn is the number of rows the named range holds before any rows are inserted.
-                nsn = wantnewrows.Rows.Count
+                Dim rng As Excel.Range
+                rng = xlApp.Range(rangename)
+                ' origrowcount is the number of rows the named range holds before any rows are inserted.
+                origrowcount = rng.Rows.Count
             End If
 
             ' Again the following three lines remove screen change results as information is fed to the spreadsheet
@@ -295,9 +295,9 @@ Partial Public Class EXQLAction
             If ClearSheet = "Y" Then
                 xlApp.Range("A1").Offset(newsource.row - 1, newsource.column - 1).Select()
             Else
-                ' When not clearing, the data starts nsn rows below the range's top, after the
+                ' When not clearing, the data starts origrowcount rows below the range's top, after the
                 ' rows it already holds.
-                xlApp.Range("A1").Offset(newsource.row - 1 + nsn, newsource.column - 1).Select()
+                xlApp.Range("A1").Offset(newsource.row - 1 + origrowcount, newsource.column - 1).Select()
             End If
 
             If ExqlINI.Debug Then AddToErrorLog(ExqlINI.InstalledPath, "actualrow= " & actualrow)
@@ -313,8 +313,8 @@ Partial Public Class EXQLAction
             If Not xlApp Is Nothing Then
 
                 If ExqlINI.Debug Then AddToErrorLog(ExqlINI.InstalledPath, "Checking for file to exist")
-                If System.IO.File.Exists(inistringdefault) = True Then
-                    Using objReader As New System.IO.StreamReader(inistringdefault)
+                If System.IO.File.Exists(inputfile) = True Then
+                    Using objReader As New System.IO.StreamReader(inputfile)
                     If ExqlINI.Debug Then AddToErrorLog(ExqlINI.InstalledPath, "Reading file")
                     Dim mystring As String
                     Dim myary() As String
@@ -387,11 +387,11 @@ Partial Public Class EXQLAction
 
                     End Try
                     Try
-                        If System.IO.File.Exists(inistringdefault) = True Then
-                            If ExqlINI.Debug Then AddToErrorLog(ExqlINI.InstalledPath, "Attempting to delete text file " & inistringdefault)
+                        If System.IO.File.Exists(inputfile) = True Then
+                            If ExqlINI.Debug Then AddToErrorLog(ExqlINI.InstalledPath, "Attempting to delete text file " & inputfile)
                             ' The file is deleted once loaded, so a second call finds no file and
                             ' loads nothing. A failed delete is only logged.
-                            System.IO.File.Delete(inistringdefault)
+                            System.IO.File.Delete(inputfile)
                         End If
                     Catch ex As Exception
                         AddToErrorLog(ExqlINI.InstalledPath, "Error deleting text file " & ex.Message)

@@ -67,7 +67,7 @@ Partial Public Class EXQLAction
             Dim rsAccessFromMainframe1 As New ADODB.Recordset
             Dim rsAccessFromMainframecmd As New ADODB.Command
 
-            If connectionAccess.State = 0 Then
+            If connectionAccess.State = ADODB.ObjectStateEnum.adStateClosed Then
                 connectionAccess.CursorLocation = ADODB.CursorLocationEnum.adUseServer
                 connectionAccess.Open(ConnectionString)
                 Try
@@ -97,8 +97,8 @@ Partial Public Class EXQLAction
                 rsAccessFromMainframe.Close()
                 connectionAccess.Close()
                 Finally
-                    If rsAccessFromMainframe.State <> 0 Then rsAccessFromMainframe.Close()
-                    If connectionAccess.State <> 0 Then connectionAccess.Close()
+                    If rsAccessFromMainframe.State <> ADODB.ObjectStateEnum.adStateClosed Then rsAccessFromMainframe.Close()
+                    If connectionAccess.State <> ADODB.ObjectStateEnum.adStateClosed Then connectionAccess.Close()
                 End Try
             End If
 
@@ -110,7 +110,7 @@ Partial Public Class EXQLAction
 
             ' Any failure here is swallowed, leaving whatever fields were already added.
             Try
-                If connectionAccess.State = 0 Then
+                If connectionAccess.State = ADODB.ObjectStateEnum.adStateClosed Then
                     connectionAccess.CursorLocation = ADODB.CursorLocationEnum.adUseServer
                     connectionAccess.ConnectionString = ConnectionString
                     connectionAccess.Open()
@@ -130,8 +130,8 @@ Partial Public Class EXQLAction
                 connectionAccess.Close()
             Catch ex As Exception
             Finally
-                If rsAccessFromMainframe.State <> 0 Then rsAccessFromMainframe.Close()
-                If connectionAccess.State <> 0 Then connectionAccess.Close()
+                If rsAccessFromMainframe.State <> ADODB.ObjectStateEnum.adStateClosed Then rsAccessFromMainframe.Close()
+                If connectionAccess.State <> ADODB.ObjectStateEnum.adStateClosed Then connectionAccess.Close()
             End Try
         End If
     End Sub

@@ -20,8 +20,6 @@ Partial Public Class EXQLAction
 
 
     Public Sub RunPostConnectionSQL()
-        Dim tSQL_TEXT As String
-
         ' Only Oracle connections run pre-exec SQL; other types ignore PreExecSQL.
         If ThisConnection.PreExecSQL.Length > 0 Then
             Select Case ThisConnection.ConnType
@@ -33,8 +31,7 @@ Partial Public Class EXQLAction
                         Dim myConnection As New CoreLab.Oracle.OracleConnection
                         Dim cmd As New CoreLab.Oracle.OracleCommand
 
-                        tSQL_TEXT = ThisConnection.PreExecSQL
-                        cmd.CommandText = tSQL_TEXT
+                        cmd.CommandText = ThisConnection.PreExecSQL
                         cmd.Connection = ThisConnection.Corelab_Oracle_cn
                         ' This must run on the open CoreLab connection held in ThisConnection,
                         ' which the caller has already opened.
@@ -46,8 +43,7 @@ Partial Public Class EXQLAction
                         Dim myConnection As New OracleClient.OracleConnection
                         Dim cmd As New OracleClient.OracleCommand
 
-                        tSQL_TEXT = ThisConnection.PreExecSQL
-                        cmd.CommandText = tSQL_TEXT
+                        cmd.CommandText = ThisConnection.PreExecSQL
                         cmd.Connection = ThisConnection.OracleNet
                         ' This must run on the open OracleClient connection held in
                         ' ThisConnection.
@@ -317,9 +313,9 @@ Partial Public Class EXQLAction
                             End Try
 
                         Case ConnectionType.AS400 ' Get Connected to the AS400
-                            ' State 1 is ADODB adStateOpen. Any other state is reopened with the
-                            ' stored connection string.
-                            If ThisConnection.ADODB_CN.State <> 1 Then
+                            ' Any state other than adStateOpen is reopened with the stored
+                            ' connection string.
+                            If ThisConnection.ADODB_CN.State <> ObjectStateEnum.adStateOpen Then
                                 ThisConnection.ADODB_CN.Open()
                             End If
 
@@ -337,7 +333,7 @@ Partial Public Class EXQLAction
                                 ThisConnection.SQL_CN.Open()
                             End If
                         Case ConnectionType.SystemDSN
-                            If ThisConnection.ADODB_CN.State <> 1 Then
+                            If ThisConnection.ADODB_CN.State <> ObjectStateEnum.adStateOpen Then
                                 ThisConnection.ADODB_CN.Open()
                                 If ExqlINI.Debug = True Then
                                     AddToErrorLog(ExqlINI.InstalledPath, "Re-Opening Connection: " & ThisConnection.connectionstring)
@@ -345,7 +341,7 @@ Partial Public Class EXQLAction
                             End If
 
                         Case ConnectionType.Access
-                            If ThisConnection.ADODB_CN.State <> 1 Then
+                            If ThisConnection.ADODB_CN.State <> ObjectStateEnum.adStateOpen Then
                                 ThisConnection.ADODB_CN.Open()
                             End If
 
@@ -534,10 +530,9 @@ Partial Public Class EXQLAction
                     If cn.State = ObjectStateEnum.adStateClosed Then
                         cn.CursorLocation = CursorLocationEnum.adUseServer
                         cn.Open(ConnectionString, Username, password)
-                        Dim strLib As String = inLib
                         ' The restriction order is catalog, schema, table, type; inLib filters by
                         ' schema.
-                        r = cn.OpenSchema(SchemaEnum.adSchemaTables, New Object() {Nothing, strLib, Nothing, Nothing})
+                        r = cn.OpenSchema(SchemaEnum.adSchemaTables, New Object() {Nothing, inLib, Nothing, Nothing})
                         Do While Not r.EOF
                             ' Only tables and views are listed.
                             If UCase(r.Fields("TABLE_TYPE").Value) = "TABLE" Or UCase(r.Fields("TABLE_TYPE").Value) = "VIEW" Then

@@ -195,7 +195,7 @@ Partial Public Class EXQLAction
                             ' 50  a FROM t", while a lowercase "select" gets no cap.
                             SQLTEXT = SQLTEXT.Replace("SELECT", "SELECT TOP " & GetRecords & " ")
                         End If
-                        ADORS.Open(SQLTEXT, ThisConnection.ADODB_CN, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly, 1)
+                        ADORS.Open(SQLTEXT, ThisConnection.ADODB_CN, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly, CommandTypeEnum.adCmdText)
                         dba.Fill(dtbResult, ADORS)
                         ADORS.Close()
                         dba = Nothing
@@ -233,7 +233,7 @@ Partial Public Class EXQLAction
                                     SQLTEXT = SQLTEXT & " LIMIT " & GetRecords
                             End Select
                         End If
-                        ADORS.Open(SQLTEXT, ThisConnection.ADODB_CN, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly, 1)
+                        ADORS.Open(SQLTEXT, ThisConnection.ADODB_CN, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly, CommandTypeEnum.adCmdText)
                         dba.Fill(dtbResult, ADORS)
                         ADORS.Close()
                         dba = Nothing
@@ -408,7 +408,7 @@ Partial Public Class EXQLAction
                         End If
                         Dim c As Integer = 0
 
-                        as400RS.Open(SQLTEXT, ThisConnection.ADODB_CN, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly, 1)
+                        as400RS.Open(SQLTEXT, ThisConnection.ADODB_CN, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly, CommandTypeEnum.adCmdText)
                         dba.Fill(newTable, as400RS)
                         as400RS.Close()
                         ' Each output column is built from its name alone, so its DataType is

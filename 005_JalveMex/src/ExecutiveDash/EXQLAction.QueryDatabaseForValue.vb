@@ -201,7 +201,7 @@ Partial Public Class EXQLAction
 
                 Catch ex As Exception
                     Try
-                        If ThisConnection.ADODB_CN IsNot Nothing AndAlso ThisConnection.ADODB_CN.State <> 0 Then ThisConnection.ADODB_CN.Close()
+                        If ThisConnection.ADODB_CN IsNot Nothing AndAlso ThisConnection.ADODB_CN.State <> ADODB.ObjectStateEnum.adStateClosed Then ThisConnection.ADODB_CN.Close()
                         If ThisConnection.OLEDB_CN IsNot Nothing Then ThisConnection.OLEDB_CN.Close()
                         If ThisConnection.Corelab_Oracle_cn IsNot Nothing Then ThisConnection.Corelab_Oracle_cn.Close()
                         If ThisConnection.OracleNet IsNot Nothing Then ThisConnection.OracleNet.Close()
@@ -217,8 +217,8 @@ Partial Public Class EXQLAction
                 End Try
             Else
 
-                ' Reuse path: each cached connection is reopened only if it is not open. For
-                ' ADODB, state 1 is adStateOpen. MySQL and GenericODBC are used as they are.
+                ' Reuse path: each cached connection is reopened only if it is not open. MySQL
+                ' and GenericODBC are used as they are.
                 ValidLogin = True
                 Try
                     Select Case QuerySource
@@ -254,7 +254,7 @@ Partial Public Class EXQLAction
 
 
                         Case EXQLAction.ConnectionType.AS400
-                            If ThisConnection.ADODB_CN.State <> 1 Then
+                            If ThisConnection.ADODB_CN.State <> ADODB.ObjectStateEnum.adStateOpen Then
                                 ThisConnection.ADODB_CN.Open()
                             End If
 
@@ -267,13 +267,13 @@ Partial Public Class EXQLAction
 
                         Case EXQLAction.ConnectionType.SystemDSN
 
-                            If ThisConnection.ADODB_CN.State <> 1 Then
+                            If ThisConnection.ADODB_CN.State <> ADODB.ObjectStateEnum.adStateOpen Then
                                 ThisConnection.ADODB_CN.Open()
                                 If ExqlINI.Debug Then GlobalDefResults.AddToErrorLog(ExqlINI.InstalledPath, "Previous Connection -ReOpened : " & MaskConnectionSecret(ThisConnection.connectionstring))
                             End If
 
                         Case EXQLAction.ConnectionType.Access
-                            If ThisConnection.ADODB_CN.State <> 1 Then
+                            If ThisConnection.ADODB_CN.State <> ADODB.ObjectStateEnum.adStateOpen Then
                                 ThisConnection.ADODB_CN.Open()
                             End If
                         Case EXQLAction.ConnectionType.MySQL
@@ -371,7 +371,7 @@ Partial Public Class EXQLAction
                     ' The last argument, 1, is adCmdText, so SQLText is sent as literal SQL. The
                     ' forward-only, read-only cursor is enough because the adapter reads the
                     ' recordset once.
-                    rst.Open(SQLText, ThisConnection.ADODB_CN, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly, 1)
+                    rst.Open(SQLText, ThisConnection.ADODB_CN, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly, CommandTypeEnum.adCmdText)
                     ' This OleDbDataAdapter.Fill overload copies an ADO Recordset into a
                     ' DataTable.
                     da.Fill(destTable, rst)
@@ -398,7 +398,7 @@ Partial Public Class EXQLAction
                     Dim destTable As New DataTable
 
 
-                    rst.Open(SQLText, ThisConnection.ADODB_CN, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly, 1)
+                    rst.Open(SQLText, ThisConnection.ADODB_CN, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly, CommandTypeEnum.adCmdText)
                     da.Fill(destTable, rst)
                     rst.Close()
                     da = Nothing
@@ -577,7 +577,7 @@ Partial Public Class EXQLAction
                     SQLText = SQLText.Replace("&LIB", ThisConnection.LibaryName)
                     SQLText = SQLText.Replace("&Lib", ThisConnection.LibaryName)
 
-                    rstCrnt.Open(SQLText, ThisConnection.ADODB_CN, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly, 1)
+                    rstCrnt.Open(SQLText, ThisConnection.ADODB_CN, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly, CommandTypeEnum.adCmdText)
 
 
                     da.Fill(destTable, rstCrnt)
@@ -652,7 +652,7 @@ Partial Public Class EXQLAction
                     Return 0
 
                 Catch ex As Exception
-                    If rstCrnt IsNot Nothing AndAlso rstCrnt.State <> 0 Then
+                    If rstCrnt IsNot Nothing AndAlso rstCrnt.State <> ADODB.ObjectStateEnum.adStateClosed Then
                         rstCrnt.Close()
                         rstCrnt = Nothing
                     End If

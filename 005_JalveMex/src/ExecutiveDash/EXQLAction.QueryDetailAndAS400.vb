@@ -559,7 +559,7 @@ Partial Public Class EXQLAction
                     ConnectionStringCol.Add(ThisConnection)
 
                 Catch ex As Exception
-                    If Not ThisConnection.ADODB_CN Is Nothing AndAlso ThisConnection.ADODB_CN.State = 1 Then ThisConnection.ADODB_CN.Close()
+                    If Not ThisConnection.ADODB_CN Is Nothing AndAlso ThisConnection.ADODB_CN.State = ADODB.ObjectStateEnum.adStateOpen Then ThisConnection.ADODB_CN.Close()
                     MsgBox("Error: " & ControlChars.CrLf & ex.Message)
                     GoTo SkipConnect
                 End Try
@@ -586,7 +586,7 @@ Partial Public Class EXQLAction
                             ThisConnection.iSeriesODBCN.Open()
                         End If
                     Case ConnectionType.AS400
-                        If ThisConnection.ADODB_CN.State <> 1 Then
+                        If ThisConnection.ADODB_CN.State <> ADODB.ObjectStateEnum.adStateOpen Then
                             ThisConnection.ADODB_CN.Open()
                         End If
                     Case ConnectionType.SQLServer
@@ -594,11 +594,11 @@ Partial Public Class EXQLAction
                             ThisConnection.SQL_CN.Open()
                         End If
                     Case ConnectionType.SystemDSN
-                        If ThisConnection.ADODB_CN.State <> 1 Then
+                        If ThisConnection.ADODB_CN.State <> ADODB.ObjectStateEnum.adStateOpen Then
                             ThisConnection.ADODB_CN.Open()
                         End If
                     Case ConnectionType.Access
-                        If ThisConnection.ADODB_CN.State <> 1 Then
+                        If ThisConnection.ADODB_CN.State <> ADODB.ObjectStateEnum.adStateOpen Then
                             ThisConnection.ADODB_CN.Open()
                         End If
 

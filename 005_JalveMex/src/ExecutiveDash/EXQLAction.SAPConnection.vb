@@ -12,15 +12,15 @@ Namespace ExecutiveDash
 #Enable Warning IDE1006 ' Naming Styles
 
         Public Sub GetSAPConnectionEstablished()
-            Dim Y As Boolean
-            Dim ISCTN As Short
-            Y = False
-            ISCTN = 1
+            Dim bSilentLogon As Boolean
+            Dim ConnectedState As Short
+            bSilentLogon = False
+            ConnectedState = 1
             Try
                 If Not ThisConnection.SAP_SapFunctions.connection Is Nothing Then
-                    ' A session that reports connected (IsConnected equal to ISCTN, 1) is reused
+                    ' A session that reports connected (IsConnected equal to ConnectedState, 1) is reused
                     ' as is, and nothing below runs.
-                    If ThisConnection.SAP_SapFunctions.connection.isconnected = ISCTN Then
+                    If ThisConnection.SAP_SapFunctions.connection.isconnected = ConnectedState Then
                         Exit Sub
                     End If
                 End If 'SAP_Connection - AlreadyConnectedAndWers
@@ -45,7 +45,7 @@ Namespace ExecutiveDash
                         .SystemNumber = SavedSAPSystemNumber
                         ' Silent logon with the saved details, so no dialog is shown.
                         If .Logon(0, True) Then
-                            If ThisConnection.SAPConnection.IsConnected = ISCTN Then 'IF THE CONNECTION WAS STILL GOOD
+                            If ThisConnection.SAPConnection.IsConnected = ConnectedState Then 'IF THE CONNECTION WAS STILL GOOD
                                 If Not ThisConnection.SAP_SapFunctions Is Nothing And Not ThisConnection.SAP_objZLanriDex Is Nothing Then ' - CONNECTION WAS WORKING
                                     ThisConnection.SAP_objZLanriDex = ThisConnection.SAP_SapFunctions.add("/ZLANRIDEX/SSRV_SQL_SELECT_OPEN")
                                     Exit Sub
@@ -57,19 +57,19 @@ Namespace ExecutiveDash
             Catch ex As Exception
                 ' Any failure in the silent reconnect is swallowed, and the code falls through to
                 ' the dialog logon.
-                Y = False
+                bSilentLogon = False
             End Try
             ThisConnection.SAP_SapFunctions = CreateObject("SAP.Functions")
             ThisConnection.SAPConnection = ThisConnection.SAP_SapFunctions.connection
             If Not ThisConnection.Password = "" Then
                 ThisConnection.SAPConnection.password = ThisConnection.Password
-                Y = False
+                bSilentLogon = False
             End If
-            ' With Y False the SAP logon dialog is shown, prefilled with ThisConnection.Password
+            ' With bSilentLogon False the SAP logon dialog is shown, prefilled with ThisConnection.Password
             ' when it is not empty.
-            If ThisConnection.SAPConnection.Logon(0, Y) Then
+            If ThisConnection.SAPConnection.Logon(0, bSilentLogon) Then
                 ' This exception is outside the Try, so it reaches the caller.
-                If ThisConnection.SAPConnection.IsConnected <> ISCTN Then
+                If ThisConnection.SAPConnection.IsConnected <> ConnectedState Then
                     Throw New Exception("Error connecting to SAP via SAP Login dialog")
                 End If
                 ThisConnection.SAP_objZLanriDex = ThisConnection.SAP_SapFunctions.add("/ZLANRIDEX/SSRV_SQL_SELECT_OPEN")

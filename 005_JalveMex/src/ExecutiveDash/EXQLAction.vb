@@ -375,8 +375,7 @@ Partial Public Class EXQLAction
 
     Public Function RetrieveSingleQueryDetail() As String
 
-        Dim detailquerytoLoad As String = "NNCANCEL"
-        Return detailquerytoLoad
+        Return "NNCANCEL"
 
     End Function
 
@@ -524,12 +523,12 @@ Partial Public Class EXQLAction
             Try
                 Dim au As New cUser
 
-                Dim ns As Integer
+                Dim UserIndex As Integer
                 ' The lookup uses the connection's user name, and a match leaves that user in
                 ' AppSecurity.CurrentUser.
-                ns = AppSecurity.IndexOf(Me.ThisConnection.UserName)
+                UserIndex = AppSecurity.IndexOf(Me.ThisConnection.UserName)
 
-                If ns = -1 Then   'If the user is not added to Autosecurity
+                If UserIndex = -1 Then   'If the user is not added to Autosecurity
                     MsgBox("Unable to locate user in Security System!", MsgBoxStyle.Critical, "Execution Aborted")
 
                     If Me.ExqlINI.Debug = True Then
@@ -537,7 +536,7 @@ Partial Public Class EXQLAction
                     End If
                     Return False
                 Else
-                    AppSecurity.CurrentUser = AppSecurity.Users(ns)
+                    AppSecurity.CurrentUser = AppSecurity.Users(UserIndex)
                 End If
 
                 'This piece code is OK to stay here as there is a problem
@@ -575,10 +574,10 @@ Partial Public Class EXQLAction
             Try
                 Dim au As New cUser
 
-                Dim ns As Integer
-                ns = AppSecurity.IndexOf(Me.ThisConnection.UserName)
+                Dim UserIndex As Integer
+                UserIndex = AppSecurity.IndexOf(Me.ThisConnection.UserName)
 
-                If ns = -1 Then   'If the user is not added to Autosecurity
+                If UserIndex = -1 Then   'If the user is not added to Autosecurity
                     MsgBox("Unable to locate user in Security System!", MsgBoxStyle.Critical, "Execution Aborted")
 
                     If Me.ExqlINI.Debug = True Then
@@ -586,7 +585,7 @@ Partial Public Class EXQLAction
                     End If
                     Return False
                 Else
-                    AppSecurity.CurrentUser = AppSecurity.Users(ns)
+                    AppSecurity.CurrentUser = AppSecurity.Users(UserIndex)
                 End If
 
                 'This piece code is OK to stay here as there is a problem

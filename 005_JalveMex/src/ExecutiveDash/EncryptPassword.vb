@@ -16,10 +16,8 @@ Public Class EncryptPassword
         ' ### M$ PSDK DOCS
         Dim md5 As MD5CryptoServiceProvider = New MD5CryptoServiceProvider
         Dim EncryptedByteArray As Byte() = md5.ComputeHash(byteArray)
-        Dim ReturnString As String
 
-        ReturnString = BitConverter.ToString(EncryptedByteArray)
-        Return ReturnString
+        Return BitConverter.ToString(EncryptedByteArray)
     End Function
 
 End Class

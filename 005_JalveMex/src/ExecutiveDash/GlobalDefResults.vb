@@ -108,7 +108,7 @@ Module GlobalDefResults
     End Function
 
     Public Function convertOutTable(ByVal InTBL As Object) As DataTable
-        Dim geto As DataTable = New DataTable
+        Dim OutTable As DataTable = New DataTable
         Dim Values As String()
         Dim col As Integer, row As Integer
         Dim r As DataRow
@@ -135,7 +135,7 @@ Module GlobalDefResults
             Dim vLoop1 As Integer
             For vLoop1 = 0 To oColumnCount - 1
                 Col1 = New System.Data.DataColumn
-                geto.Columns.Add(Col1)
+                OutTable.Columns.Add(Col1)
             Next
 
             For row = 1 To InTBL.RowCount
@@ -143,13 +143,13 @@ Module GlobalDefResults
                     zTextRow = InTBL.Cell(row, col)
 
                     Values = zTextRow.Split("|")
-                    r = geto.NewRow
+                    r = OutTable.NewRow
 
                     For vLoop1 = 0 To Values.GetUpperBound(0)
                         r(vLoop1) = Values(vLoop1)
                     Next
 
-                    geto.Rows.Add(r)
+                    OutTable.Rows.Add(r)
                 Next
             Next
         Catch ex As Exception
@@ -157,7 +157,7 @@ Module GlobalDefResults
             AddToErrorLog("GlobalDefinitions:ConvertOutTable> " & ex.Message & ", " & ex.StackTrace, 2)
         End Try
 
-        Return geto
+        Return OutTable
     End Function
 
     Public Sub AddToErrorLog(ByVal FilePath As String, ByVal S As String)

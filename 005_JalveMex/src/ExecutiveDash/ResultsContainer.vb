@@ -60,12 +60,12 @@ Public Class ResultsContainer
     ''' Each call adds one more tab with its own connection, query text and row limit.
     ''' </summary>
     Public Sub AddTabResult(ByRef cfrm As EXQLAction, ByVal cQuerySource As EXQLAction.ConnectionType, ByVal cConnectionString As String, ByVal cSQLTEXT As String, ByVal cGetRecords As Integer, Optional ByVal cWebServiceAddress As String = "", Optional ByVal qname As String = "")
-        Dim MyObject As New frmQueryResultsV2(cfrm, cQuerySource, cConnectionString, cSQLTEXT, cGetRecords, cWebServiceAddress)
-        MyObject.ThisQueriesName = qname
-        MyObject.HideExportOptions = HideExportOptions
-        Dim MyNewTab As MdiTabControl.TabPage = TabControl1.TabPages.Add(MyObject)
+        Dim NewFrm As New frmQueryResultsV2(cfrm, cQuerySource, cConnectionString, cSQLTEXT, cGetRecords, cWebServiceAddress)
+        NewFrm.ThisQueriesName = qname
+        NewFrm.HideExportOptions = HideExportOptions
+        Dim MyNewTab As MdiTabControl.TabPage = TabControl1.TabPages.Add(NewFrm)
         ' Tag holds a reference back to this container, set after the view is added as a tab.
-        MyObject.Tag = Me
+        NewFrm.Tag = Me
     End Sub
 
     Private Sub ResultsContainer_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -73,11 +73,11 @@ Public Class ResultsContainer
 
             ' The first tab is built here from the values kept by the constructor, so its result
             ' view exists only once the form loads, not when the container is created.
-            Dim MyObject As New frmQueryResultsV2(frm, Querysource, ConnectionString, SQLTEXT, GetRecords, WebServiceAddress)
-            MyObject.ThisQueriesName = ThisQueriesName
-            MyObject.HideExportOptions = HideExportOptions
-            Dim MyNewTab As MdiTabControl.TabPage = TabControl1.TabPages.Add(MyObject)
-            MyObject.Tag = Me
+            Dim NewFrm As New frmQueryResultsV2(frm, Querysource, ConnectionString, SQLTEXT, GetRecords, WebServiceAddress)
+            NewFrm.ThisQueriesName = ThisQueriesName
+            NewFrm.HideExportOptions = HideExportOptions
+            Dim MyNewTab As MdiTabControl.TabPage = TabControl1.TabPages.Add(NewFrm)
+            NewFrm.Tag = Me
 
         Catch tex As Threading.ThreadAbortException
             GlobalDefResults.AddToErrorLog(frm.ExqlINI.InstalledPath, " Results Container Load Thread Abort")

@@ -179,8 +179,8 @@ Public Class cDataConnections
             End If
         Next
         If intIndexToRemove = -1 Then Exit Sub
-        Dim tgHold As Integer
-        tgHold = Connections.GetUpperBound(0)
+        Dim intLastIndex As Integer
+        intLastIndex = Connections.GetUpperBound(0)
 
         ' With a single entry left the array becomes Nothing rather than zero-length, matching the
         ' Nothing check in AddConnection.
@@ -188,17 +188,17 @@ Public Class cDataConnections
             Connections = Nothing 'clear the array
             Exit Sub
         Else
-            If tgHold = intIndexToRemove Then
-                Connections(tgHold) = Nothing
+            If intLastIndex = intIndexToRemove Then
+                Connections(intLastIndex) = Nothing
             End If
             ' Each pass moves the next entry down one slot, so the array ends with a copy of the
             ' last entry that the ReDim below drops.
             For X As Integer = intIndexToRemove To Connections.GetUpperBound(0) - 1
-                Dim tgTempReport As New cDataConnections.cDataConnection 'scoped this variable to the loop so fresh new one on every iteration
-                tgTempReport = Connections(X + 1)
-                Connections(X) = tgTempReport
+                Dim tgTempConnection As New cDataConnections.cDataConnection 'scoped this variable to the loop so fresh new one on every iteration
+                tgTempConnection = Connections(X + 1)
+                Connections(X) = tgTempConnection
             Next
-            ReDim Preserve Connections(tgHold - 1)
+            ReDim Preserve Connections(intLastIndex - 1)
         End If
     End Sub
     ''' <summary>

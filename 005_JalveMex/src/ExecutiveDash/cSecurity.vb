@@ -28,10 +28,10 @@ Namespace ExecutiveDash
     End Sub
 
     Public Function SetCurrentUser(ByVal Username As String) As Boolean
-        Dim id As Integer = -1
-        id = IndexOf(Username)
-        If id >= 0 Then
-            CurrentUser = Users(id)
+        Dim UserIndex As Integer = -1
+        UserIndex = IndexOf(Username)
+        If UserIndex >= 0 Then
+            CurrentUser = Users(UserIndex)
             Return True
         Else
             MsgBox("Unable to find User: " & Username & "  In security module")

@@ -114,14 +114,14 @@ Namespace ExecutiveDash
 
     Private Function GetRestrictions(ByVal sFrom As String) As String
         Dim sWhere As String
-        Dim aString As String
+        Dim RestrictionTable As String
         For Each aRestriction As cRestriction In Restrictions
             If aRestriction.Enforce Then
                 '*****************************************************************************************************************
                 'Here we discover if the restriction table is in the query, and if so is a restrction enforced and then add it to the
                 'final query
-                aString = aRestriction.Field.Substring(0, aRestriction.Field.LastIndexOf("."))
-                If sFrom.ToUpper.IndexOf(aString.ToUpper) > -1 Then
+                RestrictionTable = aRestriction.Field.Substring(0, aRestriction.Field.LastIndexOf("."))
+                If sFrom.ToUpper.IndexOf(RestrictionTable.ToUpper) > -1 Then
                     'Then the restriction table is in the from
                     sWhere &= " " & aRestriction.Field & aRestriction.WhereClause & " AND "
                 End If

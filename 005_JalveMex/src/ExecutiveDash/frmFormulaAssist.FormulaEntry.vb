@@ -182,7 +182,7 @@ OnErrorGoTo:
         Dim newRow As Integer
         Dim newCol As Integer
         Dim colStr As String
-        Dim rowStr As String
+        Dim colStr2 As String
 
         ' Errors from the spreadsheet object are swallowed so a failing tick never raises.
         ' LastCell is then left as it was.
@@ -203,7 +203,7 @@ OnErrorGoTo:
                         If Not (LastCell.row = newRow And LastCell.column = newCol) Then
                             'only put back in the textbox that has last focus if they have done something different!
                             colStr = ""
-                            rowStr = ""
+                            colStr2 = ""
                             If newCol > 26 Then
                                 Dim tempcol1 As Integer
                                 Dim tempcol2 As Integer
@@ -214,8 +214,8 @@ OnErrorGoTo:
                                 tempcol1 = (newCol - 1) \ 26
                                 colStr = Chr(64 + tempcol1)
                                 tempcol2 = newCol - (tempcol1 * 26)
-                                rowStr = Chr(64 + tempcol2)
-                                parmboxToEdit.Text = colStr & rowStr & newRow
+                                colStr2 = Chr(64 + tempcol2)
+                                parmboxToEdit.Text = colStr & colStr2 & newRow
                             Else
                                 parmboxToEdit.Text = Chr(64 + newCol) & newRow
                             End If
@@ -243,7 +243,7 @@ OnErrorGoTo:
         'technique of this function will be to parse out "the letters" and "The numbers"
         'then test both conditions
 
-        Dim folding As Boolean
+        Dim bIsCell As Boolean
         Dim lettersection As Boolean
         Dim numbersection As Boolean
         Dim count As Integer
@@ -252,7 +252,7 @@ OnErrorGoTo:
 
         ' "$" locks are stripped first, so "$B$12" is tested as "B12".
         ref = ref.Replace("$", "")
-        folding = True
+        bIsCell = True
 
         Try
             count = 0
@@ -269,7 +269,7 @@ OnErrorGoTo:
                         count = count + 1
                         If numbersection Then
                             'oops a number before a letter!
-                            folding = False
+                            bIsCell = False
                         End If
                     Else
                         numbersection = True
@@ -278,20 +278,20 @@ OnErrorGoTo:
 
                 If Not numbersection Then
                     'somehow didn't find a number
-                    folding = False
+                    bIsCell = False
                 End If
 
                 If count > 2 Or count = 0 Then
                     'somehow has too many or too few letters
-                    folding = False
+                    bIsCell = False
                 End If
             End If
 
         Catch ex As Exception
-            folding = False
+            bIsCell = False
         End Try
 
-        Return folding
+        Return bIsCell
 
     End Function
 

@@ -33,8 +33,9 @@ Public Class frmQueryResults
     Dim qtime As Single
     Dim pbform As New frm_Progress(Me)
     ''' <summary>
-    ''' Read only in Sub2. Once True, the next row delivered during a fill raises the abort
-    ''' exception. It has an effect only when the progress bar setting attached Sub2.
+    ''' Read only in DataTable_RowChanging. Once True, the next row delivered during a fill raises
+    ''' the abort exception. It has an effect only when the progress bar setting attached
+    ''' DataTable_RowChanging.
     ''' </summary>
     Public abortQuery As Boolean = False
     Public ThisQueriesName As String
@@ -65,7 +66,7 @@ Public Class frmQueryResults
     ''' row. It refreshes the labels when the position is a multiple of 100 (0, 100, 200, ...) and
     ''' pumps messages so the window keeps painting. It then checks abortQuery.
     ''' </summary>
-    Public Sub Sub2(ByVal sender As Object, ByVal e As System.Data.DataRowChangeEventArgs)
+    Public Sub DataTable_RowChanging(ByVal sender As Object, ByVal e As System.Data.DataRowChangeEventArgs)
         'Increment the progress bar, unless the maximum value is reached. 
         If pbform.pb.Position Mod 100 = 0 Then
             pbform.Label1.Text = "Retrieving Record " & pbform.pb.Position & " of "
@@ -392,9 +393,9 @@ Public Class frmQueryResults
                             SQLTEXT = (New System.Text.RegularExpressions.Regex("\bSELECT\b")).Replace(SQLTEXT, "SELECT TOP " & GetRecords & " ", 1)
                         End If
 
-                        ' Forward-only, read-only cursor; option 1 is adCmdText. The recordset
+                        ' Forward-only, read-only cursor; the last option is adCmdText. The recordset
                         ' must stay open until the adapter has copied it.
-                        Thisresultset.Open(SQLTEXT, frm.ThisConnection.ADODB_CN, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly, 1)
+                        Thisresultset.Open(SQLTEXT, frm.ThisConnection.ADODB_CN, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly, CommandTypeEnum.adCmdText)
                         ' This overload copies an open ADO recordset into the DataTable, so it has
                         ' to run before Close.
                         thisoleadapter.Fill(thisDT, Thisresultset)
@@ -454,7 +455,7 @@ Public Class frmQueryResults
 
                         thisDT.BeginLoadData()
                         stime = Now
-                        RS.Open(SQLTEXT, frm.ThisConnection.ADODB_CN, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly, 1)
+                        RS.Open(SQLTEXT, frm.ThisConnection.ADODB_CN, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly, CommandTypeEnum.adCmdText)
                         thisoleadapter.Fill(thisDT, RS)
 
 
@@ -489,7 +490,7 @@ Public Class frmQueryResults
                             AddToErrorLog(frm.ExqlINI.InstalledPath, ex.Message & vbCrLf & SQLTEXT)
                         End If
                     Finally
-                        If Not RS Is Nothing AndAlso RS.State <> 0 Then
+                        If Not RS Is Nothing AndAlso RS.State <> ObjectStateEnum.adStateClosed Then
                             RS.Close()
                         End If
                         If GetRecords > 0 And frm.ThisConnection.ConnSyntax = EXQLAction.cSyntaxType.SQLServer Then
@@ -538,24 +539,24 @@ Public Class frmQueryResults
                         If thisSQLCN.State = ConnectionState.Closed Then
                             thisSQLCN.Open()
                         End If
-                        Dim odbcDA As SqlClient.SqlDataAdapter = New SqlClient.SqlDataAdapter(SqlComm)
+                        Dim sqlDA As SqlClient.SqlDataAdapter = New SqlClient.SqlDataAdapter(SqlComm)
                         If frm.ExqlINI.ProgressBar Then
                             ' The handler is attached only when the progress bar is enabled, so
                             ' the per-row refresh and abort check run only then. RemoveHandler
                             ' with a new delegate still detaches it, because delegates compare
                             ' equal by target and method.
-                            AddHandler thisDT.RowChanging, New DataRowChangeEventHandler(AddressOf Sub2)
+                            AddHandler thisDT.RowChanging, New DataRowChangeEventHandler(AddressOf DataTable_RowChanging)
                         End If
-                        odbcDA.Fill(thisDT)
+                        sqlDA.Fill(thisDT)
                         If frm.ExqlINI.ProgressBar Then
-                            RemoveHandler thisDT.RowChanging, New DataRowChangeEventHandler(AddressOf Sub2)
+                            RemoveHandler thisDT.RowChanging, New DataRowChangeEventHandler(AddressOf DataTable_RowChanging)
                         End If
                         DataGrid1.DataSource = thisDT
                         pbform.Label1.Text = "Formatting Grid "
                         pbform.Label1.Refresh()
                         Cnt = thisDT.Rows.Count
                         lbl_NumRecords.Text = "Query Retrieved " & Cnt & " Record(s)"
-                        odbcDA = Nothing
+                        sqlDA = Nothing
                         ' This branch owns its connection and closes it. The Access, DSN, iSeries,
                         ' Oracle and AS400 branches use connections held by frm and leave them
                         ' open.
@@ -606,7 +607,7 @@ Public Class frmQueryResults
                         Dim odbcDA As Odbc.OdbcDataAdapter = New Odbc.OdbcDataAdapter(odbcCM)
 
                         If frm.ExqlINI.ProgressBar Then
-                            AddHandler thisNETDT.RowChanging, New DataRowChangeEventHandler(AddressOf Sub2)
+                            AddHandler thisNETDT.RowChanging, New DataRowChangeEventHandler(AddressOf DataTable_RowChanging)
                         End If
 
                         stime = Now
@@ -615,7 +616,7 @@ Public Class frmQueryResults
                         thisNETDT.EndLoadData()
                         pbform.Hide()
                         If frm.ExqlINI.ProgressBar Then
-                            RemoveHandler thisNETDT.RowChanging, New DataRowChangeEventHandler(AddressOf Sub2)
+                            RemoveHandler thisNETDT.RowChanging, New DataRowChangeEventHandler(AddressOf DataTable_RowChanging)
                         End If
                         etime = Now
                         Dim stime_seconds, etime_seconds As Int32
@@ -686,7 +687,7 @@ Public Class frmQueryResults
                         Dim odbcDA As Odbc.OdbcDataAdapter = New Odbc.OdbcDataAdapter(odbcCM)
 
                         If frm.ExqlINI.ProgressBar Then
-                            AddHandler thisODBCDT.RowChanging, New DataRowChangeEventHandler(AddressOf Sub2)
+                            AddHandler thisODBCDT.RowChanging, New DataRowChangeEventHandler(AddressOf DataTable_RowChanging)
                         End If
 
                         stime = Now
@@ -695,7 +696,7 @@ Public Class frmQueryResults
                         thisODBCDT.EndLoadData()
                         pbform.Hide()
                         If frm.ExqlINI.ProgressBar Then
-                            RemoveHandler thisODBCDT.RowChanging, New DataRowChangeEventHandler(AddressOf Sub2)
+                            RemoveHandler thisODBCDT.RowChanging, New DataRowChangeEventHandler(AddressOf DataTable_RowChanging)
                         End If
                         etime = Now
                         Dim stime_seconds, etime_seconds As Int32
@@ -781,7 +782,7 @@ Public Class frmQueryResults
 
 
                         If frm.ExqlINI.ProgressBar Then
-                            AddHandler thisDT.RowChanging, New DataRowChangeEventHandler(AddressOf Sub2)
+                            AddHandler thisDT.RowChanging, New DataRowChangeEventHandler(AddressOf DataTable_RowChanging)
                         End If
                         stime = Now
                         thisDT.BeginLoadData()
@@ -793,7 +794,7 @@ Public Class frmQueryResults
 
                         pbform.Hide()
                         If frm.ExqlINI.ProgressBar Then
-                            RemoveHandler thisDT.RowChanging, New DataRowChangeEventHandler(AddressOf Sub2)
+                            RemoveHandler thisDT.RowChanging, New DataRowChangeEventHandler(AddressOf DataTable_RowChanging)
                         End If
                         Me.Text = ThisQueriesName & "   Results retrieved in " & qtime & " Seconds"
                         DT.Dispose()
@@ -838,7 +839,7 @@ Public Class frmQueryResults
 
                         DT.BeginLoadData()
                         stime = Now()
-                        thisADODBRS.Open(SQLTEXT, frm.ThisConnection.ADODB_CN, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly, 1)
+                        thisADODBRS.Open(SQLTEXT, frm.ThisConnection.ADODB_CN, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly, CommandTypeEnum.adCmdText)
                         OleDAD.Fill(DT, thisADODBRS)
                         DT.EndLoadData()
                         etime = Now()
@@ -918,7 +919,7 @@ Public Class frmQueryResults
 
                         Me.Cursor = Cursors.Default
                     Catch ex As Exception
-                        If thisADODBRS.State <> 0 Then
+                        If thisADODBRS.State <> ObjectStateEnum.adStateClosed Then
                             thisADODBRS.Close()
                             thisADODBRS = Nothing
                         End If
@@ -1433,14 +1434,14 @@ Public Class frmQueryResults
     ''' shifts every later item in the split array.
     ''' </summary>
     Private Function buildrowdata() As String
-        Dim hc As String
+        Dim rowData As String
         For i As Integer = 0 To DataGrid1.Columns.Count - 1
-            hc &= DataGrid1.Columns(i).Text
+            rowData &= DataGrid1.Columns(i).Text
             If i < DataGrid1.Columns.Count - 1 Then
-                hc &= "|"
+                rowData &= "|"
             End If
         Next
-        Return hc
+        Return rowData
     End Function
 
     ''' <summary>

@@ -163,10 +163,8 @@ Public Class frmQueryResultsV2
                         Catch ex As Exception
                         End Try
                         stime = Now()
-                        ' The ADO arguments 0, 1, 1 are adOpenForwardOnly, adLockReadOnly and
-                        ' adCmdText. The SQL text is read once, forward only, through a read-only
-                        ' cursor.
-                        mdb.Open(SQLTEXT, frm.ThisConnection.ADODB_CN, 0, 1, 1)
+                        ' The SQL text is read once, forward only, through a read-only cursor.
+                        mdb.Open(SQLTEXT, frm.ThisConnection.ADODB_CN, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockReadOnly, ADODB.CommandTypeEnum.adCmdText)
                         oleDA.Fill(thisDT, mdb)
                         mdb.Close()
                         etime = Now()
@@ -217,7 +215,7 @@ Public Class frmQueryResultsV2
                         If frm.ExqlINI.Debug = True Then AddToErrorLog(frm.ExqlINI.InstalledPath, "DSN SQL Text set: " & SQLTEXT)
                         thisDT.BeginLoadData()
                         stime = Now()
-                        rec.Open(SQLTEXT, frm.ThisConnection.ADODB_CN, 0, 1, 1)
+                        rec.Open(SQLTEXT, frm.ThisConnection.ADODB_CN, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockReadOnly, ADODB.CommandTypeEnum.adCmdText)
                         adp.Fill(thisDT, rec)
                         thisDT.EndLoadData()
                         If frm.ExqlINI.Debug = True And Not thisDT Is Nothing Then AddToErrorLog(frm.ExqlINI.InstalledPath, "DSN Table filled: " & thisDT.Rows.Count)
@@ -241,7 +239,7 @@ Public Class frmQueryResultsV2
                             AddToErrorLog(frm.ExqlINI.InstalledPath, ex.Message & vbCrLf & SQLTEXT)
                         End If
                     Finally
-                        If rec.State <> 0 Then rec.Close()
+                        If rec.State <> ADODB.ObjectStateEnum.adStateClosed Then rec.Close()
                         If GetRecords > 0 And frm.ThisConnection.ConnSyntax = EXQLAction.cSyntaxType.SQLServer Then
                             Try
                                 frm.ThisConnection.ADODB_CN.Execute("SET ROWCOUNT 0")
@@ -252,14 +250,14 @@ Public Class frmQueryResultsV2
                     End Try
 
                 Case EXQLAction.ConnectionType.SQLServer
-                    Dim SSIS As New System.Data.SqlClient.SqlConnection
+                    Dim sqlCN As New System.Data.SqlClient.SqlConnection
                     Try
                         ' When a web service address is set, nothing runs here. Exit Try leaves
                         ' thisDT empty and the label reports 0 records.
                         If Me.WebServiceAddress.Length > 0 Then Exit Try
                         Dim cmd As New SqlCommand()
-                        SSIS.ConnectionString = ConnectionString
-                        cmd.Connection = SSIS
+                        sqlCN.ConnectionString = ConnectionString
+                        cmd.Connection = sqlCN
                         If GetRecords > 0 Then
                             ' Both branches prefix SET ROWCOUNT, so every batch states its own
                             ' limit, and 0 means no limit. Example: GetRecords = 500 sends "SET
@@ -274,7 +272,7 @@ Public Class frmQueryResultsV2
                         Catch ex As Exception
                         End Try
                         cmd.CommandTimeout = frm.ExqlINI.QueryTimeOut
-                        If SSIS.State = ConnectionState.Closed Then SSIS.Open()
+                        If sqlCN.State = ConnectionState.Closed Then sqlCN.Open()
                         Dim da As New SqlDataAdapter(cmd)
                         stime = Now()
                         da.Fill(thisDT)
@@ -285,10 +283,10 @@ Public Class frmQueryResultsV2
                         DataGrid1.DataSource = thisDT
                         tmpCount = thisDT.Rows.Count
                         da = Nothing
-                        SSIS.Close()
+                        sqlCN.Close()
                         Me.Cursor = Cursors.Default
                     Catch ex As Exception
-                        If SSIS.State <> ConnectionState.Closed Then SSIS.Close()
+                        If sqlCN.State <> ConnectionState.Closed Then sqlCN.Close()
                         If ex.Message = "Thread was being aborted." Or ex.Message = "Results Aborted" Then
                         Else
                             MsgBox("There is an error in the SQL Statement, " & ex.Message, MsgBoxStyle.OkOnly, "Error in SQL")
@@ -510,7 +508,7 @@ Public Class frmQueryResultsV2
                         tmpDT.BeginLoadData()
                         stime = Now()
 
-                        tmpMDB.Open(SQLTEXT, frm.ThisConnection.ADODB_CN, 0, 1, 1)
+                        tmpMDB.Open(SQLTEXT, frm.ThisConnection.ADODB_CN, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockReadOnly, ADODB.CommandTypeEnum.adCmdText)
                         oleDA.Fill(tmpDT, tmpMDB)
 
                         tmpDT.EndLoadData()

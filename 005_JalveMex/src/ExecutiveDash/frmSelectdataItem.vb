@@ -194,7 +194,7 @@ Public Class frmSelectdataItem
     Private Sub RunQuery()
         Try
             Dim CnSQL As New System.Data.SqlClient.SqlConnection
-            Dim RSSQL As New ADODB.Connection
+            Dim AdoCN As New ADODB.Connection
             Dim RS As New ADODB.Recordset
             Dim Index As Integer = 0
 
@@ -242,10 +242,8 @@ Public Class frmSelectdataItem
                         Dim rsado As New ADODB.Recordset
                         Dim dataAdapter As New System.Data.OleDb.OleDbDataAdapter
 
-                        ' The ADODB arguments are forward-only cursor (0), read-only lock (1) and
-                        ' command text (1). OleDbDataAdapter.Fill then copies the ADO recordset
-                        ' into the DataTable.
-                        rsADO.Open(SQLText, frm.ThisConnection.ADODB_CN, 0, 1, 1)
+                        ' OleDbDataAdapter.Fill copies the ADO recordset into the DataTable.
+                        rsADO.Open(SQLText, frm.ThisConnection.ADODB_CN, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockReadOnly, ADODB.CommandTypeEnum.adCmdText)
                         dataAdapter.Fill(ThisDT, rsADO)
                         rsADO.Close()
                         Index = ThisDT.Rows.Count
@@ -266,7 +264,7 @@ Public Class frmSelectdataItem
                         Dim nConn As New ADODB.Connection
                         Dim rsADO As New ADODB.Recordset
                         Dim dataAdapter As New System.Data.OleDb.OleDbDataAdapter
-                        rsADO.Open(SQLText, frm.ThisConnection.ADODB_CN, 0, 1, 1)
+                        rsADO.Open(SQLText, frm.ThisConnection.ADODB_CN, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockReadOnly, ADODB.CommandTypeEnum.adCmdText)
                         dataAdapter.Fill(ThisDT, rsADO)
                         rsADO.Close()
                         dataAdapter = Nothing
@@ -501,7 +499,7 @@ noconnectionneeded:
                         SQLText = SQLText.Replace("&lib", frm.ThisConnection.LibaryName)
                         SQLText = SQLText.Replace("&LIB", frm.ThisConnection.LibaryName)
                         SQLText = SQLText.Replace("&Lib", frm.ThisConnection.LibaryName)
-                        RS.Open(SQLText, frm.ThisConnection.ADODB_CN, 0, 1, 1)
+                        RS.Open(SQLText, frm.ThisConnection.ADODB_CN, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockReadOnly, ADODB.CommandTypeEnum.adCmdText)
                         dataAdapter.Fill(DT, RS)
                         RS.Close()
                         ncols = DT.Columns.Count
@@ -554,9 +552,9 @@ noconnectionneeded:
                         Me.Cursor = Cursors.Default
                         Exit Sub
                     Catch ex As Exception
-                        If (RSSQL.State) Then
+                        If (AdoCN.State) Then
                             RS = Nothing
-                            RSSQL.Close()
+                            AdoCN.Close()
                         End If
                         If (ex.Message = "Thread was being aborted.") Then
                             ' Do Nothing

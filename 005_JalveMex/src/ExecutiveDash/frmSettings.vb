@@ -160,10 +160,10 @@ Public Class frmSettings
                 Call frm.XMLToConnections(frm.ExqlINI.InstalledPath & "\Application Data\QDConnections.xml")
                 frm.ExqlINI.SharedConnections = False
             End If
-            Dim bSubFolders As Boolean = False
+            Dim bExqlMastChange As Boolean = False
             If Not (txt_DefaultLib.Text.Length = 0 Or txt_NoRecFound.Text.Length = 0 Or txt_DetailFirstWarn.Text.Length = 0 Or txt_DetailSubWarn.Text.Length = 0) Then
                 If Not frm.ExqlINI.ExqlMast = txt_MastLoc.Text Then ' test if path changed
-                    bSubFolders = True ' if path changed, upgrade
+                    bExqlMastChange = True ' if path changed, upgrade
                 End If
                 frm.ExqlINI.HostQueryLib = txt_DefaultLib.Text
                 frm.ExqlINI.NoRecordFound = txt_NoRecFound.Text
@@ -196,7 +196,7 @@ Public Class frmSettings
                 End If
                 frm.ExqlINI.SaveINI()
                 GlobalDefResults.SSPersonalIni.Save(GlobalDefResults.SSPersonalFile)
-                If bSubFolders = True Then
+                If bExqlMastChange = True Then
                     frm.ChangeandUpgradeExqlMast()
                 End If
 
