@@ -82,7 +82,7 @@ Namespace ADODB
             End Get
         End Property
 
-        Public Sub Open(Optional ConnectionString As String = "", Optional UserID As String = "", Optional Password As String = "", Optional Options As Integer = -1)
+        Public Sub Open(Optional ConnectionString As String = "", Optional UserID As String = "", Optional Password As String = "", Optional Options As Integer = ConnectOptionEnum.adConnectUnspecified)
             If ConnectionString <> "" Then Me.ConnectionString = ConnectionString
             Dim b As New DbConnectionStringBuilder(True)
             b.ConnectionString = Me.ConnectionString

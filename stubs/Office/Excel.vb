@@ -915,7 +915,7 @@ Namespace Microsoft.Office.Interop.Excel
         Public Function CreatePivotTable(ByVal TableDestination As Object, Optional ByVal TableName As Object = Nothing, Optional ByVal ReadData As Object = Nothing, Optional ByVal DefaultVersion As Object = Nothing) As PivotTable
             Book.ActiveSheet.Resolve(SourceData)
             Dim at As Range = If(TypeOf TableDestination Is Range, CType(TableDestination, Range), Nothing)
-            If at Is Nothing Then at = CType(CType(Book.Sheets.Add(), Worksheet).Range("A3"), Range)
+            If at Is Nothing Then at = CType(Book.Sheets.Add(), Worksheet).Range("A3")
             Dim p As New PivotTable With {.Name = CStr(TableName), .SourceData = SourceData, .TableRange1 = at, .RefreshDate = DateTime.Now}
             at.Sheet.PivotTables.Add(p)
             Return p
