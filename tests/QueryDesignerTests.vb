@@ -255,6 +255,20 @@ Namespace Tests
             GetType(Q_Table).GetMethod("ListBox1_DragDrop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(t(0), {t(0).ListBox1, New DragEventArgs(New DataObject(tfpair), 1, r.X + 2, r.Y + 2, DragDropEffects.Copy, DragDropEffects.Copy)})
             Assert.That(ThisQuery.QDRelationships.Length, [Is].EqualTo(1))
             StringAssert.Contains(".id = ", SqlBox())
+            ' A drop below the last row joins nothing; data from outside a table box is refused.
+            Dim below As Drawing.Point = t(0).ListBox1.PointToScreen(New Drawing.Point(5, t(0).ListBox1.ClientSize.Height - 2))
+            GetType(Q_Table).GetMethod("ListBox1_DragDrop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(t(0), {t(0).ListBox1, New DragEventArgs(New DataObject(tfpair), 1, below.X, below.Y, DragDropEffects.Copy, DragDropEffects.Copy)})
+            Assert.That(ThisQuery.QDRelationships.Length, [Is].EqualTo(1))
+            Dim outside As New DragEventArgs(New DataObject("text"), 1, below.X, below.Y, DragDropEffects.Copy, DragDropEffects.Copy)
+            GetType(Q_Table).GetMethod("ListBox1_DragEnter", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(t(0), {t(0).ListBox1, outside})
+            Assert.That(outside.Effect, [Is].EqualTo(DragDropEffects.None))
+            Dim joined As New QDQuery
+            joined.AddRelationship("1", "2", "a", "b", "x", "y", "Left")
+            Assert.That(joined.QDRelationships(0).JoinType, [Is].EqualTo(QDQuery.Join_Type.Left))
+            ' Without its title bitmap a box still paints its title, with no error box.
+            GetType(Q_Table).GetField("img", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(t(0), Nothing)
+            t(0).Label1.Refresh()
+            Application.DoEvents()
             SelectedRelationshipID = ThisQuery.QDRelationships(0).ID
             Dim mr As New frmModifyRelationship
             mr.Show()
@@ -570,6 +584,20 @@ Namespace Tests
             Assert.That(t.ListBox1.Items, Has.Member("city"))
             LastLib = ""
             Assert.That(Boxes.Shown, [Is].Empty, "message boxes")
+            ' A SQL Server name without its database part: the error is shown and the status form hidden.
+            Dim kept As QueryDesigner.cDataConnections.cDatabaseType = ThisConnection.DatabaseType
+            ThisConnection.DatabaseType = QueryDesigner.cDataConnections.cDatabaseType.SQLServer
+            Try
+                GetServerFieldNames("dbo.customers")
+            Finally
+                ThisConnection.DatabaseType = kept
+            End Try
+            Application.DoEvents()
+            Assert.That(Application.OpenForms.OfType(Of SQLTranslatorStatus).Where(Function(f) f.Visible), [Is].Empty, "status form")
+            Assert.That(Boxes.Shown, [Is].EqualTo({"QueryDesigner: OK"}), "the error box")
+            Boxes.Shown.Clear()
+            ' An AS400 summary query keeps the last character of its FROM part.
+            Assert.That(ParseSummary("SELECT" & vbCrLf & "  A, (SUM(B))" & vbCrLf & "  FROM  T"), Does.EndWith("  FROM  T"))
         End Sub
     End Class
 

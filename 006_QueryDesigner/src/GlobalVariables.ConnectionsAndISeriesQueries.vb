@@ -392,7 +392,7 @@ Partial Module GlobalVariables
             sGroup = Mid(sSql, nFrom, nIndex - nFrom)
         Else
             sOrder = ""
-            sGroup = Mid(sSql, nFrom, Len(sSql) - nFrom)
+            sGroup = Mid(sSql, nFrom, Len(sSql) - nFrom + 1)
         End If
 
         sSql = sSelect & vbCrLf & sColumns & vbCrLf & vbCrLf & sGroup

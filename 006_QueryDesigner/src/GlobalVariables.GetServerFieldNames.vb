@@ -84,8 +84,7 @@ Partial Module GlobalVariables
                             ' tn is expected as database.schema.table, with pos(0) the database
                             ' and pos(2) the table. A name with fewer than three parts throws
                             ' here. Only SqlException is caught in this case, so that error goes
-                            ' to the outer handler, which shows no message and skips the status
-                            ' reset.
+                            ' to the outer handler, which shows it and hides the status form.
                             Dim pos() As String = tn.Split(".")
 
 
@@ -660,7 +659,8 @@ Partial Module GlobalVariables
 
             End Try
         Catch ex As Exception
-
+            MsgBox("Error retrieving field names: " & vbCrLf & ex.Message)
+            If Not StatusFrm Is Nothing Then StatusFrm.Hide()
         End Try
 
 

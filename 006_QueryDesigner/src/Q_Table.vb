@@ -271,6 +271,9 @@ Public Class Q_Table
 
             ' if user chose to make this database order by Graphical Key fields, the paint the key images
             e.DrawBackground()
+            ' The field arrays follow FieldNames, so a row of the sorted list finds its entry by name.
+            Dim FieldRow As Integer = e.Index
+            If ListBox1.Sorted AndAlso e.Index > -1 Then FieldRow = OriginalIndex(ListBox1.Items(e.Index))
 
             Dim NeedsToBePainted As Boolean = False
 
@@ -304,9 +307,8 @@ Public Class Q_Table
                     If ThisConnection.DatabaseType = cDataConnections.cDatabaseType.SAP _
                     Or ThisConnection.DatabaseType = cDataConnections.cDatabaseType.SQLServer Then
                         ' While a search is active, e.Index is a filtered position, so the
-                        ' Filtered arrays are used. Otherwise e.Index is used directly and matches
-                        ' the array position only while the list holds FieldNames in their
-                        ' original order.
+                        ' Filtered arrays are used. Otherwise FieldRow, the row's position in
+                        ' FieldNames, is used.
                         If Not FilteredKeyFields Is Nothing And txt_SearchFor.Text.Length > 0 Then
                             If e.Index <= FilteredKeyFields.GetUpperBound(0) Then
                                 If FilteredKeyFields(e.Index) Then
@@ -314,8 +316,8 @@ Public Class Q_Table
                                 End If
                             End If
                         Else
-                            If Not Keyfields Is Nothing AndAlso e.Index <= Keyfields.GetUpperBound(0) Then
-                                If Keyfields(e.Index) Then
+                            If Not Keyfields Is Nothing AndAlso FieldRow <= Keyfields.GetUpperBound(0) Then
+                                If Keyfields(FieldRow) Then
                                     e.Graphics.DrawImage(ic, e.Bounds.X, e.Bounds.Y)
                                 End If
                             End If
@@ -326,13 +328,13 @@ Public Class Q_Table
                 End Try
                 If Not FieldType Is Nothing Then
                     Dim prec As String = ""
-                    If e.Index <= FieldType.GetUpperBound(0) Then
-                        If Not FieldPrecision Is Nothing AndAlso e.Index <= FieldPrecision.GetUpperBound(0) Then
+                    If FieldRow <= FieldType.GetUpperBound(0) Then
+                        If Not FieldPrecision Is Nothing AndAlso FieldRow <= FieldPrecision.GetUpperBound(0) Then
                             ' A precision of -1 means no precision is shown. A number field with
                             ' precision 2 is tagged "(N,2)".
-                            If FieldPrecision(e.Index) = -1 Then
+                            If FieldPrecision(FieldRow) = -1 Then
                             Else
-                                prec = "," & FieldPrecision(e.Index)
+                                prec = "," & FieldPrecision(FieldRow)
                             End If
                         End If
                         ' While searching, the filtered precision replaces the value taken from
@@ -351,7 +353,7 @@ Public Class Q_Table
                         If txt_SearchFor.Text.Length > 0 Then
                             MyFieldtype = FilteredFieldTypes(e.Index)
                         Else
-                            MyFieldtype = FieldType(e.Index)
+                            MyFieldtype = FieldType(FieldRow)
                         End If
                         ' Type tags are T for text, N for number, lowercase b for binary, D for
                         ' date and B for boolean. Any other type is drawn with the number tag.
@@ -440,8 +442,8 @@ Public Class Q_Table
                                     End If
                                 End If
                             Else
-                                If Not Keyfields Is Nothing AndAlso e.Index <= Keyfields.GetUpperBound(0) Then
-                                    If Keyfields(e.Index) Then
+                                If Not Keyfields Is Nothing AndAlso FieldRow <= Keyfields.GetUpperBound(0) Then
+                                    If Keyfields(FieldRow) Then
                                         e.Graphics.DrawImage(ic, e.Bounds.X, e.Bounds.Y)
                                     End If
                                 End If
@@ -453,12 +455,12 @@ Public Class Q_Table
 
                     Dim prec As String = ""
                     If Not FieldType Is Nothing Then
-                        If e.Index <= FieldType.GetUpperBound(0) Then
+                        If FieldRow <= FieldType.GetUpperBound(0) Then
                             If Not FieldPrecision Is Nothing Then
-                                If e.Index <= FieldPrecision.GetUpperBound(0) Then
-                                    If FieldPrecision(e.Index) = -1 Then
+                                If FieldRow <= FieldPrecision.GetUpperBound(0) Then
+                                    If FieldPrecision(FieldRow) = -1 Then
                                     Else
-                                        prec = "," & FieldPrecision(e.Index)
+                                        prec = "," & FieldPrecision(FieldRow)
                                     End If
                                 End If
                             End If
@@ -477,7 +479,7 @@ Public Class Q_Table
                             If txt_SearchFor.Text.Length > 0 Then
                                 MyFieldtype = FilteredFieldTypes(e.Index)
                             Else
-                                MyFieldtype = FieldType(e.Index)
+                                MyFieldtype = FieldType(FieldRow)
                             End If
                             Select Case MyFieldtype
 
@@ -564,8 +566,9 @@ ExitThisSub:
     End Sub
 
     Private Sub ListBox1_DragEnter(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles ListBox1.DragEnter
-        ' Any dragged data is accepted as a copy.
-        e.Effect = DragDropEffects.Copy
+        ' Only a field dragged from a table box (the TnFnPair that MouseDown sends) is accepted, as
+        ' a copy; other data gets no drop.
+        e.Effect = If(e.Data.GetDataPresent(GetType(TnFnPair)), DragDropEffects.Copy, DragDropEffects.None)
     End Sub
 
 
@@ -587,6 +590,7 @@ ExitThisSub:
         ' Map the y point which occurred on the form to a point
         ' in the listbox
         Index = ListBox1.IndexFromPoint(ListBox1.PointToClient(P)) + 1  'copy it to the listbox on the summary table
+        If Index = 0 Then Exit Sub ' dropped below the last row: there is no field to join to
         AttachField2 = ListBox1.Items(Index - 1) ' minus 1 because index is an ordinal number
         AttachField1 = tempAttachField1
         'if we are dragging from the same item, then don't add a relationship
@@ -750,7 +754,7 @@ ExitThisSub:
 
     ''' <summary>
     ''' Stretches img across the whole title bar and then writes the title in white bold at offset
-    ''' (3,1). If img is Nothing, DrawImage throws and the message box appears on every repaint.
+    ''' (3,1). If img is Nothing (the bitmap file is missing), only the title is written.
     ''' </summary>
     Private Sub Label1_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Label1.Paint
 
@@ -769,8 +773,9 @@ ExitThisSub:
                 If ExqlINI.Debug Then
                     EXQL.AddtoEventLog("Label1_Paint: img is Nothing")
                 End If
+            Else
+                e.Graphics.DrawImage(img, r)
             End If
-            e.Graphics.DrawImage(img, r)
 
             'Draw title text 
             Dim szTitle As String

@@ -577,7 +577,7 @@ Public Class QDQuery
         ''' </summary>
         Public Sub New(ByVal t1ID As String, ByVal t2ID As String, ByVal t1 As String, ByVal t2 As String, ByVal f1 As String, ByVal f2 As String, ByVal joinT As String)
             Table1 = t1 : Table2 = t2 : field1 = f1 : field2 = f2 : table1ID = t1ID : table2ID = t2ID
-            JoinType = Join_Type.Standard
+            JoinType = [Enum].Parse(GetType(Join_Type), joinT, True)
         End Sub
 
     End Class

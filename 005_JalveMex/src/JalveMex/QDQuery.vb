@@ -474,7 +474,7 @@ Public Class QDQuery
             field2 = f2
             table1ID = t1ID
             table2ID = t2ID
-            JoinType = Join_Type.Standard
+            JoinType = [Enum].Parse(GetType(Join_Type), joinT, True)
             Prefix1 = ""
             prefix2 = ""
             Suffix1 = ""
