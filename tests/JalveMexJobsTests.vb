@@ -132,6 +132,7 @@ Namespace Tests
             user.Restrictions.Add(New cRestriction With {.Field = "customers.city", .WhereClause = " <> 'Rome'", .Enforce = True})
             user.Restrictions.Add(New cRestriction With {.Field = "customers.name", .WhereClause = " = 'Bob'", .Enforce = False})
             user.Restrictions.Add(New cRestriction With {.Field = "orders.region", .WhereClause = " = 'North'", .Enforce = True})
+            Assert.That(user.SecureSQL("SELECT CURRENT_DATE"), [Is].EqualTo("SELECT CURRENT_DATE"), "no table to restrict")
             Dim sql As String = user.SecureSQL("SELECT name FROM customers ORDER BY id")
             Using watch As New MessageBoxWatch
                 Dim ds As DataSet = EXQL.QueryDatabaseForDataset(EXQLAction.ConnectionType.SystemDSN, EXQL.TheseConnections.Connections(0).ConnectionString, sql, 0, "PG")
@@ -352,6 +353,12 @@ Namespace Tests
                 EXQL.BuildDetailList("Customers", "")
                 EXQL.FillAtActiveCellEXDTXT("N", "Target", "Y")
                 Assert.That(cells("H5:J6"), [Is].EqualTo({"1", "Alice", "Berlin", "2", "Bob", "Paris"}))
+                ' Appended to a table with headings: its row stays, and the data goes below it.
+                xl.Range("L1:N2").Value = "keep"
+                Dim table = xl.ActiveSheet.ListObjects.Add(Microsoft.Office.Interop.Excel.XlListObjectSourceType.xlSrcRange, xl.Range("L1:N2"))
+                EXQL.BuildDetailList("Customers", "")
+                EXQL.FillAtActiveCellEXDTXT("Y", table.Name.ToUpper, "N")
+                Assert.That(cells("L2:N3"), [Is].EqualTo({"keep", "keep", "keep", "1", "Alice", "Berlin"}))
                 Assert.That(watch.Shown, [Is].Empty)
             End Using
         End Sub
@@ -529,7 +536,19 @@ Namespace Tests
                 EXQL.XMLToConnections(docs & "/copy.xml")
                 File.Move(local & ".away", local)
                 Assert.That(EXQL.TheseConnections.Connections.Select(Function(c) c.Name), [Is].EqualTo({"PG", "ORA", "SQL", "MDB"}))
-                EXQL.CreateSampleConnection()
+                ' Connections not shared: the sample goes into the local file they were read from,
+                ' not beside a catalog folder set elsewhere.
+                Dim mast As String = EXQL.ExqlINI.ExqlMast
+                EXQL.ExqlINI.ExqlMast = docs & "/mast"
+                Directory.CreateDirectory(docs & "/mast")
+                EXQL.ExqlINI.SharedConnections = False
+                Try
+                    EXQL.CreateSampleConnection()
+                Finally
+                    EXQL.ExqlINI.ExqlMast = mast
+                    EXQL.ExqlINI.SharedConnections = True
+                End Try
+                Assert.That(File.Exists(docs & "/mast/QDConnections.xml"), [Is].False)
                 Assert.That(EXQL.TheseConnections.Connections.Select(Function(c) c.Name), [Is].EqualTo({"PG", "Northwind"}))
                 EXQL.XMLToConnections(local)
                 Assert.That(EXQL.TheseConnections.Connections.Last.DatabaseName, Does.EndWith("Samples\Nwind.mdb"))

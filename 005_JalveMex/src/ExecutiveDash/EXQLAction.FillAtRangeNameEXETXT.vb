@@ -160,6 +160,9 @@ Partial Public Class EXQLAction
             If IncludeHeadings = "Y" And MyListObject.ShowHeaders = False Then
                 MyListObject.ShowHeaders = True
             End If
+            ' Appending: the table's header row holds the headings already, so the file's heading
+            ' line is skipped as with "N" and the data goes below the existing rows.
+            If ClearSheet = "N" Then IncludeHeadings = "N"
             If IncludeHeadings = "N" And MyListObject.ShowHeaders = False Then
                 rowcount = rowcount - 1
             End If

@@ -477,7 +477,7 @@ Partial Public Class EXQLAction
 
             End Select
         Catch ex As Exception
-
+            MsgBox("There is an error running the query, " & ex.Message, MsgBoxStyle.OkOnly, "Error in SQL")
         End Try
 
 

@@ -85,7 +85,6 @@ Public Class ResultsContainer
 
         Catch ex As Exception
             GlobalDefResults.AddToErrorLog(frm.ExqlINI.InstalledPath, " Results Container Load  Exception in New Results Container")
-            Me.TabControl1 = Nothing
 
         End Try
     End Sub

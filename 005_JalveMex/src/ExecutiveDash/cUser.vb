@@ -35,7 +35,11 @@ Namespace ExecutiveDash
         '**************************************************************************************************************************
         'here we need to find key SQL elements
         WhereIndex = SQL.ToUpper.IndexOf("WHERE ")
-        FromIndex = SQL.ToUpper.IndexOf("FROM ")
+        ' FROM may be followed by a line break as well as a space; without a FROM there is no
+        ' table to restrict.
+        Dim FromMatch As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(SQL, "FROM\s", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+        If Not FromMatch.Success Then Return SQL
+        FromIndex = FromMatch.Index
         GroupByIndex = SQL.ToUpper.IndexOf("GROUP BY ")
         HavingIndex = SQL.ToUpper.IndexOf("HAVING ")
         OrderByIndex = SQL.ToUpper.IndexOf("ORDER BY ")

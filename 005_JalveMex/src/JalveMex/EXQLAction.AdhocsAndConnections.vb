@@ -321,7 +321,8 @@ Partial Public Class EXQLAction
 
         'only create this if not already found.
 
-        If ExqlINI.ExqlMast = "" Then
+        ' The same file that ReloadConnections reads: ExqlMast's only with shared connections.
+        If Not ExqlINI.SharedConnections Then
             InstallProgDir = InstallProgDir & "\Application Data\QDConnections.xml"
 
             ConnectionsFile = CommonDocs & InstallProgDir

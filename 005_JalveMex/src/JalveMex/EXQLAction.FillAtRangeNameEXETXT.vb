@@ -157,6 +157,9 @@ Partial Public Class EXQLAction
             ' These four tests run in order. When headings are wanted but hidden, the first line
             ' shows them, so the third line also applies and takes one more row off.
             If IncludeHeadings = "Y" And MyListObject.ShowHeaders = False Then MyListObject.ShowHeaders = True
+            ' Appending: the table's header row holds the headings already, so the file's heading
+            ' line is skipped as with "N" and the data goes below the existing rows.
+            If ClearSheet = "N" Then IncludeHeadings = "N"
             If IncludeHeadings = "N" And MyListObject.ShowHeaders = False Then filerowcount = filerowcount - 1
             If IncludeHeadings = "Y" And MyListObject.ShowHeaders = True Then filerowcount = filerowcount - 1
             If IncludeHeadings = "N" And MyListObject.ShowHeaders = True And ClearSheet = "Y" Then filerowcount = filerowcount - 1

@@ -198,6 +198,7 @@ Partial Public Class EXQLAction
                         SQLTEXT = SQLTEXT.Replace("    UP TO", " UP TO")
                     End If
                     TempDataTable = GlobalDefResults.ExecuteSQL_SAPGlobal(SQLTEXT, ThisConnection.SAP_objZLanriDex)
+                    If TempDataTable IsNot Nothing Then TDS.Tables.Add(TempDataTable) : Return TDS
                 Case ConnectionType.Access
                     Try
                         Dim ADOR2 As New ADODB.Recordset
@@ -448,7 +449,7 @@ Partial Public Class EXQLAction
                     End Try
             End Select
         Catch ex As Exception
-
+            MsgBox("There is an error running the query, " & ex.Message, MsgBoxStyle.OkOnly, "Error in SQL")
         End Try
         ' Any path that did not return a data set above, including every caught error, ends here
         ' and returns Nothing.

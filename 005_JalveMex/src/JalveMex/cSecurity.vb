@@ -93,6 +93,8 @@ End Class
         Dim mFrom As Match = Regex.Match(SQL, "FROM\s", RegexOptions.IgnoreCase)
         Dim iPosF As Integer = -1
         If mFrom.Success Then iPosF = mFrom.Index
+        ' Without a FROM there is no table to restrict.
+        If iPosF = -1 Then Return SQL
         Dim iPosG As Integer = SQL.ToUpper.IndexOf("GROUP BY ")
         Dim iPosH As Integer = SQL.ToUpper.IndexOf("HAVING ")
         Dim iPosO As Integer = SQL.ToUpper.IndexOf("ORDER BY ")
