@@ -538,7 +538,7 @@ Namespace Tests
                 Assert.That(EXQL.TheseConnections.Connections.Select(Function(c) c.Name), [Is].EqualTo({"PG", "ORA", "SQL", "MDB"}))
                 ' Connections not shared: the sample goes into the local file they were read from,
                 ' not beside a catalog folder set elsewhere.
-                Dim mast As String = EXQL.ExqlINI.ExqlMast
+                Dim mast As String = EXQL.ExqlINI.ExqlMast, wasShared As Boolean = EXQL.ExqlINI.SharedConnections
                 EXQL.ExqlINI.ExqlMast = docs & "/mast"
                 Directory.CreateDirectory(docs & "/mast")
                 EXQL.ExqlINI.SharedConnections = False
@@ -546,7 +546,7 @@ Namespace Tests
                     EXQL.CreateSampleConnection()
                 Finally
                     EXQL.ExqlINI.ExqlMast = mast
-                    EXQL.ExqlINI.SharedConnections = True
+                    EXQL.ExqlINI.SharedConnections = wasShared
                 End Try
                 Assert.That(File.Exists(docs & "/mast/QDConnections.xml"), [Is].False)
                 Assert.That(EXQL.TheseConnections.Connections.Select(Function(c) c.Name), [Is].EqualTo({"PG", "Northwind"}))
